@@ -24,7 +24,7 @@ Public Class DialogAnswer
                 CType(objOK, Button).PerformClick()
                 Exit Sub
             ElseIf frmOpen.GetType.Name = "MessageBoxForm" Then
-                Messages.Add(Find(frmOpen, Function(c) False) Is Nothing And True And frmOpen.Text <> "" And True OrElse True)
+                Messages.Add(frmOpen.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmOpen))
                 frmOpen.Close()
                 Exit Sub
             End If
