@@ -145,4 +145,41 @@ Public Module GearGeometry
         Return 0
     End Function
 
+    ''' <summary>
+    ''' A closed tooth space on the Top plane, symmetric about the sketch +Y axis, from the pieces
+    ''' of its right half in order from the bottom centre up to the outside, each {0 line or 1
+    ''' arc, xc, yc, xs, ys, xe, ye}: the right half, an arc about the origin over to the mirrored
+    ''' left half, and that half back down. An arc turns the short way from start to end. The
+    ''' outline starts after its last line, so it ends with a line as DrawSketch's closing join
+    ''' expects.
+    ''' </summary>
+    Public Function SymmetricSpaceSketch(ByVal strName As String, ByVal colRight As System.Collections.Generic.List(Of Double())) As SketchCI
+        Dim colAll As New System.Collections.Generic.List(Of Double())(colRight)
+        Dim s() As Double = colRight(colRight.Count - 1)
+        colAll.Add(New Double() {1, 0, 0, s(5), s(6), -s(5), s(6)})
+        For i As Integer = colRight.Count - 1 To 0 Step -1
+            s = colRight(i)
+            colAll.Add(New Double() {s(0), -s(1), s(2), -s(5), s(6), -s(3), s(4)})
+        Next
+        Dim k As Integer = colAll.FindLastIndex(Function(p) p(0) = 0)
+        Dim objSketch As New SketchCI
+        objSketch.SketchName = strName
+        objSketch.Plane = PartFeaturesALL.PlanesCI.Top
+        objSketch.Entities = New Collection
+        For i As Integer = 1 To colAll.Count
+            s = colAll((k + i) Mod colAll.Count)
+            If s(0) = 0 Then
+                Dim objLine As New LineCI
+                objLine.Xs = s(3) : objLine.Ys = s(4) : objLine.Xe = s(5) : objLine.Ye = s(6)
+                objSketch.Entities.Add(objLine)
+            Else
+                Dim objArc As New ArcByCSECI
+                objArc.Xc = s(1) : objArc.Yc = s(2) : objArc.Xs = s(3) : objArc.Ys = s(4) : objArc.Xe = s(5) : objArc.Ye = s(6)
+                objArc.Direction = If((s(3) - s(1)) * (s(6) - s(2)) - (s(4) - s(2)) * (s(5) - s(1)) >= 0, 1S, -1S)
+                objSketch.Entities.Add(objArc)
+            End If
+        Next
+        Return objSketch
+    End Function
+
 End Module

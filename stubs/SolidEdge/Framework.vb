@@ -94,7 +94,8 @@ Namespace SolidEdgeFramework
                     Throw New ArgumentException("Unknown document type: " & ProgID, "ProgID")
             End Select
             If TemplateDoc IsNot Nothing AndAlso TemplateDoc IsNot Reflection.Missing.Value Then
-                doc.Template = CStr(TemplateDoc)
+                ' A new document starts from its template, so a template that is not there fails.
+                If Not IO.File.Exists(CStr(TemplateDoc)) Then Throw New IO.FileNotFoundException("The template file was not found.", CStr(TemplateDoc))
             End If
             Session.Open(doc)
             Return doc
@@ -135,7 +136,6 @@ Namespace SolidEdgeFramework
         Private m_FullName As String = ""
         Private ReadOnly m_PropertySets As New PropertySets
         Private ReadOnly m_Units As New UnitsOfMeasure
-        Friend Template As String = ""
 
         Friend Sub New(ByVal strKind As String)
             m_Name = strKind & Session.NextNumber(strKind).ToString()
