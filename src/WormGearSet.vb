@@ -561,7 +561,7 @@ Public Class WormGearSet
                 ' the throat), moved along the worm axis by the lead for the plane's turn.
                 Dim dblInner As Double = dblWormPitchDiameter / 2 - Dedendum_Worm
                 Dim dblMax As Double = Min(75 * PI / 180, Asin(Min(1, F / (2 * dblInner))))
-                Dim intSections As Integer = GearGeometry.InvolutePoints() \ 5 * 2 + 1
+                Dim intSections As Integer = (GearGeometry.InvolutePoints() \ 5) * 2 + 1
                 Dim dblHand As Double = If(Direction_Gear = Direction.Right_Hand, 1, -1)
                 With objPart.SketchLoftTooth
                     .Name = "ToothLoft"

@@ -361,7 +361,7 @@ Public Class frmGearTeq
         End Using
     End Sub
 
-    Private Sub mnuCopyHub_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Friend Sub mnuCopyHub_Click(ByVal sender As Object, ByVal e As EventArgs)
         If Not CheckComponentActive() Then Exit Sub
         Dim objHub As HubBore = objActiveComponent.Hub_and_Bore
         objCopyHub.dblProjection = objHub.dblProjection
@@ -371,7 +371,7 @@ Public Class frmGearTeq
         objCopyHub.IsEmpty = False
     End Sub
 
-    Private Sub mnuPasteHub_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Friend Sub mnuPasteHub_Click(ByVal sender As Object, ByVal e As EventArgs)
         If Not CheckComponentActive() Then Exit Sub
         If objCopyHub.IsEmpty Then
             MessageBox.Show("No hub has been copied. Use Edit>Copy Hub first.", "GearTeqSE", MessageBoxButtons.OK)

@@ -1,0 +1,42 @@
+''' <summary>
+''' Job 7: the assembly of all positions, each part placed at its position and related to its
+''' parent.
+''' </summary>
+Public Class AssemblyTests
+
+    <Fact> Public Sub MeshingGearsArePlacedAndGeared()
+        Dim strFile As String = CadSession.Begin("Gears.asm")
+        Dim objPinion As New Spur, objGear As New Spur, objJoined As New Spur
+        objGear.Number_of_Teeth = "48"
+        Startup.objGearTeq.AddComponent(objPinion)
+        Startup.objGearTeq.AddComponent(objGear)
+        Startup.objGearTeq.AddComponent(objJoined)
+        Default1.objActivePosition.intMateType = MateType.Joined_Part_Side_1
+        Dim blnSaved As Boolean
+        Using objAnswer As New DialogAnswer
+            blnSaved = Startup.objGearTeq.CreateAssembly(strFile)
+        End Using
+        Assert.True(blnSaved)
+        Dim strListing() As String = IO.File.ReadAllLines(strFile)
+        Dim colPlaced As List(Of String) = CadSession.Lines(strListing, "Occurrence:")
+        Assert.Equal(2, colPlaced.Count)
+        Assert.StartsWith("Occurrence: Spur1.par:1 ", colPlaced(0))
+        Assert.EndsWith("at=(0,0,0) grounded=True", colPlaced(0))
+        Assert.StartsWith("Occurrence: Spur2.par:1 ", colPlaced(1))
+        Assert.Contains("at=(0.0762,0,0)", colPlaced(1))
+        Assert.Equal({"Relation: Ground", "Relation: Gear"}, CadSession.Lines(strListing, "Relation:"))
+        ' The joined gear is cut into its parent's part, not placed on its own.
+        Assert.Equal({"Feature: Pattern ToothPattern count=48", "Feature: Pattern ToothPattern count=24"}, CadSession.Lines(IO.File.ReadAllLines(IO.Path.Combine(CadSession.strFolder, "Spur2.par")), "Feature: Pattern"))
+    End Sub
+
+    <Fact> Public Sub AssemblyNeedsItsTemplate()
+        Dim strFile As String = CadSession.Begin("NoTemplate.asm")
+        Startup.objGearTeq.AddComponent(New Spur)
+        Default1.objOptions.Template_File_for_Assembly = ""
+        Using objAnswer As New DialogAnswer
+            Assert.False(Startup.objGearTeq.CreateAssembly(strFile))
+            Assert.Equal({"Template for the assembly is empty. Specify a template in the GearTeq menu item CAD>Assembly template file..."}, objAnswer.Messages)
+        End Using
+    End Sub
+
+End Class
