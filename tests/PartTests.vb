@@ -57,4 +57,49 @@ Public Class PartTests
         Assert.Equal({"Feature: ExtrudedCutout PinHole", "Feature: Pattern PinHolePattern count=4"}, Features(objCarrier).Skip(1).Take(2).ToArray)
     End Sub
 
+    <Fact> Public Sub HubBoreKeywayBushingAndSplineBoreAreCutFromTheHub()
+        Dim objSpur As New Spur
+        With objSpur.Hub_and_Bore
+            .Hub_Projection = "0.5" : .Hub_Diameter = "1.25" : .Bore = "0.5" : .Chamfer = "0.02"
+            .Keyway_Width = "0.125" : .Keyway_Depth = "0.0625" : .Mounting_Bushing_Side = HubBore.BushingSide.Side_1
+        End With
+        Assert.Equal({"Feature: RevolvedProtrusion Hub1", "Feature: RevolvedProtrusion Hub2", "Feature: RevolvedCutout Bore", "Feature: ExtrudedCutout Keyway", "Feature: RevolvedCutout Bushing"}, Features(objSpur).Skip(3).Take(5).ToArray)
+        objSpur = New Spur With {.Bore_Type = Spur.BoreType.Spline}
+        Assert.Equal({"Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=" & objSpur.objSplineBore.intNumberOfTeeth}, Features(objSpur).Skip(4).Take(2).ToArray)
+    End Sub
+
+    <Fact> Public Sub PartWithoutATemplateIsNotStarted()
+        Dim strPath As String = CadSession.Begin()
+        Default1.objOptions.Template_File_for_Component = IO.Path.Combine(CadSession.strFolder, "Missing.par")
+        Using objAnswer As New DialogAnswer
+            Assert.False(CadRoutines.CreatePartInCad(New Spur, Nothing, strPath, 0))
+            Assert.Equal({"Cannot start a new part document in CAD. Reducing the number of open CAD documents and try again."}, objAnswer.Messages)
+        End Using
+        Assert.False(IO.File.Exists(strPath))
+    End Sub
+
+    ''' <summary>
+    ''' A component whose blank outline is left open, as a mistaken part description would be.
+    ''' </summary>
+    Public Class OpenOutline
+        Public Units As ciUnits = ciUnits.Inches
+        Public LengthUnits As String = "in"
+        Public Function PartCAD(ByVal myAP As AssyPosition, ByVal blnFlag As Boolean) As PartFeaturesALL
+            Dim objPart As New PartFeaturesALL
+            objPart.SketchRevolveBase.SketchCI = GearGeometry.RevolveSketch("Blank", -0.5, 0.5, 0.25, 1)
+            objPart.SketchRevolveBase.SketchCI.Entities.Remove(4)
+            objPart.SketchRevolveBase.Axis = GearGeometry.RevolveAxis(1)
+            Return objPart
+        End Function
+    End Class
+
+    <Fact> Public Sub OpenProfileIsReportedAndNotRevolved()
+        Dim strPath As String = CadSession.Begin()
+        Using objAnswer As New DialogAnswer
+            Assert.True(CadRoutines.CreatePartInCad(New OpenOutline, Nothing, strPath, 0))
+            Assert.Equal({"Profile for the revolved feature is not closed."}, objAnswer.Messages)
+        End Using
+        Assert.Empty(CadSession.Lines(IO.File.ReadAllLines(strPath), "Feature:"))
+    End Sub
+
 End Class
