@@ -312,7 +312,7 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString + "Module Normal", "", WormGearSet_WormGear.Module_Normal.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pressure Angle", "", WormGearSet_WormGear.Pressure_Angle.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pressure Angle Normal", "", WormGearSet_WormGear.Pressure_Angle_Normal.ToString, 0, Action)
-            SetCustomInfo(objCadPart, PreString + "Pitch Diameter Gear", "", WormGearSet_WormGear.Diametral_Pitch.ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString + "Pitch Diameter Gear", "", WormGearSet_WormGear.Diameter_Pitch_Gear.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pitch Diameter Worm", "", WormGearSet_WormGear.Diameter_Pitch_Worm.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Lead Gear", "", WormGearSet_WormGear.Lead_Gear.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Lead Worm", "", WormGearSet_WormGear.Lead_Worm.ToString, 0, Action)

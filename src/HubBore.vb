@@ -131,7 +131,9 @@ Imports System.ComponentModel
             Dim r As Double = dblBore / 2
             Dim objSketch As New SketchCI
             objSketch.SketchName = "Bore"
-            objSketch.Entities = GearGeometry.Outline(New Double() {0, -dblEnd, r + c, -dblEnd, r, -dblEnd + c, r, dblEnd - c, r + c, dblEnd, 0, dblEnd})
+            Dim dblPoints() As Double = {0, -dblEnd, r + c, -dblEnd, r, -dblEnd + c, r, dblEnd - c, r + c, dblEnd, 0, dblEnd}
+            If c = 0 Then dblPoints = {0, -dblEnd, r, -dblEnd, r, dblEnd, 0, dblEnd}
+            objSketch.Entities = GearGeometry.Outline(dblPoints)
             objPart.TaperBoreRevolve.SketchCI = objSketch
             objPart.TaperBoreRevolve.Name = "Bore"
             objPart.TaperBoreRevolve.IsCut = True

@@ -57,6 +57,17 @@ Public Class PartTests
         Assert.Equal({"Feature: ExtrudedCutout PinHole", "Feature: Pattern PinHolePattern count=4"}, Features(objCarrier).Skip(1).Take(2).ToArray)
     End Sub
 
+    <Fact> Public Sub SplinesAreCutOutsideOrInside()
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=12"}, Features(New SplineExternal).Take(3).ToArray)
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=12"}, Features(New SplineInternal).Take(3).ToArray)
+    End Sub
+
+    <Fact> Public Sub AcmeSetGivesAThreadedNutAndScrew()
+        Dim objSet As New ACMEScrewThreadSet
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix", "Property: ProductType = ACMENut"}, Features(objSet, 10))
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix", "Property: ProductType = ACMEScrew"}, Features(objSet, 11))
+    End Sub
+
     <Fact> Public Sub HubBoreKeywayBushingAndSplineBoreAreCutFromTheHub()
         Dim objSpur As New Spur
         With objSpur.Hub_and_Bore
