@@ -305,7 +305,6 @@ Public Class frmGearTeq
                 objOptions.Template_File_for_Component = dlgOpen.FileName
             End If
         End Using
-        grdData.SelectedObject = objOptions
     End Sub
 
     Private Sub mnuAnnotationSelector_Click(ByVal sender As Object, ByVal e As EventArgs)
