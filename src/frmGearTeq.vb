@@ -130,6 +130,8 @@ Public Class frmGearTeq
     ''' </summary>
     Private Function PitchRadiusMeters(ByVal objComponent As Object) As Double
         If TypeOf objComponent Is WormGearSet Or TypeOf objComponent Is ACMEScrewThreadSet Or TypeOf objComponent Is PlanetCarrier Then Return 0
+        ' A belt pulley's Diameter_Pitch is its grid entry; the value behind it is dblPitchDiameter.
+        If TypeOf objComponent Is BeltPulley Then Return objComponent.dblPitchDiameter / 2 * CadScale(objComponent, CadUnits.ciM)
         Return objComponent.Diameter_Pitch / 2 * CadScale(objComponent, CadUnits.ciM)
     End Function
 

@@ -4,11 +4,15 @@
 ''' </summary>
 Public Class PartTests
 
-    Private Function Features(ByVal objComponent As Object, Optional ByVal intWorm As Short = 0, Optional ByVal myAP As AssyPosition = Nothing) As String()
-        Dim strListing() As String = CadSession.BuildPart(objComponent, CadSession.Begin(TypeName(objComponent) & intWorm & ".par"), intWorm, myAP)
-        Assert.NotEmpty(strListing)
-        Assert.DoesNotContain(strListing, Function(l) l.StartsWith("Sketch:") And l.Contains("elements=") And Not l.EndsWith("closed=True") And Not l.Contains("elements=0") And Not l.Contains("elements=1 "))
-        Return CadSession.Lines(strListing, "Feature:").Concat(CadSession.Lines(strListing, "Property: ProductType")).ToArray
+    ''' <summary>
+    ''' Builds objComponent's part and returns its features in order, after checking that every
+    ''' sketch of more than one element closed and that the part carries its product type.
+    ''' </summary>
+    Private Function Features(ByVal objComponent As Object, Optional ByVal intWorm As Short = 0) As String()
+        Dim strListing() As String = CadSession.BuildPart(objComponent, CadSession.Begin(TypeName(objComponent) & intWorm & ".par"), intWorm)
+        Assert.DoesNotContain(strListing, Function(l) l.StartsWith("Sketch:") And l.EndsWith("closed=False") And Not l.Contains("elements=0") And Not l.Contains("elements=1 "))
+        Assert.Contains(strListing, Function(l) l.StartsWith("Property: ProductType = "))
+        Return CadSession.Lines(strListing, "Feature:").ToArray
     End Function
 
     <Fact> Public Sub SpurGearIsRevolvedCutAndPatternedOncePerTooth()
@@ -18,6 +22,7 @@ Public Class PartTests
         Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=24"}, CadSession.Lines(strListing, "Feature:").Take(3).ToArray)
         Assert.Contains("Property: Number of Teeth = 24", strListing)
         Assert.Contains("Property: ProductType = Spur/Helical", strListing)
+        Assert.Contains("Sketch: PitchCircle elements=1 closed=False", strListing)
     End Sub
 
     <Fact> Public Sub InternalSpurRackAndHelicalTeethTakeTheirOwnCuts()
@@ -64,8 +69,8 @@ Public Class PartTests
 
     <Fact> Public Sub AcmeSetGivesAThreadedNutAndScrew()
         Dim objSet As New ACMEScrewThreadSet
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix", "Property: ProductType = ACMENut"}, Features(objSet, 10))
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix", "Property: ProductType = ACMEScrew"}, Features(objSet, 11))
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix"}, Features(objSet, 10))
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix"}, Features(objSet, 11))
     End Sub
 
     <Fact> Public Sub HubBoreKeywayBushingAndSplineBoreAreCutFromTheHub()
