@@ -6,12 +6,12 @@ Public Class PartTests
 
     ''' <summary>
     ''' Builds objComponent's part and returns its features in order, after checking that every
-    ''' sketch of more than one element closed and that the part carries its product type.
+    ''' sketch of more than one element closed and that its custom properties were written.
     ''' </summary>
     Private Function Features(ByVal objComponent As Object, Optional ByVal intWorm As Short = 0) As String()
         Dim strListing() As String = CadSession.BuildPart(objComponent, CadSession.Begin(TypeName(objComponent) & intWorm & ".par"), intWorm)
         Assert.DoesNotContain(strListing, Function(l) l.StartsWith("Sketch:") And l.EndsWith("closed=False") And Not l.Contains("elements=0") And Not l.Contains("elements=1 "))
-        Assert.Contains(strListing, Function(l) l.StartsWith("Property: ProductType = "))
+        Assert.Contains("Property: GearTeq Version = 1.114.0.0", strListing)
         Return CadSession.Lines(strListing, "Feature:").ToArray
     End Function
 
