@@ -424,7 +424,7 @@ Partial Module CadRoutines
 
                 Dim objToothPlane As Object = Nothing
 
-                If winParts.SketchExtrudeTooth IsNot Nothing Then
+                If winTemp.SketchExtrudeTooth IsNot Nothing Then
                     ' A zero offset sketches the joined tooth on its own plane. Otherwise a plane
                     ' named "OffsetPlane" plus the part name is placed at the scaled offset, and
                     ' the sign of the offset picks the side.

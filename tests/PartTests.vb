@@ -84,6 +84,19 @@ Public Class PartTests
         Assert.Equal({"Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=" & objSpur.objSplineBore.intNumberOfTeeth}, Features(objSpur).Skip(4).Take(2).ToArray)
     End Sub
 
+    <Fact> Public Sub JoinedGearIsCutIntoAHelicalParent()
+        Dim strPath As String = CadSession.Begin("Joined.par")
+        Dim objHelical As New Spur, objJoined As New Spur
+        objHelical.Helix_Angle = "20"
+        objJoined.Number_of_Teeth = "16"
+        Startup.objGearTeq.AddComponent(objHelical)
+        Dim myAP As AssyPosition = Default1.objActivePosition
+        Startup.objGearTeq.AddComponent(objJoined)
+        Default1.objActivePosition.intMateType = MateType.Joined_Part_Side_2
+        Dim strListing() As String = CadSession.BuildPart(objHelical, strPath, 0, myAP)
+        Assert.Equal({"Feature: Pattern ToothPattern count=24", "Feature: Pattern ToothPattern count=16"}, CadSession.Lines(strListing, "Feature: Pattern"))
+    End Sub
+
     <Fact> Public Sub PartWithoutATemplateIsNotStarted()
         Dim strPath As String = CadSession.Begin()
         Default1.objOptions.Template_File_for_Component = IO.Path.Combine(CadSession.strFolder, "Missing.par")
