@@ -16,7 +16,6 @@ Namespace SolidEdgeConstants
 
     ''' <summary>What Body.Faces returns.</summary>
     Public Enum FeatureTopologyQueryTypeConstants
-        igQueryAll = 1
         igQueryCylinder = 2
     End Enum
 

@@ -1,7 +1,6 @@
 ' Stand-in for the Solid Edge COM API (namespace SolidEdgeDraft): a plain in-memory model that lets
 ' GearTeqSE run without the CAD system. Not the real API.
 
-Imports System.Collections
 Imports System.Collections.Generic
 Imports SolidEdgeFramework
 
@@ -9,53 +8,30 @@ Namespace SolidEdgeDraft
 
     Public Enum TitlePosition
         igHeader = 1
-        igFooter = 2
     End Enum
 
     ''' <summary>A drawing: one active sheet with text boxes, links to model documents, and tables.</summary>
     Public Class DraftDocument
         Inherits SolidEdgeDocument
 
-        Private ReadOnly m_Sheet As New Sheet("Sheet1")
-        Private ReadOnly m_ModelLinks As New ModelLinks
-        Private ReadOnly m_Tables As New Tables
-
         Friend Sub New()
             MyBase.New("Draft")
         End Sub
 
-        Friend Overrides ReadOnly Property Kind As String
-            Get
-                Return "Draft"
-            End Get
-        End Property
+        Public ReadOnly Property ActiveSheet As New Sheet
 
-        Public ReadOnly Property ActiveSheet As Sheet
-            Get
-                Return m_Sheet
-            End Get
-        End Property
+        Public ReadOnly Property ModelLinks As New ModelLinks
 
-        Public ReadOnly Property ModelLinks As ModelLinks
-            Get
-                Return m_ModelLinks
-            End Get
-        End Property
-
-        Public ReadOnly Property Tables As Tables
-            Get
-                Return m_Tables
-            End Get
-        End Property
+        Public ReadOnly Property Tables As New Tables
 
         Friend Overrides Sub AddListing(ByVal lines As List(Of String))
-            For Each l As ModelLink In m_ModelLinks.Items
+            For Each l As ModelLink In ModelLinks.Items
                 lines.Add("ModelLink: " & l.FileName)
             Next
-            For Each t As SolidEdgeFrameworkSupport.TextBox In m_Sheet.TextBoxes.Items
+            For Each t As SolidEdgeFrameworkSupport.TextBox In ActiveSheet.TextBoxes.Items
                 lines.Add("TextBox: " & Listing.Text(t.Text))
             Next
-            For Each t As Table In m_Tables.Items
+            For Each t As Table In Tables.Items
                 lines.Add("Table: rows=" & t.Rows.Count.ToString() & " columns=" & t.Columns.Count.ToString())
                 For r As Integer = 1 To t.Rows.Count
                     For c As Integer = 1 To t.Columns.Count
@@ -72,131 +48,53 @@ Namespace SolidEdgeDraft
     End Class
 
     Public Class Sheet
-        Private ReadOnly m_TextBoxes As New SolidEdgeFrameworkSupport.TextBoxes
-
-        Friend Sub New(ByVal strName As String)
-            Name = strName
+        Friend Sub New()
         End Sub
 
-        Public Property Name As String
-
-        Public ReadOnly Property TextBoxes As SolidEdgeFrameworkSupport.TextBoxes
-            Get
-                Return m_TextBoxes
-            End Get
-        End Property
+        Public ReadOnly Property TextBoxes As New SolidEdgeFrameworkSupport.TextBoxes
     End Class
 
     ''' <summary>A link from the drawing to a model file.</summary>
     Public Class ModelLink
         Friend ReadOnly FileName As String
-        Private ReadOnly m_Document As Object
 
         Friend Sub New(ByVal strFile As String, ByVal objDocument As Object)
             FileName = strFile
-            m_Document = objDocument
+            ModelDocument = objDocument
         End Sub
 
         ''' <summary>The linked document (Nothing when its file was not saved in this session).</summary>
         Public ReadOnly Property ModelDocument As Object
-            Get
-                Return m_Document
-            End Get
-        End Property
     End Class
 
     Public Class ModelLinks
-        Implements IEnumerable
-
-        Friend ReadOnly Items As New List(Of ModelLink)
+        Inherits ItemList(Of ModelLink)
 
         ''' <summary>Links the document saved under this path in this session (or just the path, when none was).</summary>
         Public Function Add(ByVal Filename As String) As ModelLink
-            If String.IsNullOrEmpty(Filename) Then Throw New ArgumentException("A file name is needed.", "Filename")
-            Dim l As New ModelLink(Filename, Session.FindSaved(Filename))
-            Items.Add(l)
-            Return l
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As ModelLink
-            Get
-                If Index < 1 OrElse Index > Items.Count Then Throw New ArgumentOutOfRangeException("Index", "The drawing has no model link " & Index & ".")
-                Return Items(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
+            Return Keep(New ModelLink(Filename, Session.FindSaved(Filename)))
         End Function
     End Class
 
     Public Class Tables
-        Implements IEnumerable
+        Inherits ItemList(Of Table)
 
-        Friend ReadOnly Items As New List(Of Table)
-
-        ''' <summary>A new table with the given number of rows and columns (none by default).</summary>
-        Public Function Add(Optional ByVal NumberOfRows As Integer = 0, Optional ByVal NumberOfColumns As Integer = 0) As Table
-            Dim t As New Table
-            If NumberOfColumns > 0 Then t.Columns.Add(NumberOfColumns)
-            If NumberOfRows > 0 Then t.Rows.Add(NumberOfRows)
-            Items.Add(t)
-            Return t
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As Table
-            Get
-                If Index < 1 OrElse Index > Items.Count Then Throw New ArgumentOutOfRangeException("Index")
-                Return Items(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
+        ''' <summary>A new empty table.</summary>
+        Public Function Add() As Table
+            Return Keep(New Table)
         End Function
     End Class
 
     ''' <summary>A table of rows and columns; Item(row, column) is a cell (1-based, within the table).</summary>
     Public Class Table
-        Private ReadOnly m_Columns As TableColumns
-        Private ReadOnly m_Rows As TableRows
-        Private ReadOnly m_Titles As New TableTitles
-
         Friend Sub New()
-            m_Columns = New TableColumns(Me)
-            m_Rows = New TableRows(Me)
+            Columns = New TableColumns(Me)
+            Rows = New TableRows(Me)
         End Sub
 
         Public ReadOnly Property Columns As TableColumns
-            Get
-                Return m_Columns
-            End Get
-        End Property
-
         Public ReadOnly Property Rows As TableRows
-            Get
-                Return m_Rows
-            End Get
-        End Property
-
-        Public ReadOnly Property Titles As TableTitles
-            Get
-                Return m_Titles
-            End Get
-        End Property
-
+        Public ReadOnly Property Titles As New TableTitles
         Public Property ShowColumnHeader As Boolean
         Public Property Margin As Double
         Friend OriginX As Double, OriginY As Double
@@ -207,9 +105,7 @@ Namespace SolidEdgeDraft
 
         Default Public ReadOnly Property Item(ByVal Row As Integer, ByVal Column As Integer) As TableCell
             Get
-                If Row < 1 OrElse Row > m_Rows.Count Then Throw New ArgumentOutOfRangeException("Row", "The table has no row " & Row & ".")
-                If Column < 1 OrElse Column > m_Columns.Count Then Throw New ArgumentOutOfRangeException("Column", "The table has no column " & Column & ".")
-                Return m_Rows.Items(Row - 1).Cells(Column - 1)
+                Return Rows.Items(Row - 1).Cells(Column - 1)
             End Get
         End Property
     End Class
@@ -224,8 +120,9 @@ Namespace SolidEdgeDraft
     End Class
 
     Public Class TableColumns
+        Inherits ItemList(Of TableColumn)
+
         Private ReadOnly m_Table As Table
-        Friend ReadOnly Items As New List(Of TableColumn)
 
         Friend Sub New(ByVal t As Table)
             m_Table = t
@@ -233,30 +130,14 @@ Namespace SolidEdgeDraft
 
         ''' <summary>Adds this many columns at the right (each row gets an empty cell) and returns the last.</summary>
         Public Function Add(ByVal NumberOfColumns As Integer) As TableColumn
-            If NumberOfColumns < 1 Then Throw New ArgumentOutOfRangeException("NumberOfColumns")
-            Dim c As TableColumn = Nothing
             For i As Integer = 1 To NumberOfColumns
-                c = New TableColumn
-                Items.Add(c)
+                Items.Add(New TableColumn)
                 For Each r As TableRow In m_Table.Rows.Items
                     r.Cells.Add(New TableCell)
                 Next
             Next
-            Return c
+            Return Items(Items.Count - 1)
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As TableColumn
-            Get
-                If Index < 1 OrElse Index > Items.Count Then Throw New ArgumentOutOfRangeException("Index")
-                Return Items(Index - 1)
-            End Get
-        End Property
     End Class
 
     Public Class TableRow
@@ -277,8 +158,9 @@ Namespace SolidEdgeDraft
     End Class
 
     Public Class TableRows
+        Inherits ItemList(Of TableRow)
+
         Private ReadOnly m_Table As Table
-        Friend ReadOnly Items As New List(Of TableRow)
 
         Friend Sub New(ByVal t As Table)
             m_Table = t
@@ -286,27 +168,11 @@ Namespace SolidEdgeDraft
 
         ''' <summary>Adds this many rows at the bottom and returns the last.</summary>
         Public Function Add(ByVal NumberOfRows As Integer, Optional ByVal Append As Boolean = True) As TableRow
-            If NumberOfRows < 1 Then Throw New ArgumentOutOfRangeException("NumberOfRows")
-            Dim r As TableRow = Nothing
             For i As Integer = 1 To NumberOfRows
-                r = New TableRow(Me, m_Table.Columns.Count)
-                Items.Add(r)
+                Items.Add(New TableRow(Me, m_Table.Columns.Count))
             Next
-            Return r
+            Return Items(Items.Count - 1)
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As TableRow
-            Get
-                If Index < 1 OrElse Index > Items.Count Then Throw New ArgumentOutOfRangeException("Index")
-                Return Items(Index - 1)
-            End Get
-        End Property
     End Class
 
     Public Class TableTitle
@@ -315,26 +181,11 @@ Namespace SolidEdgeDraft
     End Class
 
     Public Class TableTitles
-        Friend ReadOnly Items As New List(Of TableTitle)
+        Inherits ItemList(Of TableTitle)
 
         Public Function Add() As TableTitle
-            Dim t As New TableTitle
-            Items.Add(t)
-            Return t
+            Return Keep(New TableTitle)
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As TableTitle
-            Get
-                If Index < 1 OrElse Index > Items.Count Then Throw New ArgumentOutOfRangeException("Index")
-                Return Items(Index - 1)
-            End Get
-        End Property
     End Class
 
 End Namespace

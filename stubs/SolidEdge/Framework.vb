@@ -1,7 +1,6 @@
 ' Stand-in for the Solid Edge COM API (namespace SolidEdgeFramework): a plain in-memory model that
 ' lets GearTeqSE run without the CAD system. Not the real API.
 
-Imports System.Collections
 Imports System.Collections.Generic
 Imports System.Runtime.InteropServices
 
@@ -17,11 +16,7 @@ Namespace SolidEdgeFramework
         Public Sub New()
         End Sub
 
-        Public ReadOnly Property Documents As Documents
-            Get
-                Return Documents.Instance
-            End Get
-        End Property
+        Public ReadOnly Property Documents As New Documents
 
         ''' <summary>The document made or activated last, or Nothing when none is open.</summary>
         Public ReadOnly Property ActiveDocument As Object
@@ -31,11 +26,7 @@ Namespace SolidEdgeFramework
         End Property
 
         ''' <summary>The release of this stand-in, "114.00.00.000" (release 114, the newest the program knows).</summary>
-        Public ReadOnly Property Version As String
-            Get
-                Return "114.00.00.000"
-            End Get
-        End Property
+        Public ReadOnly Property Version As String = "114.00.00.000"
 
         Public Property Visible As Boolean
             Get
@@ -47,16 +38,13 @@ Namespace SolidEdgeFramework
         End Property
 
         ''' <summary>
-        ''' Makes the open document with this name (or this saved path, or this file name) the active
-        ''' one and returns it with Errors = 0. When none matches, nothing changes, Errors = 1 and the
+        ''' Makes the open document with this name (or the file name of this path) the active one
+        ''' and returns it with Errors = 0. When none matches, nothing changes, Errors = 1 and the
         ''' result is Nothing.
         ''' </summary>
         Public Function ActivateDoc2(ByVal Name As String, ByVal Silent As Boolean, ByRef Errors As Long) As Object
-            Dim strWanted As String = Session.NormalizePath(Name)
             For Each doc As SolidEdgeDocument In Session.OpenDocuments
-                If String.Equals(doc.Name, Name, StringComparison.OrdinalIgnoreCase) OrElse
-                   (doc.FullName <> "" AndAlso String.Equals(Session.NormalizePath(doc.FullName), strWanted, StringComparison.OrdinalIgnoreCase)) OrElse
-                   (doc.FullName <> "" AndAlso String.Equals(Session.FileNameOf(doc.FullName), Session.FileNameOf(Name), StringComparison.OrdinalIgnoreCase)) Then
+                If String.Equals(doc.Name, Session.FileNameOf(Name), StringComparison.OrdinalIgnoreCase) Then
                     Session.ActiveDocument = doc
                     Errors = 0
                     Return doc
@@ -70,106 +58,54 @@ Namespace SolidEdgeFramework
 
     ''' <summary>The open documents of the session.</summary>
     Public Class Documents
-        Implements IEnumerable
 
-        Friend Shared ReadOnly Instance As New Documents
-
-        Private Sub New()
+        Friend Sub New()
         End Sub
 
         ''' <summary>
         ''' Makes a new part, assembly or draft document (by ProgID), opens it and makes it active.
-        ''' The template is recorded only; it need not exist here.
+        ''' A new document starts from its template, so a template file that is not there fails.
         ''' </summary>
         Public Function Add(ByVal ProgID As String, Optional ByVal TemplateDoc As Object = Nothing) As Object
+            If TemplateDoc IsNot Nothing AndAlso Not IO.File.Exists(CStr(TemplateDoc)) Then Throw New IO.FileNotFoundException("The template file was not found.", CStr(TemplateDoc))
             Dim doc As SolidEdgeDocument
-            Select Case If(ProgID, "").Trim().ToUpperInvariant()
+            Select Case UCase(ProgID)
                 Case "SOLIDEDGE.PARTDOCUMENT"
                     doc = New SolidEdgePart.PartDocument()
                 Case "SOLIDEDGE.ASSEMBLYDOCUMENT"
                     doc = New SolidEdgeAssembly.AssemblyDocument()
-                Case "SOLIDEDGE.DRAFTDOCUMENT"
-                    doc = New SolidEdgeDraft.DraftDocument()
                 Case Else
-                    Throw New ArgumentException("Unknown document type: " & ProgID, "ProgID")
+                    doc = New SolidEdgeDraft.DraftDocument()
             End Select
-            If TemplateDoc IsNot Nothing AndAlso TemplateDoc IsNot Reflection.Missing.Value Then
-                ' A new document starts from its template, so a template that is not there fails.
-                If Not IO.File.Exists(CStr(TemplateDoc)) Then Throw New IO.FileNotFoundException("The template file was not found.", CStr(TemplateDoc))
-            End If
             Session.Open(doc)
             Return doc
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Session.OpenDocuments.Count
-            End Get
-        End Property
-
-        ''' <summary>A document by 1-based position or by name.</summary>
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Object
-            Get
-                If TypeOf Index Is String Then
-                    For Each doc As SolidEdgeDocument In Session.OpenDocuments
-                        If String.Equals(doc.Name, CStr(Index), StringComparison.OrdinalIgnoreCase) Then Return doc
-                    Next
-                    Throw New ArgumentException("No open document is named " & CStr(Index) & ".", "Index")
-                End If
-                Return Session.OpenDocuments(CInt(Index) - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return New List(Of SolidEdgeDocument)(Session.OpenDocuments).GetEnumerator()
         End Function
 
     End Class
 
     ''' <summary>
-    ''' What every document has: a name, the path it was saved under, custom properties, units, and
-    ''' SaveAs, which writes a plain-text listing of the document and keeps it under that path.
+    ''' What every document has: a name, custom properties, units, and SaveAs, which writes a
+    ''' plain-text listing of the document and keeps it under that path.
     ''' </summary>
     Public MustInherit Class SolidEdgeDocument
 
-        Private m_Name As String
-        Private m_FullName As String = ""
-        Private ReadOnly m_PropertySets As New PropertySets
-        Private ReadOnly m_Units As New UnitsOfMeasure
+        ''' <summary>"Part", "Assembly" or "Draft": the word the listing starts with.</summary>
+        Friend ReadOnly Kind As String
 
         Friend Sub New(ByVal strKind As String)
-            m_Name = strKind & Session.NextNumber(strKind).ToString()
+            Kind = strKind
+            Name = strKind & Session.NextNumber(strKind).ToString()
         End Sub
-
-        ''' <summary>"Part", "Assembly" or "Draft": the word the listing starts with.</summary>
-        Friend MustOverride ReadOnly Property Kind As String
 
         ''' <summary>Adds the document's own lines to the listing.</summary>
         Friend MustOverride Sub AddListing(ByVal lines As List(Of String))
 
-        Public ReadOnly Property Name As String
-            Get
-                Return m_Name
-            End Get
-        End Property
+        ''' <summary>"Part1" and so on; after SaveAs, the file name it was saved under.</summary>
+        Friend Name As String
 
-        Public ReadOnly Property FullName As String
-            Get
-                Return m_FullName
-            End Get
-        End Property
+        Public ReadOnly Property Properties As New PropertySets
 
-        Public ReadOnly Property Properties As PropertySets
-            Get
-                Return m_PropertySets
-            End Get
-        End Property
-
-        Public ReadOnly Property UnitsOfMeasure As UnitsOfMeasure
-            Get
-                Return m_Units
-            End Get
-        End Property
+        Public ReadOnly Property UnitsOfMeasure As New UnitsOfMeasure
 
         ''' <summary>The profile being edited (a part's newest profile, unless it was ended), else Nothing.</summary>
         Public Overridable ReadOnly Property ActiveSketch As Object
@@ -183,38 +119,28 @@ Namespace SolidEdgeFramework
         ''' Occurrences.AddByFilename and ModelLinks.Add find it again.
         ''' </summary>
         Public Sub SaveAs(ByVal NewName As String)
-            If String.IsNullOrEmpty(NewName) Then Throw New ArgumentException("A file name is needed.", "NewName")
             Dim lines As New List(Of String)
             lines.Add("Document: " & Kind)
             lines.Add("Path: " & NewName)
             AddListing(lines)
-            Dim custom As Properties = m_PropertySets.Find("Custom")
-            If custom IsNot Nothing Then
-                For Each p As [Property] In custom
-                    lines.Add("Property: " & p.Name & " = " & Listing.Text(p.Value))
-                Next
-            End If
+            For Each p As [Property] In Properties.Item("Custom").Items
+                lines.Add("Property: " & p.Name & " = " & Listing.Text(p.Value))
+            Next
             Listing.Write(NewName, lines)
-            m_FullName = NewName
-            m_Name = Session.FileNameOf(NewName)
+            Name = Session.FileNameOf(NewName)
             Session.RememberSaved(NewName, Me)
         End Sub
 
     End Class
 
-    ''' <summary>The document's units: Item(1) is the length unit.</summary>
+    ''' <summary>The document's units by index (Item(1) is the length unit), made on first use.</summary>
     Public Class UnitsOfMeasure
         Private ReadOnly m_Items As New Dictionary(Of Integer, UnitOfMeasure)
 
         Default Public ReadOnly Property Item(ByVal Index As Integer) As UnitOfMeasure
             Get
-                If Index < 1 Then Throw New ArgumentOutOfRangeException("Index")
-                Dim u As UnitOfMeasure = Nothing
-                If Not m_Items.TryGetValue(Index, u) Then
-                    u = New UnitOfMeasure
-                    m_Items(Index) = u
-                End If
-                Return u
+                If Not m_Items.ContainsKey(Index) Then m_Items(Index) = New UnitOfMeasure
+                Return m_Items(Index)
             End Get
         End Property
     End Class
@@ -241,84 +167,47 @@ Namespace SolidEdgeFramework
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As Properties
             Get
-                Dim strName As String = CStr(Index)
-                Dim p As Properties = Find(strName)
-                If p Is Nothing Then
-                    p = New Properties
-                    m_Sets(strName) = p
-                End If
-                Return p
+                If Not m_Sets.ContainsKey(CStr(Index)) Then m_Sets(CStr(Index)) = New Properties
+                Return m_Sets(CStr(Index))
             End Get
         End Property
-
-        Friend Function Find(ByVal strName As String) As Properties
-            Dim p As Properties = Nothing
-            m_Sets.TryGetValue(strName, p)
-            Return p
-        End Function
     End Class
 
     ''' <summary>One property set: named values in the order they were added.</summary>
     Public Class Properties
-        Implements IEnumerable
-
-        Private ReadOnly m_Items As New List(Of [Property])
+        Friend ReadOnly Items As New List(Of [Property])
 
         ''' <summary>Adds a property, or gives an existing one of that name the new value.</summary>
         Public Function Add(ByVal Name As String, ByVal Value As Object) As [Property]
-            If String.IsNullOrEmpty(Name) Then Throw New ArgumentException("A property needs a name.", "Name")
             Dim p As [Property] = Find(Name)
             If p Is Nothing Then
                 p = New [Property](Name)
-                m_Items.Add(p)
+                Items.Add(p)
             End If
             p.Value = Value
             Return p
         End Function
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-
-        ''' <summary>A property by name (or 1-based position). An unknown name throws ArgumentException.</summary>
+        ''' <summary>A property by name. An unknown name throws ArgumentException.</summary>
         Default Public ReadOnly Property Item(ByVal Index As Object) As [Property]
             Get
-                If Index Is Nothing Then Throw New ArgumentException("No property name was given.", "Index")
-                If TypeOf Index Is String Then
-                    Dim p As [Property] = Find(CStr(Index))
-                    If p Is Nothing Then Throw New ArgumentException("There is no property named " & CStr(Index) & ".", "Index")
-                    Return p
-                End If
-                Return m_Items(CInt(Index) - 1)
+                Dim p As [Property] = Find(CStr(Index))
+                If p Is Nothing Then Throw New ArgumentException("There is no property named " & CStr(Index) & ".", "Index")
+                Return p
             End Get
         End Property
 
         Private Function Find(ByVal strName As String) As [Property]
-            For Each p As [Property] In m_Items
-                If String.Equals(p.Name, strName, StringComparison.OrdinalIgnoreCase) Then Return p
-            Next
-            Return Nothing
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
+            Return Items.Find(Function(p) String.Equals(p.Name, strName, StringComparison.OrdinalIgnoreCase))
         End Function
     End Class
 
     Public Class [Property]
-        Private ReadOnly m_Name As String
+        Friend ReadOnly Name As String
 
         Friend Sub New(ByVal strName As String)
-            m_Name = strName
+            Name = strName
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return m_Name
-            End Get
-        End Property
 
         Public Property Value As Object
     End Class

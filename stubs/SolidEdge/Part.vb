@@ -38,8 +38,6 @@ Namespace SolidEdgePart
 
     Public Enum CoordinateSystemFeatureConstants
         seCoordSysXAxis = 1
-        seCoordSysYAxis = 2
-        seCoordSysZAxis = 3
     End Enum
 
     Public Enum PatternTypeConstants
@@ -57,78 +55,37 @@ Namespace SolidEdgePart
         Friend ReadOnly AllProfiles As New List(Of Profile)
         Friend ReadOnly Features As New List(Of FeatureBase)
         Friend TheModel As Model
-        Private ReadOnly m_RefPlanes As RefPlanes
-        Private ReadOnly m_RefAxes As New RefAxes
-        Private ReadOnly m_Models As Models
-        Private ReadOnly m_ProfileSets As ProfileSets
-        Private ReadOnly m_Sketches As Sketchs
-        Private ReadOnly m_Constructions As New Constructions
-        Private ReadOnly m_CoordinateSystems As New CoordinateSystems
 
         Friend Sub New()
             MyBase.New("Part")
-            m_RefPlanes = New RefPlanes(Me)
-            m_Models = New Models(Me)
-            m_ProfileSets = New ProfileSets(Me)
-            m_Sketches = New Sketchs(Me)
+            Models = New Models(Me)
+            ProfileSets = New ProfileSets(Me)
+            Sketches = New ProfileSets(Me)
         End Sub
-
-        Friend Overrides ReadOnly Property Kind As String
-            Get
-                Return "Part"
-            End Get
-        End Property
 
         Public Property ComponentName As String = ""
 
-        Public ReadOnly Property RefPlanes As RefPlanes
-            Get
-                Return m_RefPlanes
-            End Get
-        End Property
+        Public ReadOnly Property RefPlanes As New RefPlanes
 
         ''' <summary>The axes made by Profile.SetAxisOfRevolution, in order.</summary>
-        Public ReadOnly Property RefAxes As RefAxes
-            Get
-                Return m_RefAxes
-            End Get
-        End Property
+        Public ReadOnly Property RefAxes As New RefAxes
 
         Public ReadOnly Property Models As Models
-            Get
-                Return m_Models
-            End Get
-        End Property
 
         Public ReadOnly Property ProfileSets As ProfileSets
-            Get
-                Return m_ProfileSets
-            End Get
-        End Property
 
-        Public ReadOnly Property Sketches As Sketchs
-            Get
-                Return m_Sketches
-            End Get
-        End Property
+        ''' <summary>The part's sketches (the API's Sketchs): made and used like profile sets.</summary>
+        Public ReadOnly Property Sketches As ProfileSets
 
-        Public ReadOnly Property Constructions As Constructions
-            Get
-                Return m_Constructions
-            End Get
-        End Property
+        Public ReadOnly Property Constructions As New Constructions
 
-        Public ReadOnly Property CoordinateSystems As CoordinateSystems
-            Get
-                Return m_CoordinateSystems
-            End Get
-        End Property
+        Public ReadOnly Property CoordinateSystems As New CoordinateSystems
 
         ''' <summary>The profile being edited: the newest one, unless it has been ended; else Nothing.</summary>
         Public Overrides ReadOnly Property ActiveSketch As Object
             Get
-                If AllProfiles.Count = 0 OrElse AllProfiles(AllProfiles.Count - 1).Ended Then Return Nothing
-                Return AllProfiles(AllProfiles.Count - 1)
+                If AllProfiles.Count = 0 OrElse AllProfiles.Last().Ended Then Return Nothing
+                Return AllProfiles.Last()
             End Get
         End Property
 
@@ -139,11 +96,11 @@ Namespace SolidEdgePart
             For Each f As FeatureBase In Features
                 lines.Add("Feature: " & f.GetType().Name & " " & f.Name & f.ListingSuffix())
             Next
-            For i As Integer = 4 To m_RefPlanes.Count
-                lines.Add("RefPlane: " & m_RefPlanes.Item(i).Name)
+            For Each p As RefPlane In RefPlanes.Items.Skip(3)
+                lines.Add("RefPlane: " & p.Name)
             Next
-            For Each c As KeyPointCurve In m_Constructions.KeyPointCurves
-                lines.Add("KeyPointCurve: " & c.Name & " points=" & c.PointCount.ToString())
+            For Each c As KeyPointCurve In Constructions.KeyPointCurves.Items
+                lines.Add("KeyPointCurve: " & c.Name & " points=" & (c.Points.Length \ 3).ToString())
             Next
         End Sub
 
@@ -155,6 +112,7 @@ Namespace SolidEdgePart
 
     ''' <summary>A plane with an origin, two in-plane axes U and V, and the normal N = U x V.</summary>
     Public Class RefPlane
+        Friend ReadOnly Name As String
         Friend ReadOnly Origin As V3, U As V3, V As V3, N As V3
 
         Friend Sub New(ByVal strName As String, ByVal o As V3, ByVal uAxis As V3, ByVal vAxis As V3)
@@ -165,7 +123,6 @@ Namespace SolidEdgePart
             N = U.Cross(V).Unit()
         End Sub
 
-        Public Property Name As String
         Public Property Visible As Boolean = True
     End Class
 
@@ -174,70 +131,40 @@ Namespace SolidEdgePart
     ''' added, in order.
     ''' </summary>
     Public Class RefPlanes
-        Implements IEnumerable
+        Inherits ItemList(Of RefPlane)
 
-        Private ReadOnly m_Items As New List(Of RefPlane)
-
-        Friend Sub New(ByVal doc As PartDocument)
-            m_Items.Add(New RefPlane("Top Plane", New V3(0, 0, 0), New V3(1, 0, 0), New V3(0, 1, 0)))
-            m_Items.Add(New RefPlane("Right Plane", New V3(0, 0, 0), New V3(0, 1, 0), New V3(0, 0, 1)))
-            m_Items.Add(New RefPlane("Front Plane", New V3(0, 0, 0), New V3(1, 0, 0), New V3(0, 0, -1)))
+        Friend Sub New()
+            Keep(New RefPlane("Top Plane", New V3(0, 0, 0), New V3(1, 0, 0), New V3(0, 1, 0)))
+            Keep(New RefPlane("Right Plane", New V3(0, 0, 0), New V3(0, 1, 0), New V3(0, 0, 1)))
+            Keep(New RefPlane("Front Plane", New V3(0, 0, 0), New V3(1, 0, 0), New V3(0, 0, -1)))
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-
-        ''' <summary>A plane by 1-based position or by name.</summary>
-        Default Public ReadOnly Property Item(ByVal Index As Object) As RefPlane
-            Get
-                If TypeOf Index Is String Then
-                    For Each p As RefPlane In m_Items
-                        If String.Equals(p.Name, CStr(Index), StringComparison.OrdinalIgnoreCase) Then Return p
-                    Next
-                    Throw New ArgumentException("There is no plane named " & CStr(Index) & ".", "Index")
-                End If
-                Dim i As Integer = CInt(Index)
-                If i < 1 OrElse i > m_Items.Count Then Throw New ArgumentOutOfRangeException("Index")
-                Return m_Items(i - 1)
-            End Get
-        End Property
 
         ''' <summary>A plane parallel to ParentPlane, Distance along its normal (igNormalSide) or against it.</summary>
         Public Function AddParallelByDistance(ByVal ParentPlane As Object, ByVal Distance As Double, ByVal NormalSide As ReferenceElementConstants) As RefPlane
-            Dim parent As RefPlane = PlaneOf(ParentPlane)
+            Dim parent As RefPlane = ParentPlane
             Dim dblSign As Double = If(NormalSide = ReferenceElementConstants.igReverseNormalSide, -1.0, 1.0)
-            Return Keep(New RefPlane(NextName(), parent.Origin + parent.N * (Distance * dblSign), parent.U, parent.V))
+            Return Added(parent.Origin + parent.N * (Distance * dblSign), parent.U, parent.V)
         End Function
 
         ''' <summary>
         ''' ParentPlane turned by Angle (radians; igReverseNormalSide turns the other way) about the
-        ''' pivot: the line where a pivot plane meets the parent, a pivot axis or edge, or, with no
-        ''' pivot, the parent's U axis through its origin.
+        ''' pivot: the line where a pivot plane meets the parent, or a pivot axis.
         ''' </summary>
         Public Function AddAngularByAngle(ByVal ParentPlane As Object, ByVal Angle As Double, ByVal NormalSide As ReferenceElementConstants,
-                                          Optional ByVal Pivot As Object = Nothing,
-                                          Optional ByVal PivotOrigin As ReferenceElementConstants = ReferenceElementConstants.igPivotEnd,
-                                          Optional ByVal Local As Object = Nothing) As RefPlane
-            Dim parent As RefPlane = PlaneOf(ParentPlane)
+                                          ByVal Pivot As Object, ByVal PivotOrigin As ReferenceElementConstants, ByVal Local As Object) As RefPlane
+            Dim parent As RefPlane = ParentPlane
             Dim ptAxis As V3, dirAxis As V3
-            If Pivot Is Nothing OrElse Pivot Is Reflection.Missing.Value Then
-                ptAxis = parent.Origin : dirAxis = parent.U
-            ElseIf TypeOf Pivot Is RefPlane Then
-                Dim other As RefPlane = DirectCast(Pivot, RefPlane)
+            If TypeOf Pivot Is RefPlane Then
+                Dim other As RefPlane = Pivot
                 dirAxis = parent.N.Cross(other.N)
-                If dirAxis.Length() < 0.000000001 Then Throw New ArgumentException("The pivot plane is parallel to the parent plane.", "Pivot")
                 Dim c1 As Double = parent.N.Dot(parent.Origin), c2 As Double = other.N.Dot(other.Origin)
                 ptAxis = (other.N.Cross(dirAxis) * c1 + dirAxis.Cross(parent.N) * c2) * (1.0 / dirAxis.Dot(dirAxis))
             Else
-                LineOf(Pivot, ptAxis, dirAxis)
+                DirectCast(Pivot, RefAxis).GetLine(ptAxis, dirAxis)
             End If
             dirAxis = dirAxis.Unit()
             Dim a As Double = If(NormalSide = ReferenceElementConstants.igReverseNormalSide, -Angle, Angle)
-            Dim o As V3 = ptAxis + (parent.Origin - ptAxis).Rotated(dirAxis, a)
-            Return Keep(New RefPlane(NextName(), o, parent.U.Rotated(dirAxis, a), parent.V.Rotated(dirAxis, a)))
+            Return Added(ptAxis + (parent.Origin - ptAxis).Rotated(dirAxis, a), parent.U.Rotated(dirAxis, a), parent.V.Rotated(dirAxis, a))
         End Function
 
         ''' <summary>
@@ -245,57 +172,17 @@ Namespace SolidEdgePart
         ''' origin is the first point and U points to the second.
         ''' </summary>
         Public Function AddBy3Points(ByVal NumberOfPoints As Integer, ByVal Edges As Object, ByVal KeyPoints As Object, ByVal Local As Object) As RefPlane
-            If NumberOfPoints <> 3 Then Throw New ArgumentException("A plane needs three points.", "NumberOfPoints")
-            Dim aEdges As Array = CType(Edges, Array), aKeys As Array = CType(KeyPoints, Array)
+            Dim aEdges As Array = Edges, aKeys As Array = KeyPoints
             Dim pts(2) As V3
             For i As Integer = 0 To 2
-                Dim e As Edge = TryCast(aEdges.GetValue(aEdges.GetLowerBound(0) + i), Edge)
-                If e Is Nothing Then Throw New ArgumentException("Point " & (i + 1) & " has no edge.", "Edges")
-                pts(i) = e.PointAt(CType(aKeys.GetValue(aKeys.GetLowerBound(0) + i), SolidEdgeConstants.KeyPointType))
+                pts(i) = DirectCast(aEdges.GetValue(i), Edge).PointAt(aKeys.GetValue(i))
             Next
             Dim u As V3 = pts(1) - pts(0)
-            Dim n As V3 = u.Cross(pts(2) - pts(0))
-            If u.Length() < 1.0E-12 OrElse n.Length() < 1.0E-12 * Math.Max(1.0, u.Length() ^ 2) Then
-                Throw New ArgumentException("The three points lie on one line.", "Edges")
-            End If
-            Return Keep(New RefPlane(NextName(), pts(0), u, n.Cross(u)))
+            Return Added(pts(0), u, u.Cross(pts(2) - pts(0)).Cross(u))
         End Function
 
-        Private Function NextName() As String
-            Return "RefPlane" & (m_Items.Count + 1).ToString()
-        End Function
-
-        Private Function Keep(ByVal p As RefPlane) As RefPlane
-            m_Items.Add(p)
-            Return p
-        End Function
-
-        Friend Shared Function PlaneOf(ByVal o As Object) As RefPlane
-            If Not TypeOf o Is RefPlane Then Throw New ArgumentException("A reference plane is needed.", "ParentPlane")
-            Return DirectCast(o, RefPlane)
-        End Function
-
-        ''' <summary>A point and direction of an axis, a sketch line or an edge.</summary>
-        Friend Shared Sub LineOf(ByVal o As Object, ByRef pt As V3, ByRef dir As V3)
-            If TypeOf o Is RefAxis Then
-                o = DirectCast(o, RefAxis).Line
-            End If
-            If TypeOf o Is Line2d Then
-                Dim l As Line2d = DirectCast(o, Line2d)
-                pt = l.Owner.To3D(l.X1, l.Y1)
-                dir = l.Owner.To3D(l.X2, l.Y2) - pt
-            ElseIf TypeOf o Is Edge Then
-                Dim e As Edge = DirectCast(o, Edge)
-                pt = e.StartPoint
-                dir = e.EndPoint - e.StartPoint
-            Else
-                Throw New ArgumentException("An axis, a line or an edge is needed.")
-            End If
-            If dir.Length() < 1.0E-15 Then Throw New ArgumentException("The axis has no length.")
-        End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
+        Private Function Added(ByVal o As V3, ByVal u As V3, ByVal v As V3) As RefPlane
+            Return Keep(New RefPlane("RefPlane" & (Items.Count + 1).ToString(), o, u, v))
         End Function
     End Class
 
@@ -308,153 +195,57 @@ Namespace SolidEdgePart
             Line = objLine
         End Sub
 
-        Public Property Name As String
+        Public ReadOnly Property Name As String
         Public Property Visible As Boolean = True
+
+        ''' <summary>A point of the axis and its direction, in model space.</summary>
+        Friend Sub GetLine(ByRef pt As V3, ByRef dir As V3)
+            pt = Line.Owner.To3D(Line.StartXY)
+            dir = Line.Owner.To3D(Line.EndXY) - pt
+        End Sub
     End Class
 
     Public Class RefAxes
-        Implements IEnumerable
-
-        Friend ReadOnly Items As New List(Of RefAxis)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As RefAxis
-            Get
-                If Index < 1 OrElse Index > Items.Count Then Throw New ArgumentOutOfRangeException("Index")
-                Return Items(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
-        End Function
+        Inherits ItemList(Of RefAxis)
     End Class
 
 #End Region
 
 #Region "Profiles"
 
+    ''' <summary>The part's profile sets (and sketches): each new one holds profiles.</summary>
     Public Class ProfileSets
         Private ReadOnly m_Doc As PartDocument
-        Private ReadOnly m_Items As New List(Of ProfileSet)
 
         Friend Sub New(ByVal doc As PartDocument)
             m_Doc = doc
         End Sub
 
         Public Function Add() As ProfileSet
-            Dim s As New ProfileSet(m_Doc)
-            m_Items.Add(s)
-            Return s
+            Return New ProfileSet(m_Doc)
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As ProfileSet
-            Get
-                Return m_Items(Index - 1)
-            End Get
-        End Property
     End Class
 
     Public Class ProfileSet
-        Private ReadOnly m_Profiles As Profiles
-
         Friend Sub New(ByVal doc As PartDocument)
-            m_Profiles = New Profiles(doc)
+            Profiles = New Profiles(doc)
         End Sub
 
         Public ReadOnly Property Profiles As Profiles
-            Get
-                Return m_Profiles
-            End Get
-        End Property
-    End Class
-
-    ''' <summary>The part's sketches (the name is the API's own spelling).</summary>
-    Public Class Sketchs
-        Private ReadOnly m_Doc As PartDocument
-        Private ReadOnly m_Items As New List(Of Sketch)
-
-        Friend Sub New(ByVal doc As PartDocument)
-            m_Doc = doc
-        End Sub
-
-        Public Function Add() As Sketch
-            Dim s As New Sketch(m_Doc)
-            m_Items.Add(s)
-            Return s
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As Sketch
-            Get
-                Return m_Items(Index - 1)
-            End Get
-        End Property
-    End Class
-
-    Public Class Sketch
-        Private ReadOnly m_Profiles As Profiles
-
-        Friend Sub New(ByVal doc As PartDocument)
-            m_Profiles = New Profiles(doc)
-        End Sub
-
-        Public ReadOnly Property Profiles As Profiles
-            Get
-                Return m_Profiles
-            End Get
-        End Property
     End Class
 
     Public Class Profiles
-        Implements IEnumerable
-
         Private ReadOnly m_Doc As PartDocument
-        Private ReadOnly m_Items As New List(Of Profile)
 
         Friend Sub New(ByVal doc As PartDocument)
             m_Doc = doc
         End Sub
 
-        ''' <summary>A new empty profile on the reference plane.</summary>
+        ''' <summary>A new empty profile on the reference plane. Without a plane there is no profile.</summary>
         Public Function Add(ByVal pRefPlaneDisp As Object) As Profile
             If Not TypeOf pRefPlaneDisp Is RefPlane Then Throw New ArgumentException("A profile needs a reference plane.", "pRefPlaneDisp")
-            Dim p As New Profile(m_Doc, DirectCast(pRefPlaneDisp, RefPlane), "Sketch" & (m_Doc.AllProfiles.Count + 1).ToString())
-            m_Items.Add(p)
-            m_Doc.AllProfiles.Add(p)
-            Return p
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As Profile
-            Get
-                Return m_Items(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
+            m_Doc.AllProfiles.Add(New Profile(m_Doc, pRefPlaneDisp, "Sketch" & (m_Doc.AllProfiles.Count + 1).ToString()))
+            Return m_Doc.AllProfiles.Last()
         End Function
     End Class
 
@@ -467,75 +258,27 @@ Namespace SolidEdgePart
         Friend ReadOnly Plane As RefPlane
         Friend ReadOnly Elements As New List(Of SketchElement2d)
         Friend Ended As Boolean
-        Private ReadOnly m_Lines As Lines2d
-        Private ReadOnly m_Arcs As Arcs2d
-        Private ReadOnly m_Circles As Circles2d
-        Private ReadOnly m_Splines As BSplineCurves2d
-        Private ReadOnly m_Relations As New Relations2d
-        Private ReadOnly m_Dimensions As New Dimensions
-        Private ReadOnly m_CircularPatterns As New CircularPatterns2d
-        Private ReadOnly m_RectangularPatterns As New RectangularPatterns2d
 
         Friend Sub New(ByVal doc As PartDocument, ByVal objPlane As RefPlane, ByVal strName As String)
             Document = doc
             Plane = objPlane
             Name = strName
-            m_Lines = New Lines2d(Me)
-            m_Arcs = New Arcs2d(Me)
-            m_Circles = New Circles2d(Me)
-            m_Splines = New BSplineCurves2d(Me)
+            Lines2d = New Lines2d(Me)
+            Arcs2d = New Arcs2d(Me)
+            Circles2d = New Circles2d(Me)
+            BSplineCurves2d = New BSplineCurves2d(Me)
         End Sub
 
         Public Property Name As String
         Public Property Visible As Boolean = True
-
         Public ReadOnly Property Lines2d As Lines2d
-            Get
-                Return m_Lines
-            End Get
-        End Property
-
         Public ReadOnly Property Arcs2d As Arcs2d
-            Get
-                Return m_Arcs
-            End Get
-        End Property
-
         Public ReadOnly Property Circles2d As Circles2d
-            Get
-                Return m_Circles
-            End Get
-        End Property
-
         Public ReadOnly Property BSplineCurves2d As BSplineCurves2d
-            Get
-                Return m_Splines
-            End Get
-        End Property
-
-        Public ReadOnly Property Relations2d As Relations2d
-            Get
-                Return m_Relations
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimensions As Dimensions
-            Get
-                Return m_Dimensions
-            End Get
-        End Property
-
-        Public ReadOnly Property CircularPatterns2d As CircularPatterns2d
-            Get
-                Return m_CircularPatterns
-            End Get
-        End Property
-
-        Public ReadOnly Property RectangularPatterns2d As RectangularPatterns2d
-            Get
-                Return m_RectangularPatterns
-            End Get
-        End Property
+        Public ReadOnly Property Relations2d As New Relations2d
+        Public ReadOnly Property Dimensions As New Dimensions
+        Public ReadOnly Property CircularPatterns2d As New CircularPatterns2d
+        Public ReadOnly Property RectangularPatterns2d As New RectangularPatterns2d
 
         ''' <summary>Projects a model point onto the profile's plane, giving its sketch coordinates.</summary>
         Public Sub Convert3DCoordinate(ByVal x3d As Double, ByVal y3d As Double, ByVal z3d As Double, ByRef x2d As Double, ByRef y2d As Double)
@@ -546,14 +289,10 @@ Namespace SolidEdgePart
 
         ''' <summary>Makes the line the axis of revolution (it stops counting as profile geometry) and returns the axis.</summary>
         Public Function SetAxisOfRevolution(ByVal LineForAxis As Object) As RefAxis
-            If TypeOf LineForAxis Is RefAxis Then Return DirectCast(LineForAxis, RefAxis)
-            If Not TypeOf LineForAxis Is Line2d Then Throw New ArgumentException("The axis of revolution must be a line.", "LineForAxis")
-            Dim l As Line2d = DirectCast(LineForAxis, Line2d)
+            If TypeOf LineForAxis Is RefAxis Then Return LineForAxis
+            Dim l As Line2d = LineForAxis
             If l.Owner Is Me Then l.IsAxis = True
-            Dim axes As RefAxes = Document.RefAxes
-            Dim a As New RefAxis("RefAxis" & (axes.Count + 1).ToString(), l)
-            axes.Items.Add(a)
-            Return a
+            Return Document.RefAxes.Keep(New RefAxis("RefAxis" & (Document.RefAxes.Count + 1).ToString(), l))
         End Function
 
         ''' <summary>Ends editing. Returns 0 when the profile is closed and 1 when it is not.</summary>
@@ -562,64 +301,37 @@ Namespace SolidEdgePart
             Return If(IsClosed(), 0, 1)
         End Function
 
-        ''' <summary>The model point of a sketch point.</summary>
-        Friend Function To3D(ByVal x As Double, ByVal y As Double) As V3
-            Return Plane.Origin + Plane.U * x + Plane.V * y
+        ''' <summary>The model point of a sketch point (x, y).</summary>
+        Friend Function To3D(ByVal xy As Double()) As V3
+            Return Plane.Origin + Plane.U * xy(0) + Plane.V * xy(1)
         End Function
 
         ''' <summary>
         ''' True when the profile has non-construction elements and each end of each of them meets
         ''' an end of another one (within 1e-7 of the sketch's size, at least 1e-7 m). Circles have
-        ''' no ends.
+        ''' no ends; an arc or a curve may also close on itself.
         ''' </summary>
         Friend Function IsClosed() As Boolean
-            Dim items As List(Of SketchElement2d) = Elements.Where(Function(e) Not e.IsConstruction).ToList()
+            Dim items As List(Of SketchElement2d) = Elements.FindAll(Function(e) Not e.IsConstruction)
             If items.Count = 0 Then Return False
-            Dim dblExtent As Double = 1.0
-            For Each e As SketchElement2d In items
-                For Each p As Double() In New Double()() {e.StartXY, e.EndXY}
-                    dblExtent = Math.Max(dblExtent, Math.Max(Math.Abs(p(0)), Math.Abs(p(1))))
-                Next
-            Next
-            Dim tol As Double = 0.0000001 * dblExtent
-            For Each e As SketchElement2d In items
-                If e.HasNoEnds Then Continue For
-                For intEnd As Integer = 0 To 1
-                    Dim p As Double() = If(intEnd = 0, e.StartXY, e.EndXY)
-                    Dim met As Boolean = False
-                    For Each other As SketchElement2d In items
-                        If other Is e OrElse other.HasNoEnds Then Continue For
-                        If Near(p, other.StartXY, tol) OrElse Near(p, other.EndXY, tol) Then met = True : Exit For
-                    Next
-                    If Not met AndAlso Not TypeOf e Is Line2d AndAlso Near(e.StartXY, e.EndXY, tol) Then met = True
-                    If Not met Then Return False
+            Dim tol As Double = 0.0000001 * Math.Max(1.0, items.Max(Function(e) {e.StartXY(0), e.StartXY(1), e.EndXY(0), e.EndXY(1)}.Max(Function(c) Math.Abs(c))))
+            Dim ends As List(Of SketchElement2d) = items.FindAll(Function(e) Not TypeOf e Is Circle2d)
+            For Each e As SketchElement2d In ends
+                For Each p As Double() In {e.StartXY, e.EndXY}
+                    If Not ends.Exists(Function(o) o IsNot e AndAlso (Near(p, o.StartXY, tol) OrElse Near(p, o.EndXY, tol))) AndAlso
+                       (TypeOf e Is Line2d OrElse Not Near(e.StartXY, e.EndXY, tol)) Then Return False
                 Next
             Next
             Return True
         End Function
 
-
         Private Shared Function Near(ByVal a As Double(), ByVal b As Double(), ByVal tol As Double) As Boolean
             Return Math.Sqrt((a(0) - b(0)) ^ 2 + (a(1) - b(1)) ^ 2) <= tol
         End Function
 
-        ''' <summary>The profiles given to a feature: the first intCount entries of the array, each a profile.</summary>
+        ''' <summary>The profiles given to a feature: the first intCount entries of the array.</summary>
         Friend Shared Function ListOf(ByVal intCount As Integer, ByVal objArray As Object) As List(Of Profile)
-            Dim result As New List(Of Profile)
-            If TypeOf objArray Is Profile Then
-                result.Add(DirectCast(objArray, Profile))
-            Else
-                Dim a As Array = TryCast(objArray, Array)
-                If a Is Nothing Then Throw New ArgumentException("An array of profiles is needed.")
-                For i As Integer = 0 To intCount - 1
-                    If i >= a.Length Then Throw New ArgumentException("The array holds fewer profiles than its count.")
-                    Dim p As Profile = TryCast(a.GetValue(a.GetLowerBound(0) + i), Profile)
-                    If p Is Nothing Then Throw New ArgumentException("Entry " & (i + 1) & " of the array is not a profile.")
-                    result.Add(p)
-                Next
-            End If
-            If result.Count = 0 Then Throw New ArgumentException("A feature needs at least one profile.")
-            Return result
+            Return DirectCast(objArray, IEnumerable).Cast(Of Profile)().Take(intCount).ToList()
         End Function
     End Class
 
@@ -628,13 +340,10 @@ Namespace SolidEdgePart
 #Region "Constructions"
 
     Public Class Constructions
-        Private ReadOnly m_KeyPointCurves As New KeyPointCurves
+        Friend Sub New()
+        End Sub
 
-        Public ReadOnly Property KeyPointCurves As KeyPointCurves
-            Get
-                Return m_KeyPointCurves
-            End Get
-        End Property
+        Public ReadOnly Property KeyPointCurves As New KeyPointCurves
     End Class
 
     ''' <summary>A 3-D curve through key points (x, y, z in model space).</summary>
@@ -649,12 +358,6 @@ Namespace SolidEdgePart
         Public Property Name As String
         Public Property Visible As Boolean = True
 
-        Friend ReadOnly Property PointCount As Integer
-            Get
-                Return Points.Length \ 3
-            End Get
-        End Property
-
         ''' <summary>
         ''' The curve seen as an array: a copy of its points (x, y, z triples). The program keeps
         ''' curves in an Array variable (Create3dCurvesSE), which compiles only with a conversion.
@@ -666,84 +369,43 @@ Namespace SolidEdgePart
     End Class
 
     Public Class KeyPointCurves
-        Implements IEnumerable
-
-        Private ReadOnly m_Items As New List(Of KeyPointCurve)
+        Friend ReadOnly Items As New List(Of KeyPointCurve)
 
         ''' <summary>A curve through the first NumberOfPoints points (x, y, z triples) of Points.</summary>
         Public Function AddEx(ByVal NumberOfPoints As Integer, ByVal PointTypes As Object, ByVal Contexts As Object, ByVal KeyPointTypes As Object, ByVal Points As Object,
                               ByVal StartCondition As KeypointEndConditionConstants, ByVal EndCondition As KeypointEndConditionConstants) As KeyPointCurve
-            If NumberOfPoints < 2 Then Throw New ArgumentException("A curve needs at least two points.", "NumberOfPoints")
-            Dim a As Array = TryCast(Points, Array)
-            If a Is Nothing OrElse a.Length < NumberOfPoints * 3 Then Throw New ArgumentException("Points holds fewer than NumberOfPoints points.", "Points")
-            Dim values As Double() = New Double(NumberOfPoints * 3 - 1) {}
-            For i As Integer = 0 To values.Length - 1
-                values(i) = CDbl(a.GetValue(a.GetLowerBound(0) + i))
-            Next
-            Dim c As New KeyPointCurve("KeyPointCurve" & (m_Items.Count + 1).ToString(), values)
-            m_Items.Add(c)
-            Return c
-        End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As KeyPointCurve
-            Get
-                Return m_Items(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_Items.GetEnumerator()
+            Dim values As Double() = DirectCast(Points, IEnumerable).Cast(Of Object)().Take(NumberOfPoints * 3).Select(Function(v) CDbl(v)).ToArray()
+            Items.Add(New KeyPointCurve("KeyPointCurve" & (Items.Count + 1).ToString(), values))
+            Return Items.Last()
         End Function
     End Class
 
     ''' <summary>A coordinate system at a point, turned about X, then Y, then Z (radians).</summary>
     Public Class CoordinateSystem
         Private ReadOnly m_Origin As V3
-        Private ReadOnly m_Axes(2) As V3
+        Private ReadOnly m_Axes As V3()
 
         Friend Sub New(ByVal o As V3, ByVal rx As Double, ByVal ry As Double, ByVal rz As Double)
             m_Origin = o
             Dim basis As V3() = {New V3(1, 0, 0), New V3(0, 1, 0), New V3(0, 0, 1)}
-            For i As Integer = 0 To 2
-                m_Axes(i) = basis(i).Rotated(basis(0), rx).Rotated(basis(1), ry).Rotated(basis(2), rz)
-            Next
+            m_Axes = basis.Select(Function(b) b.Rotated(basis(0), rx).Rotated(basis(1), ry).Rotated(basis(2), rz)).ToArray()
         End Sub
 
         Public Property Visible As Boolean = True
 
         ''' <summary>The edge of an axis: from the origin one unit along it.</summary>
         Public Function Item(ByVal Index As CoordinateSystemFeatureConstants) As Object
-            Dim i As Integer
-            Select Case Index
-                Case CoordinateSystemFeatureConstants.seCoordSysXAxis : i = 0
-                Case CoordinateSystemFeatureConstants.seCoordSysYAxis : i = 1
-                Case CoordinateSystemFeatureConstants.seCoordSysZAxis : i = 2
-                Case Else : Throw New ArgumentOutOfRangeException("Index")
-            End Select
-            Return New Edge(m_Origin, m_Origin + m_Axes(i))
+            Return New Edge(m_Origin, m_Origin + m_Axes(Index - 1))
         End Function
     End Class
 
     Public Class CoordinateSystems
-        Private ReadOnly m_Items As New List(Of CoordinateSystem)
+        Friend Sub New()
+        End Sub
 
         Public Function Add(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal rx As Double, ByVal ry As Double, ByVal rz As Double) As CoordinateSystem
-            Dim c As New CoordinateSystem(New V3(x, y, z), rx, ry, rz)
-            m_Items.Add(c)
-            Return c
+            Return New CoordinateSystem(New V3(x, y, z), rx, ry, rz)
         End Function
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_Items.Count
-            End Get
-        End Property
     End Class
 
 #End Region
@@ -758,15 +420,9 @@ Namespace SolidEdgePart
             m_Doc = doc
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return If(m_Doc.TheModel Is Nothing, 0, 1)
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal Index As Integer) As Model
             Get
-                If Index <> 1 OrElse m_Doc.TheModel Is Nothing Then Throw New ArgumentOutOfRangeException("Index", "The part has no model " & Index & ".")
+                If m_Doc.TheModel Is Nothing Then Throw New ArgumentOutOfRangeException("Index", "The part has no model yet.")
                 Return m_Doc.TheModel
             End Get
         End Property
@@ -796,65 +452,32 @@ Namespace SolidEdgePart
 
         Friend Sub New(ByVal doc As PartDocument)
             Document = doc
+            Body = New Body(Me)
+            RevolvedProtrusions = New RevolvedProtrusions(Me)
+            ExtrudedCutouts = New ExtrudedCutouts(Me)
+            RevolvedCutouts = New RevolvedCutouts(Me)
+            HelixCutouts = New HelixCutouts(Me)
+            LoftedCutouts = New LoftedCutouts(Me)
+            SweptCutouts = New SweptCutouts(Me)
+            Patterns = New Patterns(Me)
         End Sub
 
         Public Property Name As String = "Model1"
-
         Public ReadOnly Property Body As Body
-            Get
-                Return New Body(Me)
-            End Get
-        End Property
+        Public ReadOnly Property RevolvedProtrusions As RevolvedProtrusions
+        Public ReadOnly Property ExtrudedCutouts As ExtrudedCutouts
+        Public ReadOnly Property RevolvedCutouts As RevolvedCutouts
+        Public ReadOnly Property HelixCutouts As HelixCutouts
+        Public ReadOnly Property LoftedCutouts As LoftedCutouts
+        Public ReadOnly Property SweptCutouts As SweptCutouts
+        Public ReadOnly Property Patterns As Patterns
 
         ''' <summary>Adds a feature to the part's list, giving it a default name such as "ExtrudedCutout2".</summary>
         Friend Function Keep(Of T As FeatureBase)(ByVal f As T) As T
-            Dim strKind As String = f.GetType().Name
-            f.Name = strKind & (Document.Features.Where(Function(x) x.GetType() Is f.GetType()).Count() + 1).ToString()
+            f.Name = f.GetType().Name & (Document.Features.Where(Function(x) x.GetType() Is f.GetType()).Count() + 1).ToString()
             Document.Features.Add(f)
             Return f
         End Function
-
-        Public ReadOnly Property RevolvedProtrusions As RevolvedProtrusions
-            Get
-                Return New RevolvedProtrusions(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property ExtrudedCutouts As ExtrudedCutouts
-            Get
-                Return New ExtrudedCutouts(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property RevolvedCutouts As RevolvedCutouts
-            Get
-                Return New RevolvedCutouts(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property HelixCutouts As HelixCutouts
-            Get
-                Return New HelixCutouts(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property LoftedCutouts As LoftedCutouts
-            Get
-                Return New LoftedCutouts(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property SweptCutouts As SweptCutouts
-            Get
-                Return New SweptCutouts(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property Patterns As Patterns
-            Get
-                Return New Patterns(Me)
-            End Get
-        End Property
     End Class
 
     ''' <summary>What the features share: a name, the profiles they came from, and their side faces.</summary>
@@ -862,7 +485,7 @@ Namespace SolidEdgePart
         Friend ReadOnly Profiles As List(Of Profile)
 
         Friend Sub New(ByVal objProfiles As List(Of Profile))
-            Profiles = If(objProfiles, New List(Of Profile))
+            Profiles = objProfiles
         End Sub
 
         Public Property Name As String = ""
@@ -883,13 +506,13 @@ Namespace SolidEdgePart
         End Function
 
         ''' <summary>Faces of a revolution: each profile line gives a cylinder when it runs parallel to the axis, a plane when square to it, else a cone. Lines on the axis give none.</summary>
-        Protected Function RevolvedFaces(ByVal objAxis As Object) As List(Of Face)
+        Protected Function RevolvedFaces(ByVal objAxis As RefAxis) As List(Of Face)
             Dim ptAxis As V3, dirAxis As V3
-            RefPlanes.LineOf(objAxis, ptAxis, dirAxis)
+            objAxis.GetLine(ptAxis, dirAxis)
             dirAxis = dirAxis.Unit()
             Dim result As New List(Of Face)
             For Each l As Line2d In RegionElements().OfType(Of Line2d)()
-                Dim p1 As V3 = l.Owner.To3D(l.X1, l.Y1), p2 As V3 = l.Owner.To3D(l.X2, l.Y2)
+                Dim p1 As V3 = l.Owner.To3D(l.StartXY), p2 As V3 = l.Owner.To3D(l.EndXY)
                 Dim d As V3 = p2 - p1
                 If d.Length() < 1.0E-15 Then Continue For
                 Dim tol As Double = 0.000000001 * Math.Max(1.0, d.Length())
@@ -918,16 +541,6 @@ Namespace SolidEdgePart
             Next
             Return result
         End Function
-
-        Friend Shared Function ProfileOf(ByVal o As Object) As Profile
-            If Not TypeOf o Is Profile Then Throw New ArgumentException("A profile is needed.", "Profile")
-            Return DirectCast(o, Profile)
-        End Function
-
-        Friend Shared Function AxisOf(ByVal o As Object) As Object
-            If Not (TypeOf o Is RefAxis OrElse TypeOf o Is Line2d) Then Throw New ArgumentException("An axis is needed.")
-            Return o
-        End Function
     End Class
 
     Public Class ExtrudedProtrusion
@@ -947,12 +560,12 @@ Namespace SolidEdgePart
     ''' <summary>A revolution of profiles about an axis.</summary>
     Public Class RevolvedProtrusion
         Inherits FeatureBase
-        Friend ReadOnly Axis As Object
+        Friend ReadOnly Axis As RefAxis
         Friend ReadOnly Angle As Double
 
-        Friend Sub New(ByVal objProfiles As List(Of Profile), ByVal objAxis As Object, ByVal dblAngle As Double)
+        Friend Sub New(ByVal objProfiles As List(Of Profile), ByVal objAxis As RefAxis, ByVal dblAngle As Double)
             MyBase.New(objProfiles)
-            Axis = AxisOf(objAxis)
+            Axis = objAxis
             Angle = dblAngle
         End Sub
 
@@ -970,12 +583,7 @@ Namespace SolidEdgePart
         ''' <summary>The edges of the feature: one per profile element, from its start to its end in model space.</summary>
         Default Public ReadOnly Property Item(ByVal QueryType As SolidEdgeGeometry.FeatureTopologyQueryTypeConstants) As Edges
             Get
-                Dim result As New List(Of Edge)
-                For Each e As SketchElement2d In RegionElements()
-                    Dim s As Double() = e.StartXY, t As Double() = e.EndXY
-                    result.Add(New Edge(e.Owner.To3D(s(0), s(1)), e.Owner.To3D(t(0), t(1))))
-                Next
-                Return New Edges(result)
+                Return New Edges(RegionElements().Select(Function(e) New Edge(e.Owner.To3D(e.StartXY), e.Owner.To3D(e.EndXY))).ToList())
             End Get
         End Property
     End Class
@@ -997,12 +605,12 @@ Namespace SolidEdgePart
 
     Public Class RevolvedCutout
         Inherits FeatureBase
-        Friend ReadOnly Axis As Object
+        Friend ReadOnly Axis As RefAxis
         Friend ReadOnly Angle As Double
 
-        Friend Sub New(ByVal objProfile As Profile, ByVal objAxis As Object, ByVal dblAngle As Double)
+        Friend Sub New(ByVal objProfile As Profile, ByVal objAxis As RefAxis, ByVal dblAngle As Double)
             MyBase.New(New List(Of Profile) From {objProfile})
-            Axis = AxisOf(objAxis)
+            Axis = objAxis
             Angle = dblAngle
         End Sub
 
@@ -1013,12 +621,12 @@ Namespace SolidEdgePart
 
     Public Class HelixCutout
         Inherits FeatureBase
-        Friend ReadOnly Axis As Object
+        Friend ReadOnly Axis As RefAxis
         Friend ReadOnly Pitch As Double, Turns As Double
 
-        Friend Sub New(ByVal objProfiles As List(Of Profile), ByVal objAxis As Object, ByVal dblPitch As Double, ByVal dblTurns As Double)
+        Friend Sub New(ByVal objProfiles As List(Of Profile), ByVal objAxis As RefAxis, ByVal dblPitch As Double, ByVal dblTurns As Double)
             MyBase.New(objProfiles)
-            Axis = AxisOf(objAxis)
+            Axis = objAxis
             Pitch = dblPitch : Turns = dblTurns
         End Sub
     End Class
@@ -1060,35 +668,23 @@ Namespace SolidEdgePart
 
     ''' <summary>The features of one kind, in the order they were made.</summary>
     Public MustInherit Class FeaturesBase(Of T As FeatureBase)
-        Implements IEnumerable
-
         Friend ReadOnly Model As Model
 
         Friend Sub New(ByVal objModel As Model)
             Model = objModel
         End Sub
 
-        Private Function Items() As List(Of T)
-            Return Model.Document.Features.OfType(Of T)().ToList()
-        End Function
-
         Public ReadOnly Property Count As Integer
             Get
-                Return Items().Count
+                Return Model.Document.Features.OfType(Of T)().Count()
             End Get
         End Property
 
         Default Public ReadOnly Property Item(ByVal Index As Integer) As T
             Get
-                Dim l As List(Of T) = Items()
-                If Index < 1 OrElse Index > l.Count Then Throw New ArgumentOutOfRangeException("Index", "There is no feature " & Index & " of this kind.")
-                Return l(Index - 1)
+                Return Model.Document.Features.OfType(Of T)().ElementAt(Index - 1)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items().GetEnumerator()
-        End Function
     End Class
 
     Public Class RevolvedProtrusions
@@ -1107,12 +703,11 @@ Namespace SolidEdgePart
         End Sub
 
         Public Function AddFinite(ByVal Profile As Object, ByVal ProfileSide As FeaturePropertyConstants, ByVal ProfilePlaneSide As FeaturePropertyConstants, ByVal Depth As Double) As Object
-            If Depth <= 0 Then Throw New ArgumentException("The depth must be positive.", "Depth")
-            Return Model.Keep(New ExtrudedCutout(FeatureBase.ProfileOf(Profile), Depth))
+            Return Model.Keep(New ExtrudedCutout(Profile, Depth))
         End Function
 
         Public Function AddThroughAll(ByVal Profile As Object, ByVal ProfileSide As FeaturePropertyConstants, ByVal ProfilePlaneSide As FeaturePropertyConstants) As Object
-            Return Model.Keep(New ExtrudedCutout(FeatureBase.ProfileOf(Profile), -1))
+            Return Model.Keep(New ExtrudedCutout(Profile, -1))
         End Function
     End Class
 
@@ -1125,7 +720,7 @@ Namespace SolidEdgePart
 
         ''' <summary>Revolves the profile about the axis by Angle (radians). The fourth argument is recorded only.</summary>
         Public Function AddFinite(ByVal Profile As Object, ByVal RefAxis As Object, ByVal ProfileSide As FeaturePropertyConstants, ByVal KeyPointFlags As Object, ByVal Angle As Double) As Object
-            Return Model.Keep(New RevolvedCutout(FeatureBase.ProfileOf(Profile), RefAxis, Angle))
+            Return Model.Keep(New RevolvedCutout(Profile, RefAxis, Angle))
         End Function
     End Class
 
@@ -1140,8 +735,6 @@ Namespace SolidEdgePart
         Public Function AddFinite(ByVal HelixAxis As Object, ByVal AxisStart As Integer, ByVal NumberOfCrossSections As Integer, ByVal CrossSectionArray As Object,
                                   ByVal ProfileSide As FeaturePropertyConstants, ByVal Height As Double, ByVal Pitch As Double, ByVal NumberOfTurns As Double,
                                   ByVal HelixDirection As FeaturePropertyConstants) As HelixCutout
-            If Not (Pitch > 0) OrElse Double.IsInfinity(Pitch) Then Throw New ArgumentException("The pitch must be positive.", "Pitch")
-            If Not (NumberOfTurns > 0) OrElse Double.IsInfinity(NumberOfTurns) Then Throw New ArgumentException("The number of turns must be positive.", "NumberOfTurns")
             Return Model.Keep(New HelixCutout(Profile.ListOf(NumberOfCrossSections, CrossSectionArray), HelixAxis, Pitch, NumberOfTurns))
         End Function
     End Class
@@ -1153,10 +746,9 @@ Namespace SolidEdgePart
             MyBase.New(objModel)
         End Sub
 
-        ''' <summary>A cut lofted through the profiles in order (two or more).</summary>
+        ''' <summary>A cut lofted through the profiles in order.</summary>
         Public Function AddSimple(ByVal NumberOfCrossSections As Integer, ByVal CrossSections As Object, ByVal CrossSectionTypes As Object, ByVal Origins As Object,
                                   ByVal MaterialSide As FeaturePropertyConstants, ByVal StartExtentType As FeaturePropertyConstants, ByVal EndExtentType As FeaturePropertyConstants) As LoftedCutout
-            If NumberOfCrossSections < 2 Then Throw New ArgumentException("A loft needs two or more cross sections.", "NumberOfCrossSections")
             Return Model.Keep(New LoftedCutout(Profile.ListOf(NumberOfCrossSections, CrossSections)))
         End Function
     End Class
@@ -1173,14 +765,7 @@ Namespace SolidEdgePart
                             ByVal NumberOfSections As Integer, ByVal Sections As Object, ByVal SectionTypes As Object, ByVal Origins As Object, ByVal SegmentMaps As Object,
                             ByVal MaterialSide As FeaturePropertyConstants, ByVal StartExtentType As FeaturePropertyConstants, ByVal StartExtentDistance As Double, ByVal StartSurface As Object,
                             ByVal EndExtentType As FeaturePropertyConstants, ByVal EndExtentDistance As Double) As SweptCutout
-            Dim a As Array = TryCast(Paths, Array)
-            If NumberOfPaths < 1 OrElse a Is Nothing OrElse a.Length < NumberOfPaths Then Throw New ArgumentException("The paths are missing.", "Paths")
-            Dim pathList As New List(Of Object)
-            For i As Integer = 0 To NumberOfPaths - 1
-                Dim o As Object = a.GetValue(a.GetLowerBound(0) + i)
-                If Not (TypeOf o Is KeyPointCurve OrElse TypeOf o Is Edge) Then Throw New ArgumentException("Path " & (i + 1) & " is not a curve.", "Paths")
-                pathList.Add(o)
-            Next
+            Dim pathList As List(Of Object) = DirectCast(Paths, IEnumerable).Cast(Of Object)().Take(NumberOfPaths).ToList()
             Return Model.Keep(New SweptCutout(Profile.ListOf(NumberOfSections, Sections), pathList))
         End Function
     End Class
@@ -1194,24 +779,11 @@ Namespace SolidEdgePart
 
         ''' <summary>Patterns the features by the 2-D pattern drawn in Profile; the count is that pattern's.</summary>
         Public Function Add(ByVal NumberOfFeatures As Integer, ByVal FeatureArray As Object, ByVal Profile As Object, ByVal PatternType As PatternTypeConstants) As Pattern
-            Dim p As Profile = FeatureBase.ProfileOf(Profile)
-            Dim a As Array = TryCast(FeatureArray, Array)
-            If NumberOfFeatures < 1 OrElse a Is Nothing OrElse a.Length < NumberOfFeatures Then Throw New ArgumentException("The features are missing.", "FeatureArray")
-            Dim seeds As New List(Of FeatureBase)
-            For i As Integer = 0 To NumberOfFeatures - 1
-                Dim f As FeatureBase = TryCast(a.GetValue(a.GetLowerBound(0) + i), FeatureBase)
-                If f Is Nothing OrElse Not Model.Document.Features.Contains(f) Then Throw New ArgumentException("Entry " & (i + 1) & " is not a feature of this part.", "FeatureArray")
-                seeds.Add(f)
-            Next
-            Dim intCount As Integer
-            If p.CircularPatterns2d.Items.Count > 0 Then
-                intCount = p.CircularPatterns2d.Items(0).Count
-            ElseIf p.RectangularPatterns2d.Items.Count > 0 Then
-                intCount = p.RectangularPatterns2d.Items(0).Count
-            Else
-                Throw New ArgumentException("The profile holds no 2-D pattern.", "Profile")
-            End If
-            Return Model.Keep(New Pattern(p, seeds, intCount))
+            Dim p As SolidEdgePart.Profile = Profile
+            Dim drawn As Pattern2d = p.CircularPatterns2d.Items.Concat(p.RectangularPatterns2d.Items).FirstOrDefault()
+            If drawn Is Nothing Then Throw New ArgumentException("The profile holds no 2-D pattern.", "Profile")
+            Dim seeds As List(Of FeatureBase) = DirectCast(FeatureArray, IEnumerable).Cast(Of Object)().Take(NumberOfFeatures).OfType(Of FeatureBase)().ToList()
+            Return Model.Keep(New Pattern(p, seeds, drawn.Count))
         End Function
     End Class
 

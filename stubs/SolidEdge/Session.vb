@@ -1,6 +1,7 @@
 ' Stand-in for the Solid Edge COM API (the running session, shared helpers and the saved
 ' listing): a plain in-memory model that lets GearTeqSE run without the CAD system. Not the real API.
 
+Imports System.Collections
 Imports System.Collections.Generic
 Imports System.Globalization
 Imports System.IO
@@ -27,9 +28,8 @@ Namespace SolidEdgeFramework
         Friend Shared Function NextNumber(ByVal strKind As String) As Integer
             Dim n As Integer = 0
             m_Counters.TryGetValue(strKind, n)
-            n += 1
-            m_Counters(strKind) = n
-            Return n
+            m_Counters(strKind) = n + 1
+            Return n + 1
         End Function
 
         Friend Shared Sub Open(ByVal doc As SolidEdgeDocument)
@@ -39,16 +39,13 @@ Namespace SolidEdgeFramework
 
         ''' <summary>Both separators count the same, so "C:\a\b.par" and "C:/a/b.par" are one file.</summary>
         Friend Shared Function NormalizePath(ByVal strPath As String) As String
-            If strPath Is Nothing Then Return ""
             Return strPath.Trim().Replace("\"c, "/"c)
         End Function
 
         ''' <summary>The file name part of a path, whichever separator it uses.</summary>
         Friend Shared Function FileNameOf(ByVal strPath As String) As String
             Dim s As String = NormalizePath(strPath)
-            Dim i As Integer = s.LastIndexOf("/"c)
-            If i >= 0 Then Return s.Substring(i + 1)
-            Return s
+            Return s.Substring(s.LastIndexOf("/"c) + 1)
         End Function
 
         Friend Shared Sub RememberSaved(ByVal strPath As String, ByVal doc As SolidEdgeDocument)
@@ -58,10 +55,40 @@ Namespace SolidEdgeFramework
         ''' <summary>The document last saved under this path, or Nothing.</summary>
         Friend Shared Function FindSaved(ByVal strPath As String) As SolidEdgeDocument
             Dim doc As SolidEdgeDocument = Nothing
-            If m_Saved.TryGetValue(NormalizePath(strPath), doc) Then Return doc
-            Return Nothing
+            m_Saved.TryGetValue(NormalizePath(strPath), doc)
+            Return doc
         End Function
 
+    End Class
+
+    ''' <summary>What the collections share: their items, counted and indexed from 1, and For Each.</summary>
+    Public MustInherit Class ItemList(Of T)
+        Implements IEnumerable
+
+        Friend ReadOnly Items As New List(Of T)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        ''' <summary>The item at a 1-based position.</summary>
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As T
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Items.GetEnumerator()
+        End Function
+
+        ''' <summary>Adds the item and returns it.</summary>
+        Friend Function Keep(Of U As T)(ByVal x As U) As U
+            Items.Add(x)
+            Return x
+        End Function
     End Class
 
     ''' <summary>Number formatting for the listing (invariant culture, rounding noise removed).</summary>
@@ -123,19 +150,13 @@ Namespace SolidEdgeFramework
         End Function
 
         Friend Function Unit() As V3
-            Dim l As Double = Length()
-            If l < 1.0E-300 Then Throw New ArgumentException("A direction of zero length has no orientation.")
-            Return Me * (1.0 / l)
+            Return Me * (1.0 / Length())
         End Function
 
         ''' <summary>Turns this vector about the unit direction k by the angle (right-hand rule).</summary>
         Friend Function Rotated(ByVal k As V3, ByVal dblAngle As Double) As V3
             Dim c As Double = Math.Cos(dblAngle), s As Double = Math.Sin(dblAngle)
             Return Me * c + k.Cross(Me) * s + k * (k.Dot(Me) * (1 - c))
-        End Function
-
-        Friend Function ToArray() As Double()
-            Return New Double() {X, Y, Z}
         End Function
     End Structure
 
