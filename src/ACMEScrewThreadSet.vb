@@ -6,6 +6,7 @@ Imports System.ComponentModel
 ''' pitch diameter tolerance entered from the standard's table.
 ''' </summary>
 Public Class ACMEScrewThreadSet
+    Inherits GearComponent
 
     ''' <summary>
     ''' The ACME thread standard.
@@ -24,35 +25,7 @@ Public Class ACMEScrewThreadSet
         Class_4G
     End Enum
 
-    Private m_Units As ciUnits = ciUnits.Inches
-
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of the set; its parts are named Screw and Nut after it.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of the set. Switching them keeps its physical size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                Dim f As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                dblScrewOD *= f : dblPitch *= f : dblLengthScrew *= f : dblLengthNut *= f
-                dblNutBlankDiameter *= f : Pitch_Diameter_Tolerance *= f
-                m_Units = Value
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("a General"), Description("ACME Standard the thread is made to.")> _
     Public Property ACME_Standard() As AcmeStandard = AcmeStandard.ASME_B1_5_General_Purpose
@@ -67,9 +40,7 @@ Public Class ACMEScrewThreadSet
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > dblPitch Then dblScrewOD = dbl
+            If ParseLength(Value, dbl) And dbl > dblPitch Then dblScrewOD = dbl
         End Set
     End Property
 
@@ -80,9 +51,7 @@ Public Class ACMEScrewThreadSet
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 And dbl < dblScrewOD Then dblPitch = dbl
+            If ParseLength(Value, dbl) And dbl > 0 And dbl < dblScrewOD Then dblPitch = dbl
         End Set
     End Property
 
@@ -92,10 +61,7 @@ Public Class ACMEScrewThreadSet
             Return intStarts.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 1 And dbl = Int(dbl) Then intStarts = CInt(dbl)
+            SetCount(Value, intStarts, 1)
         End Set
     End Property
 
@@ -109,9 +75,7 @@ Public Class ACMEScrewThreadSet
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 6, blnValue)
-            If blnValue And dbl > 0 And dbl <= 0.25 Then dblAddendumCoefficient = dbl
+            If ParseNumber(Value, dbl, 6) And dbl > 0 And dbl <= 0.25 Then dblAddendumCoefficient = dbl
         End Set
     End Property
 
@@ -294,10 +258,7 @@ Public Class ACMEScrewThreadSet
             Return Format(dblLengthScrew, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblLengthScrew = dbl
+            SetLength(Value, dblLengthScrew, False)
         End Set
     End Property
 
@@ -307,10 +268,7 @@ Public Class ACMEScrewThreadSet
             Return Format(dblLengthNut, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblLengthNut = dbl
+            SetLength(Value, dblLengthNut, False)
         End Set
     End Property
 
@@ -321,9 +279,7 @@ Public Class ACMEScrewThreadSet
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > Major_Diameter_Max_Int Then dblNutBlankDiameter = dbl
+            If ParseLength(Value, dbl) And dbl > Major_Diameter_Max_Int Then dblNutBlankDiameter = dbl
         End Set
     End Property
 
@@ -331,8 +287,6 @@ Public Class ACMEScrewThreadSet
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "ACMEScrewThreadSet"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
     <Browsable(False)> Public Property dblScrewOD() As Double = 1
     <Browsable(False)> Public Property dblPitch() As Double = 0.2
     <Browsable(False)> Public Property intStarts() As Integer = 1
@@ -353,35 +307,15 @@ Public Class ACMEScrewThreadSet
         End Set
     End Property
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
-        Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            If m_Units = ciUnits.Inches Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
-        End Get
-    End Property
+#End Region
 
     ''' <summary>
-    ''' One inch in the set's length units.
+    ''' Multiplies the stored lengths by f when the units switch.
     ''' </summary>
-    Private ReadOnly Property dblInch() As Double
-        Get
-            Return If(m_Units = ciUnits.Inches, 1, 25.4)
-        End Get
-    End Property
-
-#End Region
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        dblScrewOD *= f : dblPitch *= f : dblLengthScrew *= f : dblLengthNut *= f
+        dblNutBlankDiameter *= f : Pitch_Diameter_Tolerance *= f
+    End Sub
 
     ''' <summary>
     ''' The screw: a round blank of the major diameter and the screw length, and the thread space
@@ -428,13 +362,7 @@ Public Class ACMEScrewThreadSet
         Dim wIn As Double = dblPitch / 4 + (dblInnerD - dblPitchD) / 2 * dblTan
         Dim wOut As Double = dblPitch / 4 + (dblOuterD - dblPitchD) / 2 * dblTan
         objPart.PartName = strName & strPart
-        With objPart.SketchRevolveBase
-            .SketchCI = GearGeometry.RevolveSketch("Blank", -dblLength / 2, dblLength / 2, dblBlankD1 / 2, dblBlankD2 / 2)
-            .Axis = GearGeometry.RevolveAxis(dblLength)
-            .Degrees = 360
-            .Name = "Blank"
-            .Depth = dblLength
-        End With
+        RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -dblLength / 2, dblLength / 2, dblBlankD1 / 2, dblBlankD2 / 2), dblLength, dblLength)
         With objPart.WormHelix
             .CutName = "ThreadCut"
             .HelixName = "ThreadHelix"
@@ -451,17 +379,10 @@ Public Class ACMEScrewThreadSet
             .StartPlane = PartFeaturesALL.PlanesCI.Top
             .HelixPlane = PartFeaturesALL.PlanesCI.Front
         End With
-        With objPart.Pattern
-            ' A multi-start thread repeats the helix cut round the axis; one start gives a step of
-            ' 2 PI, which CreatePartInCad does not pattern.
-            .Plane = PartFeaturesALL.PlanesCI.Top
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intStarts)
-            .RepeatIncrement = 2 * Math.PI / intStarts
-            .dblPatternRadius = dblPitchD / 2
-            .Name = "ThreadPattern"
-        End With
-        objPart.AuxiliarySketch.SketchCI = SplineExternal.PitchCircleSketch(dblPitchD)
+        ' A multi-start thread repeats the helix cut round the axis; one start gives a step of
+        ' 2 PI, which CreatePartInCad does not pattern.
+        CircularPattern(objPart.Pattern, "ThreadPattern", intStarts, dblPitchD / 2)
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(dblPitchD)
         Return objPart
     End Function
 

@@ -6,6 +6,7 @@ Imports System.Collections.Generic
 ''' deep grooves. The part is one revolved outline with its V grooves in it.
 ''' </summary>
 Public Class BeltPulley
+    Inherits GearComponent
 
     ''' <summary>
     ''' The belt cross sections: classical A to D and narrow 3V, 5V and 8V.
@@ -41,42 +42,7 @@ Public Class BeltPulley
         {36, 3.49, 38, 6.0, 40, 12.0, 42}, {38, 10.0, 40, 16.0, 42, 16.0, 42},
         {38, 16.0, 40, 22.4, 42, 22.4, 42}}
 
-    Private m_Units As ciUnits = ciUnits.Inches
-
-    Public Sub New()
-        Hub_and_Bore.LengthUnits = LengthUnits
-        Hub_and_Bore.dblBore = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then Hub_and_Bore.dblBore *= If(inch = 1, 1 / 25.4, 25.4)
-    End Sub
-
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of this pulley, used for its part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of this pulley. Switching them keeps its size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                Dim dblFactor As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                dblPitchDiameter *= dblFactor
-                Hub_and_Bore.Scale(dblFactor)
-                m_Units = Value
-                Hub_and_Bore.LengthUnits = LengthUnits
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("b Belt"), Description("Belt Section is the V-belt's cross section, which sets the groove.")> _
     Public Property Belt_Section() As BeltSection = BeltSection.A
@@ -90,10 +56,7 @@ Public Class BeltPulley
             Return intNumberOfGrooves.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl = Int(dbl) And dbl >= 1 And dbl <= 20 Then intNumberOfGrooves = CInt(dbl)
+            SetCount(Value, intNumberOfGrooves, 1, 20)
         End Set
     End Property
 
@@ -103,10 +66,7 @@ Public Class BeltPulley
             Return Format(dblPitchDiameter, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblPitchDiameter = dbl
+            SetLength(Value, dblPitchDiameter, False)
         End Set
     End Property
 
@@ -117,9 +77,7 @@ Public Class BeltPulley
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > GrooveValue(2) Then dblPitchDiameter = dbl - GrooveValue(2)
+            If ParseLength(Value, dbl) And dbl > GrooveValue(2) Then dblPitchDiameter = dbl - GrooveValue(2)
         End Set
     End Property
 
@@ -128,7 +86,7 @@ Public Class BeltPulley
         Get
             Dim i As Integer = Belt_Section
             ' Classical sheaves go by pitch diameter and narrow ones by outside diameter, in inches.
-            Dim dblD As Double = If(Belt_Section >= BeltSection.Narrow_3V, dblOutsideDiameter, dblPitchDiameter) / UnitFactor
+            Dim dblD As Double = If(Belt_Section >= BeltSection.Narrow_3V, dblOutsideDiameter, dblPitchDiameter) / dblInch
             For j As Integer = 0 To 4 Step 2
                 If dblD <= dblAngle(i, j + 1) Then Return dblAngle(i, j)
             Next
@@ -165,14 +123,12 @@ Public Class BeltPulley
     End Property
 
     <Category("z Hub Data"), Description("Hub and Bore are the hub, bore, keyway and mounting bushing of the pulley.")> _
-    Public Property Hub_and_Bore() As New HubBore
+    Public Property Hub_and_Bore() As HubBore = NewHub()
 
 #End Region
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "BeltPulley"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
     <Browsable(False)> Public Property intNumberOfGrooves() As Integer = 1
     <Browsable(False)> Public Property dblPitchDiameter() As Double = 5
 
@@ -188,41 +144,31 @@ Public Class BeltPulley
         End Get
     End Property
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
+    ''' <summary>
+    ''' The hub, which a units switch rescales with the pulley.
+    ''' </summary>
+    Protected Overrides ReadOnly Property objHub() As HubBore
         Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            Return If(m_Units = ciUnits.Inches, "in", "mm")
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
+            Return Hub_and_Bore
         End Get
     End Property
 
 #End Region
 
     ''' <summary>
-    ''' 1 in inches, 25.4 in millimetres: the groove tables are in inches.
+    ''' Multiplies the pitch diameter, the one stored length, by f when the units switch; the
+    ''' groove values come from the tables (in inches) in the new units.
     ''' </summary>
-    Private ReadOnly Property UnitFactor() As Double
-        Get
-            Return If(m_Units = ciUnits.Inches, 1, 25.4)
-        End Get
-    End Property
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        dblPitchDiameter *= f
+    End Sub
 
     ''' <summary>
     ''' Column intColumn (0 top width, 1 depth, 2 2a, 3 spacing, 4 edge distance) of the groove
     ''' table for Belt_Section and Deep_Groove, in this pulley's units.
     ''' </summary>
     Private Function GrooveValue(ByVal intColumn As Integer) As Double
-        Return dblGroove(Belt_Section, intColumn + If(Deep_Groove, 5, 0)) * UnitFactor
+        Return dblGroove(Belt_Section, intColumn + If(Deep_Groove, 5, 0)) * dblInch
     End Function
 
     ''' <summary>
@@ -242,22 +188,13 @@ Public Class BeltPulley
         Next
         dblPoints.AddRange(New Double() {Ro, F / 2, 0, F / 2})
         objPart.PartName = strName
-        With objPart.SketchRevolveBase
-            .SketchCI.SketchName = "Blank"
-            .SketchCI.Entities = GearGeometry.Outline(dblPoints.ToArray)
-            .Axis = GearGeometry.RevolveAxis(F)
-            .Name = "Blank"
-            .Depth = F
-        End With
-        objPart.Pattern.Plane = PartFeaturesALL.PlanesCI.Top
+        Dim objBlank As New SketchCI
+        objBlank.SketchName = "Blank"
+        objBlank.Entities = GearGeometry.Outline(dblPoints.ToArray)
+        RevolveBlank(objPart, objBlank, F, F)
 
         Hub_and_Bore.AddToPart(objPart, F)
-        Dim objPitch As New CircleCI
-        objPitch.Diameter = dblPitchDiameter
-        objPitch.Construction = True
-        objPart.AuxiliarySketch.SketchCI.Entities = New Collection From {objPitch}
-        objPart.AuxiliarySketch.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-        objPart.AuxiliarySketch.SketchCI.SketchName = "PitchCircle"
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(dblPitchDiameter)
         objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
         Return objPart
     End Function

@@ -9,6 +9,7 @@ Imports System.ComponentModel
 ''' module in millimetres.
 ''' </summary>
 Public Class Bevel
+    Inherits GearComponent
 
     ''' <summary>
     ''' The tooth form: straight teeth (loft) or curved teeth at the spiral angle (sweep).
@@ -38,56 +39,7 @@ Public Class Bevel
         Parabolic
     End Enum
 
-    Private m_Units As ciUnits = ciUnits.Inches
-
-    ''' <summary>
-    ''' A new bevel with its own internal ID and a hub whose bore is the default bore size,
-    ''' converted into this component's units.
-    ''' </summary>
-    Public Sub New()
-        strInternalID = Guid.NewGuid.ToString
-        Hub_and_Bore = New HubBore
-        Hub_and_Bore.LengthUnits = LengthUnits
-        Hub_and_Bore.dblBore = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then
-            If inch = 1 Then
-                Hub_and_Bore.dblBore /= 25.4
-            Else
-                Hub_and_Bore.dblBore *= 25.4
-            End If
-        End If
-    End Sub
-
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of the part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of this component. Switching keeps the physical size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                Dim f As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                dblFaceWidth *= f
-                dblBacklash *= f
-                dblLeadCrowningDrop *= f
-                Hub_and_Bore.Scale(f)
-                m_Units = Value
-                Hub_and_Bore.LengthUnits = LengthUnits
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("a General"), Description("Bevel Type is Straight (teeth lofted along the cone) or Spiral (teeth curved at the spiral angle).")> _
     Public Property Bevel_Type() As BevelType = BevelType.Straight
@@ -104,7 +56,7 @@ Public Class Bevel
             Return intNumberOfTeeth.ToString
         End Get
         Set(ByVal Value As String)
-            SetCount(Value, intNumberOfTeeth)
+            SetCount(Value, intNumberOfTeeth, 3)
         End Set
     End Property
 
@@ -114,7 +66,7 @@ Public Class Bevel
             Return intMatingTeeth.ToString
         End Get
         Set(ByVal Value As String)
-            SetCount(Value, intMatingTeeth)
+            SetCount(Value, intMatingTeeth, 3)
         End Set
     End Property
 
@@ -125,9 +77,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblModule = 25.4 / dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = 25.4 / dbl
         End Set
     End Property
 
@@ -138,9 +88,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblModule = dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = dbl
         End Set
     End Property
 
@@ -151,9 +99,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 10 And dbl <= 35 Then dblPressureAngle = dbl
+            If ParseAngle(Value, dbl) And dbl >= 10 And dbl <= 35 Then dblPressureAngle = dbl
         End Set
     End Property
 
@@ -164,9 +110,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 0 And dbl <= 60 Then dblSpiralAngle = dbl
+            If ParseAngle(Value, dbl) And dbl >= 0 And dbl <= 60 Then dblSpiralAngle = dbl
         End Set
     End Property
 
@@ -177,9 +121,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 And dbl < 180 Then dblShaftAngle = dbl
+            If ParseAngle(Value, dbl) And dbl > 0 And dbl < 180 Then dblShaftAngle = dbl
         End Set
     End Property
 
@@ -190,9 +132,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 And dbl < Outer_Cone_Distance Then dblFaceWidth = dbl
+            If ParseLength(Value, dbl) And dbl > 0 And dbl < Outer_Cone_Distance Then dblFaceWidth = dbl
         End Set
     End Property
 
@@ -203,9 +143,7 @@ Public Class Bevel
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= -1 And dbl <= 1 Then dblAddendumModCoef = dbl
+            If ParseNumber(Value, dbl) And dbl >= -1 And dbl <= 1 Then dblAddendumModCoef = dbl
         End Set
     End Property
 
@@ -215,10 +153,7 @@ Public Class Bevel
             Return Format(dblBacklash, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl >= 0 Then dblBacklash = dbl
+            SetLength(Value, dblBacklash, True)
         End Set
     End Property
 
@@ -360,10 +295,7 @@ Public Class Bevel
             Return Format(dblLeadCrowningDrop, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl >= 0 Then dblLeadCrowningDrop = dbl
+            SetLength(Value, dblLeadCrowningDrop, True)
         End Set
     End Property
 
@@ -393,14 +325,12 @@ Public Class Bevel
     Public Property Tensile_Strength_Ultimate_PSI() As Double
 
     <Category("z Hub Data"), Description("Hub and Bore of the gear.")> _
-    Public Property Hub_and_Bore() As HubBore
+    Public Property Hub_and_Bore() As HubBore = NewHub()
 
 #End Region
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "Bevel"
-    <Browsable(False)> Public Property strInternalID() As String
     <Browsable(False)> Public Property intNumberOfTeeth() As Integer = 20
     <Browsable(False)> Public Property intMatingTeeth() As Integer = 40
     ''' <summary>The module at the outer end in millimetres, whatever the component's units.</summary>
@@ -442,26 +372,21 @@ Public Class Bevel
         End Get
     End Property
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
+    ''' <summary>The hub, which a units switch rescales with the gear.</summary>
+    Protected Overrides ReadOnly Property objHub() As HubBore
         Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            If m_Units = ciUnits.Inches Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
+            Return Hub_and_Bore
         End Get
     End Property
 
 #End Region
+
+    ''' <summary>Multiplies the stored lengths by f when the units switch.</summary>
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        dblFaceWidth *= f
+        dblBacklash *= f
+        dblLeadCrowningDrop *= f
+    End Sub
 
     ''' <summary>The module in the component's length units.</summary>
     Private ReadOnly Property dblModuleLength() As Double
@@ -483,14 +408,6 @@ Public Class Bevel
             Return If(Bevel_Type = BevelType.Spiral, dblSpiralAngle * Default1.Degree, 0)
         End Get
     End Property
-
-    ''' <summary>Takes a whole tooth count of 3 or more; anything else is dropped.</summary>
-    Private Sub SetCount(ByVal Value As String, ByRef intCount As Integer)
-        Dim dbl As Double
-        Dim blnValue As Boolean
-        Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-        If blnValue And dbl >= 3 And dbl = Math.Floor(dbl) Then intCount = CInt(dbl)
-    End Sub
 
     ''' <summary>
     ''' The part: the blank (back face, back cone, face cone, front cone, front face) revolved on
@@ -524,13 +441,7 @@ Public Class Bevel
         Dim objBlank As New SketchCI
         objBlank.SketchName = "Blank"
         objBlank.Entities = GearGeometry.Outline(New Double() {0, -dblWeb / 2, xBack, -dblWeb / 2, xCrown, yCrown, xToe, yToe, dblToe * xBack, dblWeb / 2, 0, dblWeb / 2})
-        With objPart.SketchRevolveBase
-            .SketchCI = objBlank
-            .Axis = GearGeometry.RevolveAxis(dblMount)
-            .Degrees = 360
-            .Name = "Blank"
-            .Depth = dblWeb
-        End With
+        RevolveBlank(objPart, objBlank, dblMount, dblWeb)
 
         ' The tooth space runs from a little behind the back face to a little beyond the toe.
         ' Every section is the same shape scaled by its height h from the apex: pitch, root and
@@ -583,25 +494,11 @@ Public Class Bevel
             objPart.Sweep.Name = "SpiralTooth"
         End If
 
-        With objPart.Pattern
-            .Plane = PartFeaturesALL.PlanesCI.Top
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intNumberOfTeeth)
-            .RepeatIncrement = 2 * Math.PI / intNumberOfTeeth
-            .dblPatternRadius = Diameter_Pitch / 2
-            .Name = "ToothPattern"
-        End With
+        CircularPattern(objPart.Pattern, "ToothPattern", intNumberOfTeeth, Diameter_Pitch / 2)
 
         objPart.PartName = strName
         Hub_and_Bore.AddToPart(objPart, dblWeb)
-        Dim objPitch As New CircleCI
-        objPitch.Diameter = Diameter_Pitch
-        objPitch.Construction = True
-        objPart.AuxiliarySketch.SketchCI = New SketchCI
-        objPart.AuxiliarySketch.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-        objPart.AuxiliarySketch.SketchCI.SketchName = "PitchCircle"
-        objPart.AuxiliarySketch.SketchCI.Entities = New Collection
-        objPart.AuxiliarySketch.SketchCI.Entities.Add(objPitch)
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(Diameter_Pitch)
         objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
         Return objPart
     End Function

@@ -6,6 +6,7 @@ Imports System.Collections.Generic
 ''' GT2) belts. The part is a revolved blank with one groove cut and patterned about the axis.
 ''' </summary>
 Public Class GearBelt
+    Inherits GearComponent
 
     ''' <summary>
     ''' The belt profiles: trapezoidal MXL, XL, L, H, XH and curvilinear HTD and GT2.
@@ -36,43 +37,7 @@ Public Class GearBelt
         {2, 0.254, 0.76, 0, 28, 0.56, 0.15}, {3, 0.381, 1.14, 0, 28, 0.85, 0.25},
         {5, 0.5715, 1.93, 0, 28, 1.44, 0.4}}
 
-    Private m_Units As ciUnits = ciUnits.Inches
-
-    Public Sub New()
-        Hub_and_Bore.LengthUnits = LengthUnits
-        Hub_and_Bore.dblBore = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then Hub_and_Bore.dblBore *= If(inch = 1, 1 / 25.4, 25.4)
-    End Sub
-
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of this pulley, used for its part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of this pulley. Switching them keeps its size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                Dim dblFactor As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                dblBeltWidth *= dblFactor
-                dblFaceWidth *= dblFactor
-                Hub_and_Bore.Scale(dblFactor)
-                m_Units = Value
-                Hub_and_Bore.LengthUnits = LengthUnits
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("b Belt"), Description("Belt Profile is the belt's tooth profile, which sets the pitch and the groove form.")> _
     Public Property Belt_Profile() As BeltProfile = BeltProfile.XL
@@ -83,10 +48,7 @@ Public Class GearBelt
             Return Format(dblBeltWidth, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblBeltWidth = dbl
+            SetLength(Value, dblBeltWidth, False)
         End Set
     End Property
 
@@ -103,10 +65,7 @@ Public Class GearBelt
             Return intNumberOfTeeth.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl = Int(dbl) And dbl >= 8 And dbl <= 300 Then intNumberOfTeeth = CInt(dbl)
+            SetCount(Value, intNumberOfTeeth, 8, 300)
         End Set
     End Property
 
@@ -116,10 +75,7 @@ Public Class GearBelt
             Return Format(dblFaceWidth, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblFaceWidth = dbl
+            SetLength(Value, dblFaceWidth, False)
         End Set
     End Property
 
@@ -152,44 +108,41 @@ Public Class GearBelt
     End Property
 
     <Category("z Hub Data"), Description("Hub and Bore are the hub, bore, keyway and mounting bushing of the pulley.")> _
-    Public Property Hub_and_Bore() As New HubBore
+    Public Property Hub_and_Bore() As HubBore = NewHub()
 
 #End Region
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "GearBelt"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
     <Browsable(False)> Public Property intNumberOfTeeth() As Integer = 20
     <Browsable(False)> Public Property dblBeltWidth() As Double = 0.375
     <Browsable(False)> Public Property dblFaceWidth() As Double = 0.5
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
+    ''' <summary>
+    ''' The hub, which a units switch rescales with the pulley.
+    ''' </summary>
+    Protected Overrides ReadOnly Property objHub() As HubBore
         Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            Return If(m_Units = ciUnits.Inches, "in", "mm")
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
+            Return Hub_and_Bore
         End Get
     End Property
 
 #End Region
 
     ''' <summary>
+    ''' Multiplies the stored lengths by f when the units switch.
+    ''' </summary>
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        dblBeltWidth *= f
+        dblFaceWidth *= f
+    End Sub
+
+    ''' <summary>
     ''' Column intColumn of the belt table's row for Belt_Profile, lengths in this pulley's units.
     ''' </summary>
     Private Function BeltValue(ByVal intColumn As Integer) As Double
         If intColumn = 4 Then Return dblBelt(Belt_Profile, 4)
-        Return dblBelt(Belt_Profile, intColumn) * If(m_Units = ciUnits.Inches, 1 / 25.4, 1)
+        Return dblBelt(Belt_Profile, intColumn) * If(inch = 1, 1 / 25.4, 1)
     End Function
 
     ''' <summary>
@@ -204,13 +157,7 @@ Public Class GearBelt
         Dim Rr As Double = Ro - BeltValue(2), bw As Double = BeltValue(3)
         Dim beta As Double = BeltValue(4) / 2 * Math.PI / 180, rb As Double = BeltValue(5), rt As Double = BeltValue(6)
         objPart.PartName = strName
-        With objPart.SketchRevolveBase
-            .SketchCI = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, Ro)
-            .Axis = GearGeometry.RevolveAxis(F)
-            .Name = "Blank"
-            .Depth = F
-        End With
-        objPart.Pattern.Plane = PartFeaturesALL.PlanesCI.Top
+        RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, Ro), F, F)
 
         ' The right half of the groove centred on +Y: flank direction (dx, dy), normal toward the
         ' tooth (nx, ny). The bottom radius centre (gx, gy) lies rb above the bottom and rb off
@@ -239,31 +186,11 @@ Public Class GearBelt
         End If
         colRight.Add(New Double() {0, 0, 0, b2x, b2y, t1x, t1y})
         colRight.Add(New Double() {1, qx, qy, t1x, t1y, qx * Ro / q, qy * Ro / q})
-        objPart.SketchExtrudeTooth = New ExtrudeCI
-        With objPart.SketchExtrudeTooth
-            .SketchCI = GearGeometry.SymmetricSpaceSketch("ToothSpace", colRight)
-            .IsCut = True
-            .Depth1 = F / 2
-            .Depth2 = F / 2
-            .intSideSE = 1
-            .Name = "Tooth"
-            .Offset = GearGeometry.JoinedOffset(myAP, F)
-        End With
-        With objPart.Pattern
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intNumberOfTeeth)
-            .RepeatIncrement = 2 * Math.PI / intNumberOfTeeth
-            .dblPatternRadius = Diameter_Pitch / 2
-            .Name = "ToothPattern"
-        End With
+        objPart.SketchExtrudeTooth = ToothCut(GearGeometry.SymmetricSpaceSketch("ToothSpace", colRight), F, myAP)
+        CircularPattern(objPart.Pattern, "ToothPattern", intNumberOfTeeth, Diameter_Pitch / 2)
 
         Hub_and_Bore.AddToPart(objPart, F)
-        Dim objPitch As New CircleCI
-        objPitch.Diameter = Diameter_Pitch
-        objPitch.Construction = True
-        objPart.AuxiliarySketch.SketchCI.Entities = New Collection From {objPitch}
-        objPart.AuxiliarySketch.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-        objPart.AuxiliarySketch.SketchCI.SketchName = "PitchCircle"
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(Diameter_Pitch)
         objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
         Return objPart
     End Function

@@ -6,44 +6,9 @@ Imports System.ComponentModel
 ''' pin hole cut and patterned about the axis.
 ''' </summary>
 Public Class PlanetCarrier
-
-    Private m_Units As ciUnits = ciUnits.Inches
-
-    Public Sub New()
-        dblCenterBore = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then dblCenterBore *= If(inch = 1, 1 / 25.4, 25.4)
-    End Sub
+    Inherits GearComponent
 
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of this carrier, used for its part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of this carrier. Switching them keeps its size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                ' SwitchPartScale rescales the outside diameter and the thickness; the other
-                ' lengths are rescaled here.
-                Dim dblFactor As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                dblPlanetCircleDiameter *= dblFactor
-                dblPinDiameter *= dblFactor
-                dblCenterBore *= dblFactor
-                m_Units = Value
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("b Carrier"), Description("Carrier OD is the outside diameter of the plate.")> _
     Public Property Carrier_OD() As String
@@ -51,7 +16,7 @@ Public Class PlanetCarrier
             Return Format(dblCarrierOD, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            SetLength(Value, dblCarrierOD)
+            SetLength(Value, dblCarrierOD, False)
         End Set
     End Property
 
@@ -61,7 +26,7 @@ Public Class PlanetCarrier
             Return Format(dblCarrierThickness, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            SetLength(Value, dblCarrierThickness)
+            SetLength(Value, dblCarrierThickness, False)
         End Set
     End Property
 
@@ -71,10 +36,7 @@ Public Class PlanetCarrier
             Return Format(dblCenterBore, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl >= 0 Then dblCenterBore = dbl
+            SetLength(Value, dblCenterBore, True)
         End Set
     End Property
 
@@ -84,10 +46,7 @@ Public Class PlanetCarrier
             Return intNumberOfPlanets.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl = Int(dbl) And dbl >= 1 And dbl <= 12 Then intNumberOfPlanets = CInt(dbl)
+            SetCount(Value, intNumberOfPlanets, 1, 12)
         End Set
     End Property
 
@@ -97,7 +56,7 @@ Public Class PlanetCarrier
             Return Format(dblPlanetCircleDiameter, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            SetLength(Value, dblPlanetCircleDiameter)
+            SetLength(Value, dblPlanetCircleDiameter, False)
         End Set
     End Property
 
@@ -107,7 +66,7 @@ Public Class PlanetCarrier
             Return Format(dblPinDiameter, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            SetLength(Value, dblPinDiameter)
+            SetLength(Value, dblPinDiameter, False)
         End Set
     End Property
 
@@ -115,11 +74,12 @@ Public Class PlanetCarrier
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "PlanetCarrier"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
     <Browsable(False)> Public Property dblCarrierOD() As Double = 4
     <Browsable(False)> Public Property dblCarrierThickness() As Double = 0.5
-    <Browsable(False)> Public Property dblCenterBore() As Double
+    ''' <summary>
+    ''' The centre bore, at first the options' default bore in the carrier's units.
+    ''' </summary>
+    <Browsable(False)> Public Property dblCenterBore() As Double = DefaultBore()
     <Browsable(False)> Public Property intNumberOfPlanets() As Integer = 3
     <Browsable(False)> Public Property dblPlanetCircleDiameter() As Double = 2.5
     <Browsable(False)> Public Property dblPinDiameter() As Double = 0.375
@@ -130,35 +90,16 @@ Public Class PlanetCarrier
         End Get
     End Property
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
-        Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            Return If(m_Units = ciUnits.Inches, "in", "mm")
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
-        End Get
-    End Property
-
 #End Region
 
     ''' <summary>
-    ''' Parses a length in this carrier's units into dblValue; unparsed or non-positive input is
-    ''' dropped.
+    ''' Multiplies the planet circle, pin and centre bore diameters by f when the units switch;
+    ''' SwitchPartScale rescales the outside diameter and the thickness.
     ''' </summary>
-    Private Sub SetLength(ByVal Value As String, ByRef dblValue As Double)
-        Dim dbl As Double
-        Dim blnValue As Boolean
-        Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-        If blnValue And dbl > 0 Then dblValue = dbl
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        dblPlanetCircleDiameter *= f
+        dblPinDiameter *= f
+        dblCenterBore *= f
     End Sub
 
     ''' <summary>
@@ -173,8 +114,8 @@ Public Class PlanetCarrier
         With objPart.SketchExtrudeBase
             .SketchCI.SketchName = "Plate"
             .SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-            .SketchCI.Entities = New Collection From {Circle(0, dblCarrierOD, False)}
-            If dblCenterBore > 0 Then .SketchCI.Entities.Add(Circle(0, dblCenterBore, False))
+            .SketchCI.Entities = New Collection From {Circle(0, dblCarrierOD)}
+            If dblCenterBore > 0 Then .SketchCI.Entities.Add(Circle(0, dblCenterBore))
             .Depth1 = T / 2
             .Depth2 = T / 2
             .intSideSE = 1
@@ -183,31 +124,16 @@ Public Class PlanetCarrier
         ' CreatePartInCad names the base extrude's sketch after the revolve base's sketch, which
         ' otherwise stays empty.
         objPart.SketchRevolveBase.SketchCI.SketchName = "Plate"
-        objPart.Pattern.Plane = PartFeaturesALL.PlanesCI.Top
 
-        objPart.SketchExtrudeTooth = New ExtrudeCI
-        With objPart.SketchExtrudeTooth
-            .SketchCI.SketchName = "PinHole"
-            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-            .SketchCI.Entities = New Collection From {Circle(dblPlanetCircleDiameter / 2, dblPinDiameter, False)}
-            .IsCut = True
-            .Depth1 = T / 2
-            .Depth2 = T / 2
-            .intSideSE = 1
-            .Name = "PinHole"
-            .Offset = GearGeometry.JoinedOffset(myAP, T)
-        End With
-        With objPart.Pattern
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intNumberOfPlanets)
-            .RepeatIncrement = 2 * Math.PI / intNumberOfPlanets
-            .dblPatternRadius = dblPlanetCircleDiameter / 2
-            .Name = "PinHolePattern"
-        End With
+        Dim objHole As New SketchCI
+        objHole.SketchName = "PinHole"
+        objHole.Plane = PartFeaturesALL.PlanesCI.Top
+        objHole.Entities = New Collection From {Circle(dblPlanetCircleDiameter / 2, dblPinDiameter)}
+        objPart.SketchExtrudeTooth = ToothCut(objHole, T, myAP)
+        objPart.SketchExtrudeTooth.Name = "PinHole"
+        CircularPattern(objPart.Pattern, "PinHolePattern", intNumberOfPlanets, dblPlanetCircleDiameter / 2)
 
-        objPart.AuxiliarySketch.SketchCI.Entities = New Collection From {Circle(0, dblPlanetCircleDiameter, True)}
-        objPart.AuxiliarySketch.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-        objPart.AuxiliarySketch.SketchCI.SketchName = "PitchCircle"
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(dblPlanetCircleDiameter)
         objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
         Return objPart
     End Function
@@ -215,11 +141,10 @@ Public Class PlanetCarrier
     ''' <summary>
     ''' A sketch circle of diameter dblDiameter centred dblY up the sketch Y axis.
     ''' </summary>
-    Private Shared Function Circle(ByVal dblY As Double, ByVal dblDiameter As Double, ByVal blnConstruction As Boolean) As CircleCI
+    Private Shared Function Circle(ByVal dblY As Double, ByVal dblDiameter As Double) As CircleCI
         Dim objCircle As New CircleCI
         objCircle.Yc = dblY
         objCircle.Diameter = dblDiameter
-        objCircle.Construction = blnConstruction
         Return objCircle
     End Function
 

@@ -5,8 +5,11 @@ Imports System.ComponentModel
 ''' after ANSI B92.1, or the module-based ISO 4156 / JIS B 1603 form of it. The pitch, base,
 ''' major, minor and form diameters follow from the teeth, the pitch pair, the pressure angle and
 ''' the root; tolerance and inspection values from the standard's tables are entered in the grid.
+''' The inputs and values it shares with the external spline are in Spline. Its hub gets no bore
+''' at first, because the spline is the bore.
 ''' </summary>
 Public Class SplineInternal
+    Inherits Spline
 
     ''' <summary>
     ''' The fit class of an internal spline: fundamental deviation EI = 0.
@@ -15,119 +18,7 @@ Public Class SplineInternal
         H
     End Enum
 
-    Private m_Units As ciUnits = ciUnits.Inches
-
-    ''' <summary>
-    ''' Creates a 12 tooth 16/32 spline in a ring of 1.25in. Its hub gets no bore, because the
-    ''' spline is the bore.
-    ''' </summary>
-    Public Sub New()
-        Hub_and_Bore = New HubBore
-        Hub_and_Bore.LengthUnits = LengthUnits
-    End Sub
-
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of the spline and of its part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of the spline. Switching them keeps its physical size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                Dim f As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                dblFaceWidth *= f : dblOutsideDiameter *= f : Major_Diameter_Tolerance *= f : Minor_Diameter_Tolerance *= f
-                Deviation *= f : Ae *= f : Tact *= f : Teff *= f : Fillet_Radius *= f
-                Pin_Diameter *= f : Measurement_Between_Pins_Act_Max *= f : Measurement_Between_Pins_Act_Min *= f
-                Measurement_Between_Pins_Eff_Min *= f : Chordal_Measurement *= f
-                Hub_and_Bore.Scale(f)
-                m_Units = Value
-                Hub_and_Bore.LengthUnits = LengthUnits
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
-
-    <Category("a General"), Description("Standard is the spline standard. ISO 4156 and JIS B 1603 have a flat root dedendum of 1.5/Ps, ANSI B92.1 one of 1.35/Ps.")> _
-    Public Property Standard() As SplineExternal.SplineStandard = SplineExternal.SplineStandard.ANSI_B92_1
-
-    <Category("a General"), Description("Root and Fit picks a flat or fillet root and whether the spline fits on its flanks or on its major diameter.")> _
-    Public Property Root_and_Fit() As SplineExternal.RootAndFit = SplineExternal.RootAndFit.Flat_Root_Side_Fit
-
-    <Category("b Teeth"), Description("Number of Teeth of the spline, at least 6.")> _
-    Public Property Number_of_Teeth() As String
-        Get
-            Return intNumberOfTeeth.ToString
-        End Get
-        Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 6 And dbl = Int(dbl) Then intNumberOfTeeth = CInt(dbl)
-        End Set
-    End Property
-
-    <Category("b Teeth"), Description("Diametral Pitch P is teeth per inch of pitch diameter, the numerator of the fractional pitch P/Ps.")> _
-    Public Property Pitch_Diametral() As String
-        Get
-            Return Format(dblDiametralPitch, strDecimals)
-        End Get
-        Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblDiametralPitch = dbl
-        End Set
-    End Property
-
-    <Category("b Teeth"), Description("Stub Pitch Ps, the denominator of the fractional pitch P/Ps, sets the tooth depth (standard Ps = 2P).")> _
-    Public Property Pitch_Diametral_Stub() As String
-        Get
-            Return Format(dblStubPitch, strDecimals)
-        End Get
-        Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblStubPitch = dbl
-        End Set
-    End Property
-
-    <Category("b Teeth"), Description("Pressure Angle of the spline: 30, 37.5 or 45 degrees.")> _
-    Public Property Pressure_Angle() As String
-        Get
-            Return Format(dblPressureAngle, "0.0000" & Default1.Angle_Units)
-        End Get
-        Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And (dbl = 30 Or dbl = 37.5 Or dbl = 45) Then dblPressureAngle = dbl
-        End Set
-    End Property
-
-    <Category("b Teeth"), Description("Face Width is the length of the splined teeth.")> _
-    Public Property Face_Width() As String
-        Get
-            Return Format(dblFaceWidth, strDecimals & LengthUnits)
-        End Get
-        Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblFaceWidth = dbl
-        End Set
-    End Property
 
     <Category("b Teeth"), Description("Outside Diameter is the rim of the ring that carries the spline; it must exceed the major diameter.")> _
     Public Property Outside_Diameter() As String
@@ -136,45 +27,8 @@ Public Class SplineInternal
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > Diameter_Major_Maximum Then dblOutsideDiameter = dbl
+            If ParseLength(Value, dbl) And dbl > Diameter_Major_Maximum Then dblOutsideDiameter = dbl
         End Set
-    End Property
-
-    <Category("b Teeth"), Description("Module is the metric view of the pitch, 25.4/P in millimetres.")> _
-    Public ReadOnly Property Modular() As Double
-        Get
-            Return 25.4 / dblDiametralPitch
-        End Get
-    End Property
-
-    <Category("b Teeth"), Description("Circular Pitch is PI/P, the arc from tooth to tooth on the pitch circle.")> _
-    Public ReadOnly Property Pitch_Circular() As Double
-        Get
-            Return Math.PI / dblDiametralPitch * dblInch
-        End Get
-    End Property
-
-    <Category("c Diameters"), Description("Pitch Diameter is N/P.")> _
-    Public ReadOnly Property Diameter_Pitch() As Double
-        Get
-            Return intNumberOfTeeth / dblDiametralPitch * dblInch
-        End Get
-    End Property
-
-    <Category("c Diameters"), Description("Base Diameter is the pitch diameter times the cosine of the pressure angle.")> _
-    Public ReadOnly Property Diameter_Base() As Double
-        Get
-            Return Diameter_Pitch * Math.Cos(dblPressureAngle * Default1.Degree)
-        End Get
-    End Property
-
-    <Category("c Diameters"), Description("Form Clearance is 0.001 times the pitch diameter, kept between 0.001in and 0.010in.")> _
-    Public ReadOnly Property Form_Clearance() As Double
-        Get
-            Return SplineExternal.FormClearance(Diameter_Pitch, dblInch)
-        End Get
     End Property
 
     <Category("c Diameters"), Description("Diameter True Involute Form is the mating external major diameter plus twice the form clearance: (N+1)/P + 2cF at 30 degrees.")> _
@@ -187,8 +41,8 @@ Public Class SplineInternal
     <Category("c Diameters"), Description("Diameter Major Minimum is the pitch diameter plus two dedendums: (N+1.35)/P flat root, (N+1.8)/P fillet root, (N+1)/P major diameter fit at 30 degrees.")> _
     Public ReadOnly Property Diameter_Major_Minimum() As Double
         Get
-            If Root_and_Fit = SplineExternal.RootAndFit.Flat_Root_Major_Diameter_Fit Then Return Diameter_Pitch + 2 * dblAddendum
-            Return Diameter_Pitch + 2 * SplineExternal.DedendumFactor(Standard, Root_and_Fit, dblPressureAngle) / dblStubPitch * dblInch
+            If Root_and_Fit = RootAndFit.Flat_Root_Major_Diameter_Fit Then Return Diameter_Pitch + 2 * dblAddendum
+            Return Diameter_Pitch + 2 * dblDedendum
         End Get
     End Property
 
@@ -212,12 +66,6 @@ Public Class SplineInternal
             Return Diameter_Minor_Minimum + Minor_Diameter_Tolerance
         End Get
     End Property
-
-    <Category("c Diameters"), Description("Major Diameter Tolerance from the standard's table.")> _
-    Public Property Major_Diameter_Tolerance() As Double
-
-    <Category("c Diameters"), Description("Minor Diameter Tolerance from the standard's table.")> _
-    Public Property Minor_Diameter_Tolerance() As Double
 
     <Category("d Space Width"), Description("Space Width Basic is PI/(2P), half the circular pitch.")> _
     Public ReadOnly Property Space_Width_Basic() As Double
@@ -254,42 +102,11 @@ Public Class SplineInternal
         End Get
     End Property
 
-    <Category("e Tolerances"), Description("Tolerance Class of ANSI B92.1.")> _
-    Public Property Tolerance_Class() As SplineExternal.ToleranceClass = SplineExternal.ToleranceClass.Class_5
-
     <Category("e Tolerances"), Description("Spline Fit Class of the internal spline.")> _
     Public Property Spline_Fit_Class() As FitClass = FitClass.H
 
-    <Category("e Tolerances"), Description("Tolerance Grade of ISO 4156 (4 to 7).")> _
-    Public Property Tolerance_Grade() As Integer = 5
-
-    <Category("e Tolerances"), Description("Deviation is the fundamental deviation EI of the fit class (0 for H).")> _
-    Public Property Deviation() As Double
-
     <Category("e Tolerances"), Description("Ae is the lower space width deviation after DIN 5480, from its table.")> _
     Public Property Ae() As Double
-
-    <Category("e Tolerances"), Description("Tact is the machining tolerance T, from the standard's table.")> _
-    Public Property Tact() As Double
-
-    <Category("e Tolerances"), Description("Teff is the effective variation, from the standard's table.")> _
-    Public Property Teff() As Double
-
-    <Category("e Tolerances"), Description("TG is the total tolerance Tact + Teff.")> _
-    Public ReadOnly Property TG() As Double
-        Get
-            Return Tact + Teff
-        End Get
-    End Property
-
-    <Category("e Tolerances"), Description("Tolerance Class JIS is the JIS B 1603 class name.")> _
-    Public Property Tolerance_Class_JIS() As String = ""
-
-    <Category("e Tolerances"), Description("Spline Fit Class JIS is the JIS B 1603 fit name.")> _
-    Public Property Spline_Fit_Class_JIS() As String = ""
-
-    <Category("f Inspection"), Description("Pin Diameter used for the measurement between pins.")> _
-    Public Property Pin_Diameter() As Double
 
     <Category("f Inspection"), Description("Measurement Between Pins, actual maximum.")> _
     Public Property Measurement_Between_Pins_Act_Max() As Double
@@ -300,49 +117,11 @@ Public Class SplineInternal
     <Category("f Inspection"), Description("Measurement Between Pins, effective minimum.")> _
     Public Property Measurement_Between_Pins_Eff_Min() As Double
 
-    <Category("f Inspection"), Description("Chordal Measurement over the teeth to gage over.")> _
-    Public Property Chordal_Measurement() As Double
-
-    <Category("f Inspection"), Description("Chordal Measurement Teeth to Gage Over is how many spaces the chordal measurement spans.")> _
-    Public Property Chordal_Measurement_Teeth_to_Gage_Over() As Integer
-
-    <Category("f Inspection"), Description("Fillet Radius is the minimum root fillet radius.")> _
-    Public Property Fillet_Radius() As Double
-
-    <Category("z Hub Data"), Description("Hub and Bore of the splined ring; a hub needs a bore of about the minor diameter.")> _
-    Public Property Hub_and_Bore() As HubBore
-
 #End Region
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "SplineInternal"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
-    <Browsable(False)> Public Property intNumberOfTeeth() As Integer = 12
-    <Browsable(False)> Public Property dblDiametralPitch() As Double = 16
-    <Browsable(False)> Public Property dblStubPitch() As Double = 32
-    <Browsable(False)> Public Property dblPressureAngle() As Double = 30
-    <Browsable(False)> Public Property dblFaceWidth() As Double = 1
     <Browsable(False)> Public Property dblOutsideDiameter() As Double = 1.25
-
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
-        Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            If m_Units = ciUnits.Inches Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
-        End Get
-    End Property
 
     ''' <summary>
     ''' The hole (minor) diameter the part is bored to, Diameter_Minor_Minimum.
@@ -353,26 +132,16 @@ Public Class SplineInternal
         End Get
     End Property
 
-    ''' <summary>
-    ''' One inch in the spline's length units.
-    ''' </summary>
-    Private ReadOnly Property dblInch() As Double
-        Get
-            Return If(m_Units = ciUnits.Inches, 1, 25.4)
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The addendum of the mating external spline, from the pitch line to the internal minor
-    ''' diameter.
-    ''' </summary>
-    Private ReadOnly Property dblAddendum() As Double
-        Get
-            Return SplineExternal.AddendumFactor(dblPressureAngle) / dblStubPitch * dblInch
-        End Get
-    End Property
-
 #End Region
+
+    ''' <summary>
+    ''' Multiplies the stored lengths by f when the units switch.
+    ''' </summary>
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        MyBase.ScaleLengths(f)
+        dblOutsideDiameter *= f : Ae *= f
+        Measurement_Between_Pins_Act_Max *= f : Measurement_Between_Pins_Act_Min *= f : Measurement_Between_Pins_Eff_Min *= f
+    End Sub
 
     ''' <summary>
     ''' The splined ring: a ring blank from the minor diameter to the outside diameter, one
@@ -381,40 +150,7 @@ Public Class SplineInternal
     ''' SketchExtrudeTooth, Pattern and AuxiliarySketch are used.
     ''' </summary>
     Public Function PartCAD(ByVal myAP As AssyPosition, ByVal blnFlag As Boolean) As PartFeaturesALL
-        Dim objPart As New PartFeaturesALL
-        Dim F As Double = dblFaceWidth
-        objPart.PartName = strName
-        With objPart.SketchRevolveBase
-            .SketchCI = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, Diameter_Minor_Minimum / 2, dblOutsideDiameter / 2)
-            .Axis = GearGeometry.RevolveAxis(F)
-            .Degrees = 360
-            .Name = "Blank"
-            .Depth = F
-        End With
-        objPart.SketchExtrudeTooth = New ExtrudeCI
-        With objPart.SketchExtrudeTooth
-            ' The space half-angle at the pitch circle is half the space width over the pitch radius.
-            .SketchCI = GearGeometry.ToothSpaceSketch("ToothSpace", Diameter_Pitch / 2, Diameter_Base / 2, Space_Width_Effective_Minimum / Diameter_Pitch,
-                                                      Diameter_Minor_Minimum / 2, Diameter_Major_Minimum / 2, True)
-            .IsCut = True
-            .Depth1 = F / 2
-            .Depth2 = F / 2
-            .intSideSE = 1
-            .Name = "Tooth"
-            .Offset = GearGeometry.JoinedOffset(myAP, dblFaceWidth)
-        End With
-        With objPart.Pattern
-            .Plane = PartFeaturesALL.PlanesCI.Top
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intNumberOfTeeth)
-            .RepeatIncrement = 2 * Math.PI / intNumberOfTeeth
-            .dblPatternRadius = Diameter_Pitch / 2
-            .Name = "ToothPattern"
-        End With
-        Hub_and_Bore.AddToPart(objPart, dblFaceWidth)
-        objPart.AuxiliarySketch.SketchCI = SplineExternal.PitchCircleSketch(Diameter_Pitch)
-        objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
-        Return objPart
+        Return SplinePart(myAP, Diameter_Minor_Minimum, dblOutsideDiameter, Space_Width_Effective_Minimum, Diameter_Minor_Minimum, Diameter_Major_Minimum, True)
     End Function
 
 End Class

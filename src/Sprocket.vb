@@ -7,6 +7,7 @@ Imports System.Collections.Generic
 ''' with one tooth space cut and patterned about the axis.
 ''' </summary>
 Public Class Sprocket
+    Inherits GearComponent
 
     ''' <summary>
     ''' The ANSI chain numbers; each value is the number itself.
@@ -44,41 +45,7 @@ Public Class Sprocket
         {160, 2.0, 1.125, 1.25, 2.305}, {180, 2.25, 1.406, 1.406, 2.592}, {200, 2.5, 1.562, 1.5, 2.817},
         {240, 3.0, 1.875, 1.875, 3.458}}
 
-    Private m_Units As ciUnits = ciUnits.Inches
-
-    Public Sub New()
-        Hub_and_Bore.LengthUnits = LengthUnits
-        Hub_and_Bore.dblBore = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then Hub_and_Bore.dblBore *= If(inch = 1, 1 / 25.4, 25.4)
-    End Sub
-
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of this sprocket, used for its part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of this sprocket. Switching them keeps its size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                ' The chain values come from the table in the new units; only the hub is stored.
-                Hub_and_Bore.Scale(If(Value = ciUnits.Inches, 1 / 25.4, 25.4))
-                m_Units = Value
-                Hub_and_Bore.LengthUnits = LengthUnits
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("b Chain"), Description("Chain Number is the ANSI roller chain number, which sets pitch, roller diameter and width.")> _
     Public Property Chain_Number() As ChainNumber = ChainNumber.ANSI_40
@@ -95,10 +62,7 @@ Public Class Sprocket
             Return intNumberOfStrands.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl = Int(dbl) And dbl >= 1 And dbl <= 10 Then intNumberOfStrands = CInt(dbl)
+            SetCount(Value, intNumberOfStrands, 1, 10)
         End Set
     End Property
 
@@ -108,10 +72,7 @@ Public Class Sprocket
             Return intNumberofTeeth.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl = Int(dbl) And dbl >= 5 And dbl <= 250 Then intNumberofTeeth = CInt(dbl)
+            SetCount(Value, intNumberofTeeth, 5, 250)
         End Set
     End Property
 
@@ -171,7 +132,7 @@ Public Class Sprocket
     Public ReadOnly Property Sprocket_Width() As Double
         Get
             Dim dblFactor As Double = If(intNumberOfStrands = 1, 0.93, If(intNumberOfStrands <= 3, 0.9, 0.88))
-            Return dblFactor * ChainValue(3) - 0.006 * UnitFactor
+            Return dblFactor * ChainValue(3) - 0.006 * dblInch
         End Get
     End Property
 
@@ -183,14 +144,12 @@ Public Class Sprocket
     End Property
 
     <Category("z Hub Data"), Description("Hub and Bore are the hub, bore, keyway and mounting bushing of the sprocket.")> _
-    Public Property Hub_and_Bore() As New HubBore
+    Public Property Hub_and_Bore() As HubBore = NewHub()
 
 #End Region
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "Sprocket"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
     <Browsable(False)> Public Property intNumberofTeeth() As Integer = 20
     <Browsable(False)> Public Property intNumberOfStrands() As Integer = 1
 
@@ -200,41 +159,25 @@ Public Class Sprocket
         End Get
     End Property
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
+    ''' <summary>
+    ''' The hub, the one length a units switch rescales: the chain values come from the table in
+    ''' the new units.
+    ''' </summary>
+    Protected Overrides ReadOnly Property objHub() As HubBore
         Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            Return If(m_Units = ciUnits.Inches, "in", "mm")
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
+            Return Hub_and_Bore
         End Get
     End Property
 
 #End Region
 
     ''' <summary>
-    ''' 1 in inches, 25.4 in millimetres: the chain table is in inches.
-    ''' </summary>
-    Private ReadOnly Property UnitFactor() As Double
-        Get
-            Return If(m_Units = ciUnits.Inches, 1, 25.4)
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Column intColumn of the chain table's row for Chain_Number, in this sprocket's units.
+    ''' Column intColumn of the chain table's row for Chain_Number, in this sprocket's units (the
+    ''' table is in inches).
     ''' </summary>
     Private Function ChainValue(ByVal intColumn As Integer) As Double
         For i As Integer = 0 To dblChain.GetUpperBound(0)
-            If dblChain(i, 0) = Chain_Number Then Return dblChain(i, intColumn) * UnitFactor
+            If dblChain(i, 0) = Chain_Number Then Return dblChain(i, intColumn) * dblInch
         Next
         Return 0
     End Function
@@ -252,7 +195,7 @@ Public Class Sprocket
         Dim P As Double = Chain_Pitch, Dr As Double = Roller_Diameter, N As Integer = intNumberofTeeth
         Dim dblHalf As Double = Math.PI / N
         Dim ay As Double = P / 2 / Math.Sin(dblHalf)
-        Dim R As Double = 0.5025 * Dr + 0.0015 * UnitFactor
+        Dim R As Double = 0.5025 * Dr + 0.0015 * dblInch
         Dim A As Double = (35 + 60 / N) * Math.PI / 180, B As Double = (18 - 56 / N) * Math.PI / 180
         Dim cx As Double = -0.8 * Dr * Math.Cos(A), cy As Double = ay + 0.8 * Dr * Math.Sin(A)
         Dim E As Double = R + 0.8 * Dr
@@ -279,13 +222,7 @@ Public Class Sprocket
         Dim Ro As Double = Diameter_Outside / 2
         Dim t() As Double = ToothForm()
         objPart.PartName = strName
-        With objPart.SketchRevolveBase
-            .SketchCI = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, Ro)
-            .Axis = GearGeometry.RevolveAxis(F)
-            .Name = "Blank"
-            .Depth = F
-        End With
-        objPart.Pattern.Plane = PartFeaturesALL.PlanesCI.Top
+        RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, Ro), F, F)
 
         ' The tip of the right flank: on the tooth's centre line when pointed, otherwise where the
         ' topping curve meets the outside circle on the space's side of its centre.
@@ -301,31 +238,11 @@ Public Class Sprocket
             New Double() {1, t(2), t(3), t(6), t(7), t(8), t(9)},
             New Double() {0, 0, 0, t(8), t(9), t(11), t(12)},
             New Double() {1, t(4), t(5), t(11), t(12), px, py}}
-        objPart.SketchExtrudeTooth = New ExtrudeCI
-        With objPart.SketchExtrudeTooth
-            .SketchCI = GearGeometry.SymmetricSpaceSketch("ToothSpace", colRight)
-            .IsCut = True
-            .Depth1 = F / 2
-            .Depth2 = F / 2
-            .intSideSE = 1
-            .Name = "Tooth"
-            .Offset = GearGeometry.JoinedOffset(myAP, F)
-        End With
-        With objPart.Pattern
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intNumberofTeeth)
-            .RepeatIncrement = 2 * Math.PI / intNumberofTeeth
-            .dblPatternRadius = Diameter_Pitch / 2
-            .Name = "ToothPattern"
-        End With
+        objPart.SketchExtrudeTooth = ToothCut(GearGeometry.SymmetricSpaceSketch("ToothSpace", colRight), F, myAP)
+        CircularPattern(objPart.Pattern, "ToothPattern", intNumberofTeeth, Diameter_Pitch / 2)
 
         Hub_and_Bore.AddToPart(objPart, F)
-        Dim objPitch As New CircleCI
-        objPitch.Diameter = Diameter_Pitch
-        objPitch.Construction = True
-        objPart.AuxiliarySketch.SketchCI.Entities = New Collection From {objPitch}
-        objPart.AuxiliarySketch.SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
-        objPart.AuxiliarySketch.SketchCI.SketchName = "PitchCircle"
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(Diameter_Pitch)
         objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
         Return objPart
     End Function

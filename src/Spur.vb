@@ -8,6 +8,7 @@ Imports System.ComponentModel
 ''' inspection and material data are values the user enters. PartCAD describes the part for CAD.
 ''' </summary>
 Public Class Spur
+    Inherits GearComponent
 
     ''' <summary>
     ''' The kind of gear: external teeth, internal teeth (ring gear) or a straight rack.
@@ -66,7 +67,6 @@ Public Class Spur
         Parabolic
     End Enum
 
-    Private m_Units As ciUnits = ciUnits.Inches
     Private m_GearStandard As GearStandard = GearStandard.AGMA_Full_Depth
 
     ''' <summary>
@@ -74,44 +74,10 @@ Public Class Spur
     ''' default bore of the options in this gear's units.
     ''' </summary>
     Public Sub New()
-        strInternalID = Guid.NewGuid.ToString
         Gear_Standard = GearStandard.AGMA_Full_Depth
-        Hub_and_Bore = New HubBore
-        Hub_and_Bore.LengthUnits = LengthUnits
-        Hub_and_Bore.dblBore = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then
-            Hub_and_Bore.dblBore *= If(inch = 1, 1 / 25.4, 25.4)
-        End If
     End Sub
 
 #Region " Properties - Browsable"
-
-    <Category("a General"), Description("Component Name is the name of this gear, used for its part.")> _
-    Public Property Component_Name() As String
-        Get
-            Return strName
-        End Get
-        Set(ByVal Value As String)
-            strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of this gear. Switching them converts every length so the gear keeps its size.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value <> m_Units Then
-                Dim f As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
-                ScaleLengths(f)
-                Hub_and_Bore.Scale(f)
-                m_Units = Value
-                Hub_and_Bore.LengthUnits = LengthUnits
-                Default1.SwitchPartScale(Me)
-            End If
-        End Set
-    End Property
 
     <Category("a General"), Description("External Internal Rack is the kind of gear: external teeth, internal teeth (ring gear) or a rack.")> _
     Public Property External_Internal_Rack() As ExternalInternalRack = ExternalInternalRack.External
@@ -125,10 +91,7 @@ Public Class Spur
             Return intNumberOfTeeth.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 3 And dbl = Int(dbl) Then intNumberOfTeeth = CInt(dbl)
+            SetCount(Value, intNumberOfTeeth, 3)
         End Set
     End Property
 
@@ -139,9 +102,7 @@ Public Class Spur
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblModule = 25.4 / dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = 25.4 / dbl
         End Set
     End Property
 
@@ -152,9 +113,7 @@ Public Class Spur
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblModule = dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = dbl
         End Set
     End Property
 
@@ -165,9 +124,7 @@ Public Class Spur
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 And dbl < 45 Then dblPressureAngle = dbl
+            If ParseAngle(Value, dbl) And dbl > 0 And dbl < 45 Then dblPressureAngle = dbl
         End Set
     End Property
 
@@ -178,9 +135,7 @@ Public Class Spur
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 0 And dbl < 90 Then dblHelicalAngle = dbl
+            If ParseAngle(Value, dbl) And dbl >= 0 And dbl < 90 Then dblHelicalAngle = dbl
         End Set
     End Property
 
@@ -193,10 +148,7 @@ Public Class Spur
             Return Format(dblFaceWidth, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl > 0 Then dblFaceWidth = dbl
+            SetLength(Value, dblFaceWidth, False)
         End Set
     End Property
 
@@ -206,10 +158,7 @@ Public Class Spur
             Return Format(dblRackLength, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl >= 0 Then dblRackLength = dbl
+            SetLength(Value, dblRackLength, True)
         End Set
     End Property
 
@@ -220,9 +169,7 @@ Public Class Spur
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= -1 And dbl <= 1 Then dblAddendumModification = dbl
+            If ParseNumber(Value, dbl) And dbl >= -1 And dbl <= 1 Then dblAddendumModification = dbl
         End Set
     End Property
 
@@ -232,10 +179,7 @@ Public Class Spur
             Return Format(dblBacklash, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl >= 0 Then dblBacklash = dbl
+            SetLength(Value, dblBacklash, True)
         End Set
     End Property
 
@@ -245,10 +189,7 @@ Public Class Spur
             Return Format(dblToppingAdjustment, strDecimals & LengthUnits)
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-            If blnValue And dbl >= 0 Then dblToppingAdjustment = dbl
+            SetLength(Value, dblToppingAdjustment, True)
         End Set
     End Property
 
@@ -541,7 +482,7 @@ Public Class Spur
     <Category("h Profile Modification"), Description("Shape of the root relief (BPL).")> Public Property Modification_Profile_BPL_Type() As ProfileModification
 
     <Category("z Hub Data"), Description("Hub and Bore of an external gear: hub, bore, keyway and mounting bushing.")> _
-    Public Property Hub_and_Bore() As HubBore
+    Public Property Hub_and_Bore() As HubBore = NewHub()
 
     <Category("z Hub Data"), Description("Bore Type is a plain bore, or an internal spline (Spline Bore) cut into the bore of an external gear.")> _
     Public Property Bore_Type() As BoreType
@@ -569,8 +510,6 @@ Public Class Spur
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "Spur"
-    <Browsable(False)> Public Property strInternalID() As String
     <Browsable(False)> Public Property intNumberOfTeeth() As Integer = 24
     ''' <summary>
     ''' The transverse module in mm, always: 25.4 / diametral pitch.
@@ -602,25 +541,6 @@ Public Class Spur
     ''' </summary>
     <Browsable(False)> Public Property objSplineBore() As SplineInternal
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
-        Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            If m_Units = ciUnits.Inches Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
-        End Get
-    End Property
-
     ''' <summary>
     ''' The pitch diameter in this gear's units: teeth x module; 0 for a rack, so that a pinion's
     ''' centre distance to the rack's pitch line is its own pitch radius.
@@ -647,6 +567,15 @@ Public Class Spur
     Private ReadOnly Property dblNormalModuleLength() As Double
         Get
             Return dblModuleLength * Math.Cos(dblHelicalAngle * Default1.Degree)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The hub, which a units switch rescales with the gear.
+    ''' </summary>
+    Protected Overrides ReadOnly Property objHub() As HubBore
+        Get
+            Return Hub_and_Bore
         End Get
     End Property
 
@@ -679,19 +608,18 @@ Public Class Spur
     ''' </summary>
     Private Sub SetCoefficient(ByVal Value As String, ByRef dblCoefficient As Double, ByVal dblMin As Double, ByVal dblMax As Double, ByVal blnMinIncluded As Boolean)
         Dim dbl As Double
-        Dim blnValue As Boolean
         If m_GearStandard >= GearStandard.Company_Standard_1 Then Exit Sub
-        Default1.ExtractSimpleValue(Value, dbl, 6, blnValue)
-        If blnValue And (dbl > dblMin Or (blnMinIncluded And dbl = dblMin)) And dbl <= dblMax Then
+        If ParseNumber(Value, dbl, 6) And (dbl > dblMin Or (blnMinIncluded And dbl = dblMin)) And dbl <= dblMax Then
             dblCoefficient = dbl
             m_GearStandard = GearStandard.Custom
         End If
     End Sub
 
     ''' <summary>
-    ''' Multiplies every stored length of this gear by f, as a units switch needs.
+    ''' Multiplies every stored length of this gear by f, as a units switch needs (the hub is
+    ''' rescaled with it, see objHub).
     ''' </summary>
-    Private Sub ScaleLengths(ByVal f As Double)
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
         dblFaceWidth *= f : dblRackLength *= f : dblBacklash *= f : dblToppingAdjustment *= f : Hob_Protuberance *= f
         Radial_Runout *= f : Pitch_Variation *= f : Profile *= f : Tooth_Alignment *= f : Total_Composite *= f
         Tooth_to_Tooth_Composite *= f : Tolerance_Tooth_Thickness *= f : Cumulative_Pitch_Deviation_Tolerance *= f
@@ -729,7 +657,6 @@ Public Class Spur
         objPart.Pattern.PatternType = EntitiesCI.PatternType.Circular
         objPart.Pattern.Name = "ToothPattern"
         objPart.Pattern.TeethToPattern = CShort(intNumberOfTeeth)
-        Dim objAux As New SketchCI
 
         If External_Internal_Rack = ExternalInternalRack.Rack Then
             ' The bar lies on the Front plane: its length along sketch Y, its height along sketch
@@ -763,13 +690,14 @@ Public Class Spur
                     .dblHelixDepth = F / 2 / c
                 End With
             Else
-                objPart.SketchExtrudeTooth = ToothExtrude(objSpace, myAP)
+                objPart.SketchExtrudeTooth = ToothCut(objSpace, F, myAP)
             End If
             objPart.Pattern.PatternType = EntitiesCI.PatternType.Linear
             ' CreatePartInCad takes a linear step in inches.
             objPart.Pattern.RepeatIncrement = p / If(inch = 1, 1, 25.4)
             Dim objLine As New LineCI
             objLine.Ys = -L / 2 : objLine.Ye = L / 2 : objLine.Construction = True
+            Dim objAux As New SketchCI
             objAux.SketchName = "PitchLine" : objAux.Plane = PartFeaturesALL.PlanesCI.Front
             objAux.Entities = New Collection From {objLine}
             objPart.AuxiliarySketch.SketchCI = objAux
@@ -780,15 +708,13 @@ Public Class Spur
         Dim blnInternal As Boolean = External_Internal_Rack = ExternalInternalRack.Internal
         Dim dblMinorR As Double = Diameter_Minor / 2
         Dim dblMajorR As Double = Diameter_Major / 2
-        With objPart.SketchRevolveBase
-            If blnInternal Then
-                .SketchCI = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, dblMinorR, dblMajorR + 2 * (a + b))
-            Else
-                .SketchCI = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, dblMajorR)
-            End If
-            .Axis = GearGeometry.RevolveAxis(F / 2 + Hub_and_Bore.dblProjection)
-            .Degrees = 360 : .Name = "Blank" : .Depth = F
-        End With
+        Dim objBlank As SketchCI
+        If blnInternal Then
+            objBlank = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, dblMinorR, dblMajorR + 2 * (a + b))
+        Else
+            objBlank = GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, dblMajorR)
+        End If
+        RevolveBlank(objPart, objBlank, F / 2 + Hub_and_Bore.dblProjection, F)
         ' The space between two teeth, centred on +Y: root to tip for external teeth, tip to root
         ' for internal ones.
         Dim objSpaceSketch As SketchCI = GearGeometry.ToothSpaceSketch(If(blnHelical, "HelicalToothSketch", "Tooth"), R, Diameter_Base / 2, s / 2 / R, dblMinorR, dblMajorR, blnInternal)
@@ -801,7 +727,7 @@ Public Class Spur
                 .Clockwise = blnRightHand : .SketchCI = objSpaceSketch
             End With
         Else
-            objPart.SketchExtrudeTooth = ToothExtrude(objSpaceSketch, myAP)
+            objPart.SketchExtrudeTooth = ToothCut(objSpaceSketch, F, myAP)
         End If
         objPart.Pattern.RepeatIncrement = 2 * Math.PI / intNumberOfTeeth
         objPart.Pattern.dblPatternRadius = R
@@ -810,26 +736,8 @@ Public Class Spur
             Hub_and_Bore.AddToPart(objPart, F)
             objPart.objBore = objSplineBore
         End If
-        Dim objCircle As New CircleCI
-        objCircle.Diameter = dblPitchDiameter : objCircle.Construction = True
-        objAux.SketchName = "PitchCircle" : objAux.Plane = PartFeaturesALL.PlanesCI.Top
-        objAux.Entities = New Collection From {objCircle}
-        objPart.AuxiliarySketch.SketchCI = objAux
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(dblPitchDiameter)
         Return objPart
-    End Function
-
-    ''' <summary>
-    ''' The straight tooth cut: objSketch extruded half the face width each side of its plane.
-    ''' </summary>
-    Private Function ToothExtrude(ByVal objSketch As SketchCI, ByVal myAP As AssyPosition) As ExtrudeCI
-        Dim objTooth As New ExtrudeCI
-        objTooth.SketchCI = objSketch
-        objTooth.IsCut = True
-        objTooth.Depth1 = dblFaceWidth / 2 : objTooth.Depth2 = dblFaceWidth / 2
-        objTooth.intSideSE = 1
-        objTooth.Name = "Tooth"
-        objTooth.Offset = GearGeometry.JoinedOffset(myAP, dblFaceWidth)
-        Return objTooth
     End Function
 
 End Class

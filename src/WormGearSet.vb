@@ -9,6 +9,7 @@ Imports System.Math
 ''' worm (PartCADworm) and the hob cutter of the advanced cavity method (PartCADhobb).
 ''' </summary>
 Public Class WormGearSet
+    Inherits GearComponent
 
     ''' <summary>
     ''' The hand of the worm's thread; the wheel's teeth have the same hand.
@@ -26,53 +27,23 @@ Public Class WormGearSet
         Double_Enveloping
     End Enum
 
-    Private m_Units As ciUnits = ciUnits.Inches
-    Private m_Hub_and_Bore As HubBore
-
     ''' <summary>
-    ''' Makes a 40 tooth, single thread set of 8 diametral pitch and 20 degrees, with a hub whose
-    ''' bore is the options' default bore in the set's units.
+    ''' The wheel's hub, whose bore starts as the options' default bore in the set's units.
     ''' </summary>
-    Public Sub New()
-        m_Hub_and_Bore = New HubBore
-        m_Hub_and_Bore.LengthUnits = LengthUnits
-        Dim dblBore As Double = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then dblBore = If(inch = 1, dblBore / 25.4, dblBore * 25.4)
-        m_Hub_and_Bore.dblBore = dblBore
-    End Sub
+    Private m_Hub_and_Bore As HubBore = NewHub()
 
 #Region " Properties - Browsable"
 
-    <Category("a General"), Description("Component Name is the name of the set and of its parts.")> _
-    Public Property Component_Name() As String
+    ''' <summary>
+    ''' The name of the set and of its parts; an empty name is dropped.
+    ''' </summary>
+    <Description("Component Name is the name of the set and of its parts.")> _
+    Public Overrides Property Component_Name() As String
         Get
             Return strName
         End Get
         Set(ByVal Value As String)
             If Value <> "" Then strName = Value
-        End Set
-    End Property
-
-    <Category("a General"), Description("Units are the length units of the set. Changing them keeps the physical sizes.")> _
-    Public Property Units() As ciUnits
-        Get
-            Return m_Units
-        End Get
-        Set(ByVal Value As ciUnits)
-            If Value = m_Units Then Exit Property
-            Dim f As Double = If(Value = ciUnits.Millimeters, 25.4, 1 / 25.4)
-            dblAxialModule *= f
-            dblWormPitchDiameter *= f
-            dblFaceWidth *= f
-            dblWormLength *= f
-            dblBacklashGear *= f
-            dblBacklashWorm *= f
-            dblCrowningDrop *= f
-            dblAdvancedTweek *= f
-            m_Hub_and_Bore.Scale(f)
-            m_Units = Value
-            m_Hub_and_Bore.LengthUnits = LengthUnits
-            Default1.SwitchPartScale(Me)
         End Set
     End Property
 
@@ -91,10 +62,7 @@ Public Class WormGearSet
             Return intNumberOfTeeth.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 10 And dbl <= 1000 And dbl = Int(dbl) Then intNumberOfTeeth = CInt(dbl)
+            SetCount(Value, intNumberOfTeeth, 10, 1000)
         End Set
     End Property
 
@@ -104,23 +72,18 @@ Public Class WormGearSet
             Return intThreads.ToString
         End Get
         Set(ByVal Value As String)
-            Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl >= 1 And dbl <= 12 And dbl = Int(dbl) Then intThreads = CInt(dbl)
+            SetCount(Value, intThreads, 1, 12)
         End Set
     End Property
 
     <Category("b Pitch"), Description("Diametral Pitch is the axial diametral pitch (teeth per inch of wheel pitch diameter). It and Module are one value.")> _
     Public Property Diametral_Pitch() As String
         Get
-            Return Format(If(inch = 1, 1, 25.4) / dblAxialModule, "0.0000")
+            Return Format(dblInch / dblAxialModule, "0.0000")
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblAxialModule = If(inch = 1, 1, 25.4) / dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblAxialModule = dblInch / dbl
         End Set
     End Property
 
@@ -131,9 +94,7 @@ Public Class WormGearSet
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 Then dblAxialModule = dbl / If(inch = 1, 25.4, 1)
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblAxialModule = dbl / If(inch = 1, 25.4, 1)
         End Set
     End Property
 
@@ -144,9 +105,7 @@ Public Class WormGearSet
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            Dim blnValue As Boolean
-            Default1.ExtractDegreeValue(Value, dbl, 4, blnValue)
-            If blnValue And dbl > 0 And dbl < 45 Then dblPressureAngle = dbl
+            If ParseAngle(Value, dbl) And dbl > 0 And dbl < 45 Then dblPressureAngle = dbl
         End Set
     End Property
 
@@ -264,7 +223,7 @@ Public Class WormGearSet
     <Category("f Calculated"), Description("Diametral Pitch Normal is the axial diametral pitch divided by the cosine of the lead angle.")> _
     Public ReadOnly Property Diametral_Pitch_Normal() As Double
         Get
-            Return If(inch = 1, 1, 25.4) / dblAxialModule / Cos(dblLeadAngle * PI / 180)
+            Return dblInch / dblAxialModule / Cos(dblLeadAngle * PI / 180)
         End Get
     End Property
 
@@ -411,8 +370,6 @@ Public Class WormGearSet
 
 #Region "Properties Hidden"
 
-    <Browsable(False)> Public Property strName() As String = "WormGearSet"
-    <Browsable(False)> Public Property strInternalID() As String = Guid.NewGuid.ToString
     <Browsable(False)> Public Property intNumberOfTeeth() As Integer = 40
     <Browsable(False)> Public Property intThreads() As Integer = 1
     ''' <summary>
@@ -436,21 +393,12 @@ Public Class WormGearSet
     ''' </summary>
     <Browsable(False)> Public Property dblAdvancedTweek() As Double = 0.002
 
-    <Browsable(False)> Public ReadOnly Property inch() As Integer
+    ''' <summary>
+    ''' The wheel's hub, which a units switch rescales with the set.
+    ''' </summary>
+    Protected Overrides ReadOnly Property objHub() As HubBore
         Get
-            Return CInt(m_Units)
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property LengthUnits() As String
-        Get
-            Return If(m_Units = ciUnits.Inches, "in", "mm")
-        End Get
-    End Property
-
-    <Browsable(False)> Public ReadOnly Property strDecimals() As String
-        Get
-            Return Default1.objOptions.strDecimals
+            Return m_Hub_and_Bore
         End Get
     End Property
 
@@ -528,6 +476,20 @@ Public Class WormGearSet
 
 #End Region
 
+    ''' <summary>
+    ''' Multiplies the set's stored lengths by f when its units switch.
+    ''' </summary>
+    Protected Overrides Sub ScaleLengths(ByVal f As Double)
+        dblAxialModule *= f
+        dblWormPitchDiameter *= f
+        dblFaceWidth *= f
+        dblWormLength *= f
+        dblBacklashGear *= f
+        dblBacklashWorm *= f
+        dblCrowningDrop *= f
+        dblAdvancedTweek *= f
+    End Sub
+
 #Region "Parts"
 
     ''' <summary>
@@ -551,7 +513,7 @@ Public Class WormGearSet
         ' The wheel's tooth space at its pitch circle in the mid plane.
         Dim dblSpace As Double = PI * dblAxialModule - Tooth_Thickness_Gear
         objPart.PartName = strName
-        AddBlank(objPart, F, GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, dblTip))
+        RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, dblTip), F, F)
         objPart.WormWheelCutMethod = Wheel_Cut_Method
         Select Case Wheel_Cut_Method
             Case PartFeaturesALL.WormWheelCutType.Loft
@@ -597,24 +559,9 @@ Public Class WormGearSet
                     .Reversed = .Clockwise
                 End With
         End Select
-        With objPart.Pattern
-            .Name = "ToothPattern"
-            .Plane = PartFeaturesALL.PlanesCI.Top
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intNumberOfTeeth)
-            .RepeatIncrement = 2 * PI / intNumberOfTeeth
-            .dblPatternRadius = R
-        End With
+        CircularPattern(objPart.Pattern, "ToothPattern", intNumberOfTeeth, R)
         m_Hub_and_Bore.AddToPart(objPart, F)
-        With objPart.AuxiliarySketch.SketchCI
-            .SketchName = "PitchCircle"
-            .Plane = PartFeaturesALL.PlanesCI.Top
-            .Entities = New Collection
-            Dim objCircle As New CircleCI
-            objCircle.Diameter = dblPitchDiameter
-            objCircle.Construction = True
-            .Entities.Add(objCircle)
-        End With
+        objPart.AuxiliarySketch.SketchCI = PitchCircleSketch(dblPitchDiameter)
         objPart.colJoinedObjects = GearGeometry.JoinedPositions(myAP)
         Return objPart
     End Function
@@ -630,7 +577,7 @@ Public Class WormGearSet
         Dim L As Double = dblWormLength
         objPart.PartName = strName & "_Worm"
         If Worm_Type = WormType.Cylindrical Then
-            AddBlank(objPart, L, GearGeometry.RevolveSketch("Blank", -L / 2, L / 2, 0, dblWormOD / 2))
+            RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -L / 2, L / 2, 0, dblWormOD / 2), L, L)
             AddThreadHelix(objPart, dblWormOD / 2 + dblClearance, PI * dblAxialModule - Tooth_Thickness_Worm)
         Else
             AddDoubleEnvelopingWorm(objPart)
@@ -649,7 +596,7 @@ Public Class WormGearSet
         Dim L As Double = dblWormLength
         Dim dblTip As Double = dblWormOD / 2 + dblClearance
         objPart.PartName = "Cutter"
-        AddBlank(objPart, L, GearGeometry.RevolveSketch("Blank", -L / 2, L / 2, 0, dblTip))
+        RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -L / 2, L / 2, 0, dblTip), L, L)
         AddThreadHelix(objPart, dblTip + dblClearance, PI * dblAxialModule - Tooth_Thickness_Worm - dblAdvancedTweek)
         AddThreadPattern(objPart)
         Return objPart
@@ -658,19 +605,6 @@ Public Class WormGearSet
 #End Region
 
 #Region "Part pieces"
-
-    ''' <summary>
-    ''' Sets the part's base revolve to objSketch about the sketch Y axis.
-    ''' </summary>
-    Private Sub AddBlank(ByVal objPart As PartFeaturesALL, ByVal dblWidth As Double, ByVal objSketch As SketchCI)
-        With objPart.SketchRevolveBase
-            .SketchCI = objSketch
-            .Axis = GearGeometry.RevolveAxis(dblWidth)
-            .Degrees = 360
-            .Name = "Blank"
-            .Depth = dblWidth
-        End With
-    End Sub
 
     ''' <summary>
     ''' The closed trapezoid of a thread space: dblSpace wide at radius dblPitch, its flanks at the
@@ -734,7 +668,7 @@ Public Class WormGearSet
         objSketch.Entities.Add(objArc)
         objSketch.Entities.Add(NewLine(x, h, 0, h))
         objSketch.Entities.Add(NewLine(0, h, 0, -h))
-        AddBlank(objPart, 2 * h, objSketch)
+        RevolveBlank(objPart, objSketch, 2 * h, 2 * h)
 
         ' The corners of the thread space at the throat (the wheel tooth's section in the mid
         ' plane): root and beyond the outside, each side. Each corner is carried by the mesh: the
@@ -785,14 +719,7 @@ Public Class WormGearSet
     ''' The circular pattern of the thread cut about the worm axis, one a start.
     ''' </summary>
     Private Sub AddThreadPattern(ByVal objPart As PartFeaturesALL)
-        With objPart.Pattern
-            .Name = "ThreadPattern"
-            .Plane = PartFeaturesALL.PlanesCI.Top
-            .PatternType = EntitiesCI.PatternType.Circular
-            .TeethToPattern = CShort(intThreads)
-            .RepeatIncrement = 2 * PI / intThreads
-            .dblPatternRadius = dblWormPitchDiameter / 2
-        End With
+        CircularPattern(objPart.Pattern, "ThreadPattern", intThreads, dblWormPitchDiameter / 2)
     End Sub
 
     Private Function NewLine(ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double) As LineCI
@@ -803,23 +730,11 @@ Public Class WormGearSet
     End Function
 
     ''' <summary>
-    ''' Parses a length in the set's units into dblValue; above 0, or 0 and above when blnZero.
-    ''' </summary>
-    Private Sub SetLength(ByVal Value As String, ByRef dblValue As Double, ByVal blnZero As Boolean)
-        Dim dbl As Double
-        Dim blnValue As Boolean
-        Default1.ExtractLinearValue(Value, dbl, 4, LengthUnits, blnValue)
-        If blnValue And (dbl > 0 Or (blnZero And dbl = 0)) Then dblValue = dbl
-    End Sub
-
-    ''' <summary>
     ''' Parses an addendum modification coefficient (-1 to 1) into dblValue.
     ''' </summary>
     Private Sub SetCoefficient(ByVal Value As String, ByRef dblValue As Double)
         Dim dbl As Double
-        Dim blnValue As Boolean
-        Default1.ExtractSimpleValue(Value, dbl, 4, blnValue)
-        If blnValue And dbl >= -1 And dbl <= 1 Then dblValue = dbl
+        If ParseNumber(Value, dbl) And dbl >= -1 And dbl <= 1 Then dblValue = dbl
     End Sub
 
 #End Region
