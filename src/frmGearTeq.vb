@@ -237,28 +237,29 @@ Public Class frmGearTeq
         Next
         Dim objCadApp As Object = GetCAD()
         Dim objFirst As Object = CType(objAssemblyGearTeq.colAssyPositions(1), AssyPosition).objComponent
-        Dim objAssy As Object = StartNewAssembly(objCadApp, objFirst.LengthUnits.ToString)
-        If objAssy Is Nothing Then Return False
+        ' The mate routines find the assembly in objCadAssy.
+        objCadAssy = StartNewAssembly(objCadApp, objFirst.LengthUnits.ToString)
+        If objCadAssy Is Nothing Then Return False
         Dim objBevel1 As Bevel = Nothing, objBevel2 As Bevel = Nothing
         GetBevelGearSet(objBevel1, objBevel2)
         For Each Pos As AssyPosition In colFiles.Keys
             Dim objComponent As Object = Pos.objComponent
             For Each strPart As String In colFiles(Pos)
                 If TypeOf objComponent Is PlanetCarrier Then
-                    AddCarrierPlate(objCadApp, objAssy, Pos, objComponent, 1, 1, strPart)
+                    AddCarrierPlate(objCadApp, objCadAssy, Pos, objComponent, 1, 1, strPart)
                 ElseIf objComponent Is objBevel1 Or objComponent Is objBevel2 Then
                     ' The pair's shafts meet at the pitch angles' sum; the child turns by it.
-                    Dim sngShaft As Single = If(objComponent Is objBevel1, CSng((objBevel1.dblPitchAngle + objBevel2.dblPitchAngle) * Degree), 0)
-                    AddToAssemblyBevelSE(objCadApp, objAssy, strPart, "Default", Pos.dblX, Pos.dblY, Pos.dblZ, 0, sngShaft, 0, "Z"c)
+                    Dim sngShaft As Single = If(objComponent Is objBevel1, CSng(objBevel1.dblPitchAngle + objBevel2.dblPitchAngle), 0)
+                    AddToAssemblyBevelSE(objCadApp, objCadAssy, strPart, "Default", Pos.dblX, Pos.dblY, Pos.dblZ, 0, sngShaft, 0, "Z"c)
                 Else
-                    AddToAssemblyComponentSE(objCadApp, objAssy, strPart, "Default", Pos.dblX, Pos.dblY, Pos.dblZ, 0, 0, 0, 0, "Z"c)
+                    AddToAssemblyComponentSE(objCadApp, objCadAssy, strPart, "Default", Pos.dblX, Pos.dblY, Pos.dblZ, 0, 0, 0, 0, "Z"c)
                 End If
             Next
         Next
         For Each Pos As AssyPosition In colFiles.Keys
-            RelatePosition(objAssy, Pos, colFiles)
+            RelatePosition(objCadAssy, Pos, colFiles)
         Next
-        Return SaveCadAssembly(objAssy, IO.Path.Combine(strFolder, IO.Path.GetFileNameWithoutExtension(strFile)))
+        Return SaveCadAssembly(objCadAssy, IO.Path.Combine(strFolder, IO.Path.GetFileNameWithoutExtension(strFile)))
     End Function
 
     ''' <summary>
@@ -270,7 +271,8 @@ Public Class frmGearTeq
         Dim strName As String = IO.Path.GetFileName(colFiles(Pos)(0))
         If TypeOf objComponent Is WormGearSet Then
             Dim objSet As WormGearSet = objComponent
-            AddCadHelicalToWormMates(objAssy, objSet.intNumberOfTeeth, objSet.intThreads, objSet.dblCenterDistance * CadScale(objSet, CadUnits.ciM), 0, strName, 1, IO.Path.GetFileName(colFiles(Pos)(1)), 1, "", "", False)
+            ' This routine matches the parts by file name without the extension.
+            AddCadHelicalToWormMates(objAssy, objSet.intNumberOfTeeth, objSet.intThreads, objSet.dblCenterDistance * CadScale(objSet, CadUnits.ciM), 0, IO.Path.GetFileNameWithoutExtension(strName), 1, IO.Path.GetFileNameWithoutExtension(colFiles(Pos)(1)), 1, "", "", False)
         ElseIf TypeOf objComponent Is ACMEScrewThreadSet Then
             AddCadAcmeNutMates(objAssy, objComponent, IO.Path.GetFileName(colFiles(Pos)(1)), strName)
         End If

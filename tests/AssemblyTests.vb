@@ -29,6 +29,20 @@ Public Class AssemblyTests
         Assert.Equal({"Feature: Pattern ToothPattern count=48", "Feature: Pattern ToothPattern count=24"}, CadSession.Lines(IO.File.ReadAllLines(IO.Path.Combine(CadSession.strFolder, "Spur2.par")), "Feature: Pattern"))
     End Sub
 
+    <Fact> Public Sub EveryKindOfComponentIsPlacedAndRelated()
+        Dim strFile As String = CadSession.Begin("All.asm")
+        For Each objComponent As Object In {New Spur, New Bevel, New Bevel, New WormGearSet, New Sprocket, New BeltPulley, New GearBelt, New SplineExternal, New SplineInternal, New PlanetCarrier, New ACMEScrewThreadSet}
+            Startup.objGearTeq.AddComponent(objComponent)
+        Next
+        Using objAnswer As New DialogAnswer
+            Assert.True(Startup.objGearTeq.CreateAssembly(strFile))
+        End Using
+        Dim strListing() As String = IO.File.ReadAllLines(strFile)
+        ' The worm gear set and the ACME set place two parts each.
+        Assert.Equal(13, CadSession.Lines(strListing, "Occurrence:").Count)
+        Assert.Contains("Relation: Planar", strListing)
+    End Sub
+
     <Fact> Public Sub AssemblyNeedsItsTemplate()
         Dim strFile As String = CadSession.Begin("NoTemplate.asm")
         Startup.objGearTeq.AddComponent(New Spur)
