@@ -141,7 +141,7 @@ Partial Module CadRoutines
 		Dim splinetype(7) As SolidEdgeConstants.KeyPointType
 		Dim curveout(7) As Array
 		Dim pointsData(7) As Object
-		Dim curves(7) As Array
+		Dim curves(7) As SolidEdgePart.KeyPointCurve
 		Dim knotpointcurve As SolidEdgePart.KeyPointCurve
 		Dim knotpointcurves As SolidEdgePart.KeyPointCurves
 		Dim solidEdgeGeom As SolidEdgePart.Constructions
@@ -213,10 +213,10 @@ Partial Module CadRoutines
 
 		Try
 			' Attaches to the Solid Edge instance that is already running, rather than starting a
-			' new one.
+			' new one; failing that, to the one this program works with.
 			Application = GetObject(, "SolidEdge.Application")
 		Catch
-			Err.Clear()
+			Application = GetCAD()
 		End Try
 
 		objPlaneSE = Application.ActiveDocument

@@ -94,12 +94,11 @@ Partial Module CadRoutines
 
         Next
 
-        'Get the parts within the occurrence
-
-        objPart11 = objPartOcc11.OccurrenceDocument
-        objPart12 = objPartOcc12.OccurrenceDocument
         ' The relation and face lookups run only when both requested instances were matched.
         If blnFoundFile1 = True And blnFoundFile2 = True Then
+            'Get the parts within the occurrence
+            objPart11 = objPartOcc11.OccurrenceDocument
+            objPart12 = objPartOcc12.OccurrenceDocument
 
             ' The third reference plane of each part document, brought into assembly context
             ' through its occurrence so one relation can join the two parts.
@@ -252,12 +251,11 @@ Partial Module CadRoutines
 
         Next
 
-        'Get the parts within the occurrence
-
-        objPart11 = objPartOcc11.OccurrenceDocument
-        objPart12 = objPartOcc12.OccurrenceDocument
         ' The relation and face lookups run only when both requested instances were matched.
         If blnFoundFile1 = True And blnFoundFile2 = True Then
+            'Get the parts within the occurrence
+            objPart11 = objPartOcc11.OccurrenceDocument
+            objPart12 = objPartOcc12.OccurrenceDocument
 
             ' Third reference plane of each part, referenced through its occurrence.
             objRef60 = objCadAssembly.CreateReference(objPartOcc11, objPart11.RefPlanes.Item(3))
@@ -320,7 +318,7 @@ Partial Module CadRoutines
     End Sub
     ''' <summary>
     ''' Adds a rotary-rotary gear relation between the cylindrical faces of two occurrences chosen
-    ''' by name. Instance numbers, distances and rotation are not read.
+    ''' by part file name and instance number. Distances and rotation are not read.
     ''' </summary>
     Public Sub AddCadGearMates(ByVal objAssy As Object, ByVal dblTeeth1 As Double, ByVal dblTeeth2 As Double,
                             ByVal XDistanceMeters As Double, ByVal YDistanceMeters As Double,
@@ -348,13 +346,12 @@ Partial Module CadRoutines
         ' Occurrences are one-based, hence 1 To Count.
         For i As Short = 1 To intOccurs
             partTest = asm.Occurrences.Item(i)
-            ' Substring match on the occurrence name. A later match overwrites an earlier one, so
-            ' the last matching occurrence wins. One occurrence can also fill both part1 and part2
-            ' if its name contains both strings.
-            If InStr(partTest.Name, strPart1) <> 0 Then
+            ' An occurrence is named by its file and instance, such as "Gear.par:2", so two
+            ' instances of one part file are told apart.
+            If partTest.Name = strPart1 & ":" & intInstance1 Then
                 part1 = asm.Occurrences.Item(i)
             End If
-            If InStr(partTest.Name, strPart2) <> 0 Then
+            If partTest.Name = strPart2 & ":" & intInstance2 Then
                 part2 = asm.Occurrences.Item(i)
             End If
         Next i
@@ -374,12 +371,13 @@ Partial Module CadRoutines
         ref1 = asm.CreateReference(part1, cylinderPart1)
 
         cylinderPart2 = DirectCast(part2.OccurrenceDocument.Models.Item(1).Body.Faces(SolidEdgeConstants.FeatureTopologyQueryTypeConstants.igQueryCylinder).Item(1), SolidEdgeGeometry.Face)
-        ' The two teeth counts are passed as the two values of a number-of-turns gear ratio. For
-        ' example, 20 and 40 give a 1:2 ratio, with False as the last AddGear argument.
+        ' The two teeth counts give the two values of a number-of-turns gear ratio, each gear
+        ' turning the other's teeth count: 20 and 40 teeth turn 40:20, with False as the last
+        ' AddGear argument.
         ref2 = asm.CreateReference(part2, cylinderPart2)
 
         ' Add an axis gear relation in the assembly.
-        relation = asm.Relations3d.AddGear(ref1, ref2, SolidEdgeAssembly.Relation3dGearTypeConstants.igRelation3dGearTypeRotaryRotary, SolidEdgeAssembly.Relation3dGearRatioTypeConstants.igRelation3dGearRatioTypeNumberOfTurns, dblTeeth1, dblTeeth2, False)
+        relation = asm.Relations3d.AddGear(ref1, ref2, SolidEdgeAssembly.Relation3dGearTypeConstants.igRelation3dGearTypeRotaryRotary, SolidEdgeAssembly.Relation3dGearRatioTypeConstants.igRelation3dGearRatioTypeNumberOfTurns, dblTeeth2, dblTeeth1, False)
         Return
 
     End Sub

@@ -370,10 +370,10 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString + "Diametral Pitch Stub", "", SplineExternal_Gear.Pitch_Diametral_Stub, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pitch Circular", "", SplineExternal_Gear.Pitch_Circular.ToString, 0, Action)
             ' Spline Pitch combines the diametral and stub pitches into one "DP/stub" text. Each
-            ' value is formatted to strDecimals and passed through Val, so trailing zeros drop.
+            ' value is formatted to strDecimals and passed through CDbl, so trailing zeros drop.
             ' With a pattern such as "0.000", the values 12 and 24 give "12/24", not
             ' "12.000/24.000".
-            SetCustomInfo(objCadPart, PreString + "Spline Pitch", "", Val(Format(SplineExternal_Gear.dblDiametralPitch, SplineExternal_Gear.strDecimals)).ToString + "/" + Val(Format(SplineExternal_Gear.dblStubPitch, SplineExternal_Gear.strDecimals)).ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString + "Spline Pitch", "", CDbl(Format(SplineExternal_Gear.dblDiametralPitch, SplineExternal_Gear.strDecimals)).ToString + "/" + CDbl(Format(SplineExternal_Gear.dblStubPitch, SplineExternal_Gear.strDecimals)).ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Module", "", SplineExternal_Gear.Modular.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Number of Teeth", "", SplineExternal_Gear.intNumberOfTeeth.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pressure Angle", "", SplineExternal_Gear.Pressure_Angle.ToString, 0, Action)

@@ -60,6 +60,8 @@ Partial Module CadRoutines
         ' Revolves below run only once objSketchAxis is set. While it stays Nothing, the hub, bore
         ' and bushing revolves are skipped, and joined bases are extruded instead.
         objSketchAxis = Nothing
+        ' The part's first protrusion makes its base model.
+        objBaseModel = Nothing
         objCAD = GetCAD()
 
         Select Case intWorm
@@ -319,7 +321,7 @@ Partial Module CadRoutines
 
             mySketches = DrawSketch(Part, sk.SketchCI.Entities, sk.SketchCI.Plane, objToothPlane, objListPlane, sk.SketchCI.SketchName, P0, dblScale, 0, False)
             If mySketches IsNot Nothing Then
-                tempT = CreateHelix(Part, mySketches, objListPlane, sk.dblHelixDiameter, 0, sk.intWormThreads, sk.StartPlane, sk.dblPlaneOffset * 2, 7, sk.HelixPlaneName, sk.dblWormLead, sk.Reversed, sk.Reversed, sk.FlipPlaneDirection, sk.SketchName, sk.HelixName, Nothing, dblScale, 1)
+                tempT = CreateHelix(Part, mySketches, objListPlane, sk.dblHelixDiameter, 0, sk.intWormThreads, sk.StartPlane, sk.dblPlaneOffset * 2, 7, sk.HelixPlaneName, sk.dblWormLead, sk.Reversed, sk.Clockwise, sk.FlipPlaneDirection, sk.SketchName, sk.HelixName, Nothing, dblScale, 1)
             End If
             sk = Nothing
         End If
@@ -343,9 +345,8 @@ Partial Module CadRoutines
                     End Try
                 ElseIf winParts.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
                     Try
-                        ' The linear step is multiplied by 0.0254 and not by dblScale, so it is
-                        ' taken as inches: 0.5 becomes 0.0127.
-                        objCutModel = PatternLinearCI(objCAD, Part, tempT(1).Name, tempT, "", objTopPlane, winParts.Pattern.TeethToPattern, winParts.Pattern.RepeatIncrement * 0.0254, winParts.Pattern.Name)
+                        ' The linear step is in the part's length units, scaled like the sketches.
+                        objCutModel = PatternLinearCI(objCAD, Part, tempT(1).Name, tempT, "", objTopPlane, winParts.Pattern.TeethToPattern, winParts.Pattern.RepeatIncrement * dblScale, winParts.Pattern.Name)
                     Catch ex As Exception
                         MessageBox.Show("The linear pattern could not be created.", "GearTeqSE", MessageBoxButtons.OK)
                     End Try
@@ -424,12 +425,13 @@ Partial Module CadRoutines
 
                 Dim objToothPlane As Object = Nothing
 
+                tempT.Clear()
                 If winTemp.SketchExtrudeTooth IsNot Nothing Then
                     ' A zero offset sketches the joined tooth on its own plane. Otherwise a plane
                     ' named "OffsetPlane" plus the part name is placed at the scaled offset, and
                     ' the sign of the offset picks the side.
                     If winTemp.SketchExtrudeTooth.Offset = 0 Then
-                        mySketches = DrawSketch(Part, winTemp.SketchExtrudeTooth.SketchCI.Entities, winTemp.SketchExtrudeTooth.SketchCI.Plane, Nothing, objSketchAxis, winParts.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
+                        mySketches = DrawSketch(Part, winTemp.SketchExtrudeTooth.SketchCI.Entities, winTemp.SketchExtrudeTooth.SketchCI.Plane, Nothing, objSketchAxis, winTemp.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     Else
 
                         Dim objToothPlane1 As String = strPlane(Part, winTemp.SketchExtrudeTooth.SketchCI.Plane.GetHashCode)
@@ -439,7 +441,6 @@ Partial Module CadRoutines
                         mySketches = DrawSketch(Part, winTemp.SketchExtrudeTooth.SketchCI.Entities, PartFeaturesALL.PlanesCI.Origin, objToothPlane, objSketchAxis, winTemp.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     End If
 
-                    tempT.Clear()
                     ' The joined tooth is always a cut, and it becomes the sole seed for that
                     ' component's pattern.
                     tempT.Add(ExtrudeSketchCI(Part, mySketches, True, False, winTemp.SketchExtrudeTooth.Depth1, winTemp.SketchExtrudeTooth.Depth2, dblScale, winTemp.SketchExtrudeTooth.Name, 1))
@@ -452,23 +453,24 @@ Partial Module CadRoutines
                             objJoinedCutModel = PatternCircularCI(objCAD, Part, tempT(1).Name, tempT, objTopPlane.Name, objTopPlane, winTemp.Pattern.TeethToPattern, winTemp.Pattern.RepeatIncrement, winTemp.Pattern.Name, True, winTemp.Pattern.dblPatternRadius * dblScale)
                         Catch ex As Exception
                         End Try
-                    ElseIf winParts.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
-                        objJoinedCutModel = PatternLinearCI(objCAD, Part, tempT(1).Name, tempT, objTopPlane.Name, objTopPlane, winTemp.Pattern.TeethToPattern, winTemp.Pattern.RepeatIncrement * 0.0254, winTemp.Pattern.Name)
+                    ElseIf winTemp.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
+                        objJoinedCutModel = PatternLinearCI(objCAD, Part, tempT(1).Name, tempT, objTopPlane.Name, objTopPlane, winTemp.Pattern.TeethToPattern, winTemp.Pattern.RepeatIncrement * dblScale, winTemp.Pattern.Name)
                     End If
                 End If
                 'if any joined part has offset add together, any joined part Pulley style add together.
-                If myAP.intMateType = MateType.Joined_Part_Side_1 Then
+                If winTemp.SketchExtrudeTooth IsNot Nothing AndAlso myAP.intMateType = MateType.Joined_Part_Side_1 Then
                     ' The hub length is the absolute offset plus half the face width: an offset of
                     ' -1.25 with a face width of 1.0 gives 1.75.
                     dblHubLength_1 = Math.Abs(winTemp.SketchExtrudeTooth.Offset) + objShaft.dblFaceWidth / 2
-                ElseIf myAP.intMateType = MateType.Joined_Part_Side_2 Then
+                ElseIf winTemp.SketchExtrudeTooth IsNot Nothing AndAlso myAP.intMateType = MateType.Joined_Part_Side_2 Then
                     dblHubLength_2 = Math.Abs(winTemp.SketchExtrudeTooth.Offset) + objShaft.dblFaceWidth / 2
                 End If
 
                 If winTemp.AuxiliarySketch.SketchCI.Entities IsNot Nothing Then
                     ' The auxiliary sketch goes on the offset plane when one was made. When the
-                    ' offset is zero, objToothPlane is Nothing.
-                    mySketches = DrawSketch(Part, winTemp.AuxiliarySketch.SketchCI.Entities, 0, objToothPlane, Nothing, winTemp.AuxiliarySketch.SketchCI.SketchName, Nothing, dblScale, 0, False)
+                    ' offset is zero or the part has no extruded tooth, objToothPlane is Nothing
+                    ' and the sketch goes on its own plane.
+                    mySketches = DrawSketch(Part, winTemp.AuxiliarySketch.SketchCI.Entities, If(objToothPlane Is Nothing, winTemp.AuxiliarySketch.SketchCI.Plane, 0), objToothPlane, Nothing, winTemp.AuxiliarySketch.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     DeactivateSketch(Part)
                 End If
                 ProcessCustomProperty(objShaft, Part, "", "", "NEW")

@@ -334,7 +334,7 @@ Partial Module CadRoutines
                                     If arrInt(c) > 0 Then
                                         objKeypoint = objRelations.AddKeypoint(arrObj(c - 1), 1, arrObj(c), 1, Type.Missing)
                                     Else
-                                        objKeypoint = objRelations.AddKeypoint(arrObj(c - 1), 2, arrObj(c), 1, Type.Missing)
+                                        objKeypoint = objRelations.AddKeypoint(arrObj(c - 1), 1, arrObj(c), 2, Type.Missing)
                                     End If
                                 Catch ex3 As Exception
 
@@ -406,9 +406,12 @@ Partial Module CadRoutines
                     End Select
             End Select
         Next
-        ' This closes the profile by joining the element in the last slot back to the element in
-        ' slot 1.
-        c = arrET.Length - 1
+        ' This closes the profile by joining the last line, arc or spline placed back to the
+        ' element in slot 1. Circles are not part of the chain.
+        c = b
+        Do While c > 1 AndAlso TypeOf arrObj(c) Is SolidEdgeFrameworkSupport.Circle2d
+            c = c - 1
+        Loop
         Select Case arrET(c)
             Case SElineType.Arc
                 Select Case arrET(1)
@@ -418,13 +421,13 @@ Partial Module CadRoutines
                             ' Direction and the first element's Direction.
                             If arrInt(c) > 0 Then
                                 If arrInt(1) > 0 Then
-                                    objKeypoint = objRelations.AddKeypoint(arrObj(1), 2, arrObj(c), 1, Type.Missing)
+                                    objKeypoint = objRelations.AddKeypoint(arrObj(1), 1, arrObj(c), 2, Type.Missing)
                                 Else
                                     objKeypoint = objRelations.AddKeypoint(arrObj(1), 2, arrObj(c), 2, Type.Missing)
                                 End If
                             Else
                                 If arrInt(1) > 0 Then
-                                    objKeypoint = objRelations.AddKeypoint(arrObj(1), 1, arrObj(c), 2, Type.Missing)
+                                    objKeypoint = objRelations.AddKeypoint(arrObj(1), 1, arrObj(c), 1, Type.Missing)
                                 Else
                                     objKeypoint = objRelations.AddKeypoint(arrObj(1), 2, arrObj(c), 1, Type.Missing)
                                 End If
@@ -436,9 +439,9 @@ Partial Module CadRoutines
                     Case SElineType.Line
                         Try
                             If arrInt(c) > 0 Then
-                                objKeypoint = objRelations.AddKeypoint(arrObj(1), 1, arrObj(c), 1, Type.Missing)
+                                objKeypoint = objRelations.AddKeypoint(arrObj(1), 0, arrObj(c), 2, Type.Missing)
                             Else
-                                objKeypoint = objRelations.AddKeypoint(arrObj(1), 1, arrObj(c), 1, Type.Missing)
+                                objKeypoint = objRelations.AddKeypoint(arrObj(1), 0, arrObj(c), 1, Type.Missing)
                             End If
                         Catch ex As Exception
 

@@ -188,8 +188,9 @@ Partial Module CadRoutines
 
     End Function
     ''' <summary>
-    ''' Ends the sketch, then cuts from objBaseModel or adds a symmetric protrusion. API errors in
-    ''' the cut are swallowed, leaving Nothing.
+    ''' Ends the sketch, then cuts from objBaseModel or adds a symmetric protrusion to it (the first
+    ''' protrusion makes objBaseModel and returns it). API errors in the cut are swallowed, leaving
+    ''' Nothing.
     ''' </summary>
     Private Function ExtrudeSketchCI(
                                         ByVal objPart As Object,
@@ -238,25 +239,20 @@ Partial Module CadRoutines
                 End If
             Else
                 Dim dblDept As Double = (dblDepth1 + dblDepth2) * mUnits + 0.000001
+                ' The first protrusion makes the base model; later ones are added to it.
                 If objBaseModel Is Nothing Then
                     Dim tempDocument1 As PartDocument = objPart
                     Dim oProfiles(1) As Object
                     oProfiles(0) = objSketch
-                    oExtrude = tempDocument1.Models.AddFiniteExtrudedProtrusion(
+                    objBaseModel = tempDocument1.Models.AddFiniteExtrudedProtrusion(
                                  1,
                                  oProfiles,
                                  FeaturePropertyConstants.igSymmetric,
                                  dblDept)
                 Else
-                    Dim tempDocument2 As PartDocument = objPart
-                    Dim oProfiles(1) As Object
-                    oProfiles(0) = objSketch
-                    oExtrude = tempDocument2.Models.AddFiniteExtrudedProtrusion(
-                                 1,
-                                 oProfiles,
-                                 FeaturePropertyConstants.igSymmetric,
-                                 dblDept)
+                    objBaseModel.ExtrudedProtrusions.AddFinite(objProfile, intSESide, FeaturePropertyConstants.igSymmetric, dblDept)
                 End If
+                oExtrude = objBaseModel
             End If
             ' The name and hiding apply only to a created feature, so a failed cut leaves the
             ' profile visible.

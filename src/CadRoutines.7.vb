@@ -153,9 +153,9 @@ Partial Module CadRoutines
             End If
             dontwrite = False
 
-            ' Holds the raw input y of the last kept point at index Int(Num_Pts / 2). For example,
-            ' that is index 4 when Num_Pts = 9.
-            If i = Int(Num_Pts / 2) Then firstY = Y3
+            ' Holds the sketch y of the point at index Int(Num_Pts / 2), in the same units as Y2.
+            ' For example, that is index 4 when Num_Pts = 9.
+            If i = Int(Num_Pts / 2) Then firstY = y1
 
 
             ' X2 and Y2 become the first point. info3 and Z3 end up as the last projected point,

@@ -364,9 +364,9 @@ Partial Module CadRoutines
 
 	End Sub
 	''' <summary>
-	''' Links two gear occurrences with a rotary gear relation in number-of-turns mode, using
-	''' dblTeeth1 and dblTeeth2 as the ratio values. The assembly used is the active document of the
-	''' running Solid Edge instance, not objAssy.
+	''' Links two gear occurrences with a rotary gear relation in number-of-turns mode: gear 1 turns
+	''' dblTeeth2 times while gear 2 turns dblTeeth1 times, the other way round when blnFlipGearDir.
+	''' The assembly used is the active document of the running Solid Edge instance, not objAssy.
 	''' </summary>
 	Public Sub AddCadSimpleGearMate(ByVal objAssy As Object, ByVal dblTeeth1 As Double, ByVal dblTeeth2 As Double, ByVal PlaneDistanceMeters As Double, ByVal strPart1 As String, _
 	ByVal strTrailer1 As String, ByVal strPart2 As String, ByVal strTrailer2 As String, ByVal blnFlipGearDir As Boolean)
@@ -409,7 +409,7 @@ Partial Module CadRoutines
 			GearAxis = objAssyDoc.CreateReference(Gear1Occ, GearCylinderFace)
 			PinionCylinderFace = Gear2Occ.OccurrenceDocument.Models.Item(1).Body.Faces(SolidEdgeConstants.FeatureTopologyQueryTypeConstants.igQueryCylinder).Item(1)
 			PinionAxis = objAssyDoc.CreateReference(Gear2Occ, PinionCylinderFace)
-			objGearGear = objAssyDoc.Relations3d.AddGear(GearAxis, PinionAxis, SolidEdgeAssembly.Relation3dGearTypeConstants.igRelation3dGearTypeRotaryRotary, SolidEdgeAssembly.Relation3dGearRatioTypeConstants.igRelation3dGearRatioTypeNumberOfTurns, dblTeeth1, dblTeeth2, False)
+			objGearGear = objAssyDoc.Relations3d.AddGear(GearAxis, PinionAxis, SolidEdgeAssembly.Relation3dGearTypeConstants.igRelation3dGearTypeRotaryRotary, SolidEdgeAssembly.Relation3dGearRatioTypeConstants.igRelation3dGearRatioTypeNumberOfTurns, dblTeeth2, dblTeeth1, blnFlipGearDir)
 		Catch ex As Exception
 		End Try
 	End Sub

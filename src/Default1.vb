@@ -346,7 +346,7 @@ nextx:
             Exit Sub
         End If
 
-        If InStr(StringInOut, "-") > 1 And InStr(StringInOut, "-") < StringInOut.Length Then
+        If InStr(2, StringInOut, "-") > 1 And InStr(2, StringInOut, "-") < StringInOut.Length Then
             SimpleMathAdd(StringInOut, ExtractedValue, Places, Length_Units, Pass, MathType.Minus)
             Exit Sub
         End If

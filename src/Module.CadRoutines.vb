@@ -84,12 +84,12 @@ Partial Module CadRoutines
         aCrossSections(3) = CreateLineCI(objCadPart, objProfile, z2, prevZ2, 0, Nothing, x1, z1, 0, Nothing, 1, False)
 
         Dim oRelations2d As SolidEdgeFrameworkSupport.Relations2d = objProfile.Relations2d
-        ' Each line is joined to the next, so the profile stays a closed loop and keeps its
-        ' corners together.
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(0), 1, aCrossSections(1))
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(1), 1, aCrossSections(2))
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(2), 1, aCrossSections(3))
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(3), 1, aCrossSections(0))
+        ' Each line's end (keypoint 1) is joined to the next line's start (keypoint 0), so the
+        ' profile stays a closed loop and keeps its corners together.
+        oTmp = oRelations2d.AddKeypoint(aCrossSections(0), 1, aCrossSections(1), 0)
+        oTmp = oRelations2d.AddKeypoint(aCrossSections(1), 1, aCrossSections(2), 0)
+        oTmp = oRelations2d.AddKeypoint(aCrossSections(2), 1, aCrossSections(3), 0)
+        oTmp = oRelations2d.AddKeypoint(aCrossSections(3), 1, aCrossSections(0), 0)
 
         Dim oModel As SolidEdgePart.Model = objCadPart.Models.Item(1)
 

@@ -693,8 +693,7 @@ Public Class Spur
                 objPart.SketchExtrudeTooth = ToothCut(objSpace, F, myAP)
             End If
             objPart.Pattern.PatternType = EntitiesCI.PatternType.Linear
-            ' CreatePartInCad takes a linear step in inches.
-            objPart.Pattern.RepeatIncrement = p / If(inch = 1, 1, 25.4)
+            objPart.Pattern.RepeatIncrement = p
             Dim objLine As New LineCI
             objLine.Ys = -L / 2 : objLine.Ye = L / 2 : objLine.Construction = True
             Dim objAux As New SketchCI

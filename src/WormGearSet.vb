@@ -555,8 +555,6 @@ Public Class WormGearSet
                     .dblHelixDiameter = dblPitchDiameter
                     .dblWormLead = dblGearLead
                     .Clockwise = (Direction_Gear = Direction.Right_Hand)
-                    ' CreatePartInCad takes this step's hand from Reversed.
-                    .Reversed = .Clockwise
                 End With
         End Select
         CircularPattern(objPart.Pattern, "ToothPattern", intNumberOfTeeth, R)

@@ -24,7 +24,8 @@ Public Class AssemblyTests
         Assert.EndsWith("at=(0,0,0) grounded=True", colPlaced(0))
         Assert.StartsWith("Occurrence: Spur2.par:1 ", colPlaced(1))
         Assert.Contains("at=(0.0762,0,0)", colPlaced(1))
-        Assert.Equal({"Relation: Ground", "Relation: Gear"}, CadSession.Lines(strListing, "Relation:"))
+        ' The 24-tooth pinion turns twice for each turn of the 48-tooth gear.
+        Assert.Equal({"Relation: Ground", "Relation: Gear turns=48:24"}, CadSession.Lines(strListing, "Relation:"))
         ' The joined gear is cut into its parent's part, not placed on its own.
         Assert.Equal({"Feature: Pattern ToothPattern count=48", "Feature: Pattern ToothPattern count=24"}, CadSession.Lines(IO.File.ReadAllLines(IO.Path.Combine(CadSession.strFolder, "Spur2.par")), "Feature: Pattern"))
     End Sub
@@ -41,6 +42,14 @@ Public Class AssemblyTests
         ' The worm gear set and the ACME set place two parts each.
         Assert.Equal(13, CadSession.Lines(strListing, "Occurrence:").Count)
         Assert.Contains("Relation: Planar", strListing)
+    End Sub
+
+    <Fact> Public Sub PartsNotInTheAssemblyGetNoRelation()
+        CadSession.Begin()
+        Default1.objCadAssy = CadRoutines.StartNewAssembly(CadRoutines.GetCAD(), "in")
+        CadRoutines.AddCadFaceGearMates(Default1.objCadAssy, 40, 1, 0, 0, 0, 0, "Wheel", 1, "Worm", 1, "")
+        CadRoutines.AddCadHelicalToWormMates(Default1.objCadAssy, 40, 1, 0, 0, "Wheel", 1, "Worm", 1, "", "", False)
+        Assert.Equal(0, Default1.objCadAssy.Relations3d.Count)
     End Sub
 
     <Fact> Public Sub AssemblyNeedsItsTemplate()

@@ -30,6 +30,10 @@ Public Class GridInputTests
         objSpur.Units = ciUnits.Millimeters
         objSpur.Face_Width = "2in"
         Assert.Equal(50.8, objSpur.dblFaceWidth, 9)
+        ' A negative first operand keeps its sign and is still subtracted from.
+        Dim myAP As New AssyPosition
+        myAP.Y = "-0.1-0.05"
+        Assert.Equal(-0.15, myAP.dblY, 9)
     End Sub
 
     <Fact> Public Sub AngleAndNumberEntriesParse()

@@ -31,12 +31,19 @@ Public Class PartTests
         Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=60"}, Features(objSpur).Take(3).ToArray)
         objSpur = New Spur With {.External_Internal_Rack = Spur.ExternalInternalRack.Rack}
         objSpur.Number_of_Teeth = "12"
-        Assert.Equal({"Feature: ExtrudedProtrusion ExtrudedProtrusion1", "Feature: ExtrudedCutout Tooth", "Feature: Pattern ToothPattern count=12"}, Features(objSpur).Take(3).ToArray)
+        ' A metric rack's teeth are one circular pitch apart: pi / 12 in (6.65 mm) at 12 diametral pitch.
+        objSpur.Units = ciUnits.Millimeters
+        Dim strFeatures() As String = Features(objSpur)
+        Assert.Equal({"Feature: ExtrudedProtrusion ExtrudedProtrusion1", "Feature: ExtrudedCutout Tooth"}, strFeatures.Take(2).ToArray)
+        Assert.StartsWith("Feature: Pattern ToothPattern count=12 step=", strFeatures(2))
+        Assert.Equal(Math.PI / 12 * 0.0254, Val(strFeatures(2).Split("="c).Last), 9)
         objSpur.Helix_Angle = "15"
-        Assert.Equal({"Feature: ExtrudedCutout HelicalTooth", "Feature: Pattern ToothPattern count=12"}, Features(objSpur).Skip(1).Take(2).ToArray)
+        strFeatures = Features(objSpur)
+        Assert.Equal("Feature: ExtrudedCutout HelicalTooth", strFeatures(1))
+        Assert.StartsWith("Feature: Pattern ToothPattern count=12 step=", strFeatures(2))
         objSpur = New Spur
         objSpur.Helix_Angle = "20"
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout Helix", "Feature: Pattern ToothPattern count=24"}, Features(objSpur).Take(3).ToArray)
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout Helix hand=igRight", "Feature: Pattern ToothPattern count=24"}, Features(objSpur).Take(3).ToArray)
     End Sub
 
     <Fact> Public Sub BevelGearIsLoftedStraightOrSweptSpiral()
@@ -69,8 +76,8 @@ Public Class PartTests
 
     <Fact> Public Sub AcmeSetGivesAThreadedNutAndScrew()
         Dim objSet As New ACMEScrewThreadSet
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix"}, Features(objSet, 10))
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix"}, Features(objSet, 11))
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix hand=igRight"}, Features(objSet, 10))
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout ThreadHelix hand=igRight"}, Features(objSet, 11))
     End Sub
 
     <Fact> Public Sub HubBoreKeywayBushingAndSplineBoreAreCutFromTheHub()
@@ -95,6 +102,16 @@ Public Class PartTests
         Default1.objActivePosition.intMateType = MateType.Joined_Part_Side_2
         Dim strListing() As String = CadSession.BuildPart(objHelical, strPath, 0, myAP)
         Assert.Equal({"Feature: Pattern ToothPattern count=24", "Feature: Pattern ToothPattern count=16"}, CadSession.Lines(strListing, "Feature: Pattern"))
+        ' A helical gear joined to a spur has no extruded tooth: the spur's teeth are not
+        ' patterned a second time for it, and the part is still built.
+        strPath = CadSession.Begin("JoinedHelical.par")
+        Dim objSpur As New Spur
+        Startup.objGearTeq.AddComponent(objSpur)
+        myAP = Default1.objActivePosition
+        Startup.objGearTeq.AddComponent(objHelical)
+        Default1.objActivePosition.intMateType = MateType.Joined_Part_Side_1
+        strListing = CadSession.BuildPart(objSpur, strPath, 0, myAP)
+        Assert.Equal({"Feature: Pattern ToothPattern count=24"}, CadSession.Lines(strListing, "Feature: Pattern"))
     End Sub
 
     <Fact> Public Sub PartWithoutATemplateIsNotStarted()

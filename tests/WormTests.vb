@@ -14,14 +14,15 @@ Public Class WormTests
         Dim objSet As New WormGearSet
         Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: LoftedCutout ToothLoft", "Feature: Pattern ToothPattern count=40"}, Features(objSet, 1).Take(3).ToArray)
         objSet.Wheel_Cut_Method = PartFeaturesALL.WormWheelCutType.Helix
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout WormGearHelix", "Feature: Pattern ToothPattern count=40"}, Features(objSet, 1).Take(3).ToArray)
+        ' A right-hand set's wheel is cut by a right-hand helix.
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout WormGearHelix hand=igRight", "Feature: Pattern ToothPattern count=40"}, Features(objSet, 1).Take(3).ToArray)
         objSet.Wheel_Cut_Method = PartFeaturesALL.WormWheelCutType.Cavity
         Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: RevolvedCutout Bore"}, Features(objSet, 1))
     End Sub
 
     <Fact> Public Sub WormIsThreadedByHelixOrAlongGuideCurves()
         Dim objSet As New WormGearSet
-        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout WormHelix"}, Features(objSet, 2))
+        Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: HelixCutout WormHelix hand=igRight"}, Features(objSet, 2))
         objSet.Worm_Type = WormGearSet.WormType.Double_Enveloping
         Dim strFeatures() As String = Features(objSet, 2)
         Assert.Equal({"Feature: RevolvedProtrusion Blank", "Feature: SweptCutout SweptCutTooth"}, strFeatures.Take(2).ToArray)
@@ -38,7 +39,8 @@ Public Class WormTests
             CadRoutines.CreateAdvanceWormGearRev1(objSet, Nothing, "Wheel", CadSession.strFolder)
         End Using
         Assert.Equal("Feature: RevolvedProtrusion Blank", CadSession.Lines(IO.File.ReadAllLines(strWheel), "Feature:").First)
-        Assert.Contains("Feature: HelixCutout WormHelix", IO.File.ReadAllLines("/Cutter.par"))
+        Assert.Contains("Property: Pitch Diameter Gear = 5", IO.File.ReadAllLines(strWheel))
+        Assert.Contains("Feature: HelixCutout WormHelix hand=igRight", IO.File.ReadAllLines("/Cutter.par"))
         ' The cutter and the interim assembly go to the root of the drive, as the routine names them.
         Assert.Contains("Document: Assembly", IO.File.ReadAllLines("/InterimAssy.asm"))
     End Sub

@@ -137,14 +137,14 @@ Namespace SolidEdgeAssembly
         End Sub
     End Class
 
-    ''' <summary>Two cylinders or axes turning together at the ratio RatioValue1 : RatioValue2.</summary>
+    ''' <summary>Two cylinders or axes turning together at the ratio RatioValue1 : RatioValue2, listed as "Gear turns=1:2".</summary>
     Public Class GearRelation3d
         Inherits Relation3dBase
         Friend ReadOnly Reference1 As Object, Reference2 As Object
         Friend ReadOnly RatioValue1 As Double, RatioValue2 As Double
 
         Friend Sub New(ByVal r1 As Object, ByVal r2 As Object, ByVal v1 As Double, ByVal v2 As Double)
-            MyBase.New("Gear")
+            MyBase.New("Gear turns=" & Listing.Num(v1) & ":" & Listing.Num(v2))
             Reference1 = r1 : Reference2 = r2
             RatioValue1 = v1 : RatioValue2 = v2
         End Sub

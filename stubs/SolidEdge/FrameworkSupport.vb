@@ -214,7 +214,7 @@ Namespace SolidEdgeFrameworkSupport
     Public Class Relations2d
         Friend ReadOnly Items As New List(Of Relation2d)
 
-        Public Function AddKeypoint(ByVal Object1 As Object, ByVal KeypointIndex1 As Integer, ByVal Object2 As Object, Optional ByVal KeypointIndex2 As Integer = 0, Optional ByVal GuaranteedOk As Object = Nothing) As Relation2d
+        Public Function AddKeypoint(ByVal Object1 As Object, ByVal KeypointIndex1 As Integer, ByVal Object2 As Object, ByVal KeypointIndex2 As Integer, Optional ByVal GuaranteedOk As Object = Nothing) As Relation2d
             Return Keep("Keypoint", Object1, Object2, KeypointIndex1, KeypointIndex2)
         End Function
 
@@ -287,12 +287,14 @@ Namespace SolidEdgeFrameworkSupport
 
 #Region "2-D patterns"
 
-    ''' <summary>A 2-D pattern drawn in a profile; Count is the number of occurrences it places.</summary>
+    ''' <summary>A 2-D pattern drawn in a profile; Count is the number of occurrences it places, Step their distance along a rectangular pattern's Y.</summary>
     Public Class Pattern2d
         Friend ReadOnly Count As Integer
+        Friend ReadOnly [Step] As Double
 
-        Friend Sub New(ByVal intCount As Integer)
+        Friend Sub New(ByVal intCount As Integer, Optional ByVal dblStep As Double = 0)
             Count = intCount
+            [Step] = dblStep
         End Sub
     End Class
 
@@ -313,7 +315,7 @@ Namespace SolidEdgeFrameworkSupport
 
         Public Function Add(ByVal XOrigin As Double, ByVal YOrigin As Double, ByVal Width As Double, ByVal Height As Double, ByVal Angle As Double,
                             ByVal OffsetType As PatternOffsetTypeConstants, ByVal XCount As Integer, ByVal YCount As Integer, ByVal XSpacing As Double, ByVal YSpacing As Double) As Object
-            Items.Add(New Pattern2d(XCount * YCount))
+            Items.Add(New Pattern2d(XCount * YCount, YSpacing))
             Return Items.Last()
         End Function
     End Class

@@ -357,15 +357,6 @@ Namespace SolidEdgePart
 
         Public Property Name As String
         Public Property Visible As Boolean = True
-
-        ''' <summary>
-        ''' The curve seen as an array: a copy of its points (x, y, z triples). The program keeps
-        ''' curves in an Array variable (Create3dCurvesSE), which compiles only with a conversion.
-        ''' </summary>
-        Public Shared Narrowing Operator CType(ByVal curve As KeyPointCurve) As Array
-            If curve Is Nothing Then Return Nothing
-            Return CType(curve.Points.Clone(), Double())
-        End Operator
     End Class
 
     Public Class KeyPointCurves
@@ -454,6 +445,7 @@ Namespace SolidEdgePart
             Document = doc
             Body = New Body(Me)
             RevolvedProtrusions = New RevolvedProtrusions(Me)
+            ExtrudedProtrusions = New ExtrudedProtrusions(Me)
             ExtrudedCutouts = New ExtrudedCutouts(Me)
             RevolvedCutouts = New RevolvedCutouts(Me)
             HelixCutouts = New HelixCutouts(Me)
@@ -465,6 +457,7 @@ Namespace SolidEdgePart
         Public Property Name As String = "Model1"
         Public ReadOnly Property Body As Body
         Public ReadOnly Property RevolvedProtrusions As RevolvedProtrusions
+        Public ReadOnly Property ExtrudedProtrusions As ExtrudedProtrusions
         Public ReadOnly Property ExtrudedCutouts As ExtrudedCutouts
         Public ReadOnly Property RevolvedCutouts As RevolvedCutouts
         Public ReadOnly Property HelixCutouts As HelixCutouts
@@ -623,12 +616,19 @@ Namespace SolidEdgePart
         Inherits FeatureBase
         Friend ReadOnly Axis As RefAxis
         Friend ReadOnly Pitch As Double, Turns As Double
+        Friend ReadOnly Direction As FeaturePropertyConstants
 
-        Friend Sub New(ByVal objProfiles As List(Of Profile), ByVal objAxis As RefAxis, ByVal dblPitch As Double, ByVal dblTurns As Double)
+        Friend Sub New(ByVal objProfiles As List(Of Profile), ByVal objAxis As RefAxis, ByVal dblPitch As Double, ByVal dblTurns As Double, ByVal intDirection As FeaturePropertyConstants)
             MyBase.New(objProfiles)
             Axis = objAxis
             Pitch = dblPitch : Turns = dblTurns
+            Direction = intDirection
         End Sub
+
+        ''' <summary>The hand of the helix: igRight or igLeft.</summary>
+        Friend Overrides Function ListingSuffix() As String
+            Return " hand=" & Direction.ToString()
+        End Function
     End Class
 
     Public Class LoftedCutout
@@ -653,16 +653,16 @@ Namespace SolidEdgePart
     Public Class Pattern
         Inherits FeatureBase
         Friend ReadOnly Seeds As List(Of FeatureBase)
-        Friend ReadOnly Count As Integer
+        Friend ReadOnly Drawn As SolidEdgeFrameworkSupport.Pattern2d
 
-        Friend Sub New(ByVal objProfile As Profile, ByVal objSeeds As List(Of FeatureBase), ByVal intCount As Integer)
+        Friend Sub New(ByVal objProfile As Profile, ByVal objSeeds As List(Of FeatureBase), ByVal objDrawn As SolidEdgeFrameworkSupport.Pattern2d)
             MyBase.New(New List(Of Profile) From {objProfile})
             Seeds = objSeeds
-            Count = intCount
+            Drawn = objDrawn
         End Sub
 
         Friend Overrides Function ListingSuffix() As String
-            Return " count=" & Count.ToString()
+            Return " count=" & Drawn.Count.ToString() & If(Drawn.Step <> 0, " step=" & Listing.Num(Drawn.Step), "")
         End Function
     End Class
 
@@ -693,6 +693,18 @@ Namespace SolidEdgePart
         Friend Sub New(ByVal objModel As Model)
             MyBase.New(objModel)
         End Sub
+    End Class
+
+    Public Class ExtrudedProtrusions
+        Inherits FeaturesBase(Of ExtrudedProtrusion)
+
+        Friend Sub New(ByVal objModel As Model)
+            MyBase.New(objModel)
+        End Sub
+
+        Public Function AddFinite(ByVal Profile As Object, ByVal ProfileSide As FeaturePropertyConstants, ByVal ProfilePlaneSide As FeaturePropertyConstants, ByVal Depth As Double) As ExtrudedProtrusion
+            Return Model.Keep(New ExtrudedProtrusion(New List(Of Profile) From {Profile}, Depth))
+        End Function
     End Class
 
     Public Class ExtrudedCutouts
@@ -735,7 +747,7 @@ Namespace SolidEdgePart
         Public Function AddFinite(ByVal HelixAxis As Object, ByVal AxisStart As Integer, ByVal NumberOfCrossSections As Integer, ByVal CrossSectionArray As Object,
                                   ByVal ProfileSide As FeaturePropertyConstants, ByVal Height As Double, ByVal Pitch As Double, ByVal NumberOfTurns As Double,
                                   ByVal HelixDirection As FeaturePropertyConstants) As HelixCutout
-            Return Model.Keep(New HelixCutout(Profile.ListOf(NumberOfCrossSections, CrossSectionArray), HelixAxis, Pitch, NumberOfTurns))
+            Return Model.Keep(New HelixCutout(Profile.ListOf(NumberOfCrossSections, CrossSectionArray), HelixAxis, Pitch, NumberOfTurns, HelixDirection))
         End Function
     End Class
 
@@ -783,7 +795,7 @@ Namespace SolidEdgePart
             Dim drawn As Pattern2d = p.CircularPatterns2d.Items.Concat(p.RectangularPatterns2d.Items).FirstOrDefault()
             If drawn Is Nothing Then Throw New ArgumentException("The profile holds no 2-D pattern.", "Profile")
             Dim seeds As List(Of FeatureBase) = DirectCast(FeatureArray, IEnumerable).Cast(Of Object)().Take(NumberOfFeatures).OfType(Of FeatureBase)().ToList()
-            Return Model.Keep(New Pattern(p, seeds, drawn.Count))
+            Return Model.Keep(New Pattern(p, seeds, drawn))
         End Function
     End Class
 
