@@ -20,7 +20,7 @@ Public Class AnnotationSplineInternal
         "Diameter Minor Minimum", "Space Width Actual Minimum", "Space Width Actual Maximum", _
         "Space Width Effective Minimum", "Space Width Effective Maximum", "Space Width Basic", _
         "Pin Diameter", "Measurement Between Pins Act Max", "Measurement Between Pins Act Min", _
-        "Measurement Between Pins Eff Max", "Chordal Measurement", "Chordal Measurement Teeth to Gage Over", _
+        "Measurement Between Pins Eff Min", "Chordal Measurement", "Chordal Measurement Teeth to Gage Over", _
         "Fillet Radius Minimum", "Tolerance Class", "Spline Fit Class", "Form Clearance", "Tolerance Grade", _
         "Deviation", "As", "Tact", "Teff", "TG", "Tolerance Class JIS", "Spline Fit Class JIS", "InternalID", _
         "Minor Diameter"}
@@ -34,7 +34,7 @@ Public Class AnnotationSplineInternal
     <Category("d Space Width"), Description("Show Space Width Basic in the annotation.")> Public Property Space_Width_Basic() As Boolean
     <Category("f Inspection"), Description("Show Measurement Between Pins Act Max in the annotation.")> Public Property Measurement_Between_Pins_Act_Max() As Boolean
     <Category("f Inspection"), Description("Show Measurement Between Pins Act Min in the annotation.")> Public Property Measurement_Between_Pins_Act_Min() As Boolean
-    <Category("f Inspection"), Description("Show Measurement Between Pins Eff Max in the annotation.")> Public Property Measurement_Between_Pins_Eff_Max() As Boolean
+    <Category("f Inspection"), Description("Show Measurement Between Pins Eff Min in the annotation.")> Public Property Measurement_Between_Pins_Eff_Min() As Boolean
 
 #End Region
 

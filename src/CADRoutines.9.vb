@@ -338,9 +338,8 @@ Partial Module CadRoutines
         ' GetObject attaches to an already running Solid Edge instance and raises an error when
         ' none is running.
         app = DirectCast(GetObject(, "SolidEdge.Application"), SolidEdgeFramework.Application)
-        ' asm is replaced by the active document, so the relation goes into whatever assembly is
-        ' active, not necessarily objAssy.
-        asm = DirectCast(app.ActiveDocument, SolidEdgeAssembly.AssemblyDocument)
+        ' The relation goes into objAssy; the active document stands in only when none is passed.
+        asm = DirectCast(If(objAssy, app.ActiveDocument), SolidEdgeAssembly.AssemblyDocument)
         Dim partTest As SolidEdgeAssembly.Occurrence = Nothing
         Dim intOccurs As Short = asm.Occurrences.Count
         ' Occurrences are one-based, hence 1 To Count.

@@ -445,7 +445,7 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString + "Pin Diameter", "", SplineInternal_Gear.Pin_Diameter.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Measurement Between Pins Act Max", "", SplineInternal_Gear.Measurement_Between_Pins_Act_Max.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Measurement Between Pins Act Min", "", SplineInternal_Gear.Measurement_Between_Pins_Act_Min.ToString, 0, Action)
-            SetCustomInfo(objCadPart, PreString + "Measurement Between Pins Eff Max", "", SplineInternal_Gear.Measurement_Between_Pins_Eff_Min.ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString + "Measurement Between Pins Eff Min", "", SplineInternal_Gear.Measurement_Between_Pins_Eff_Min.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Chordal Measurement", "", SplineInternal_Gear.Chordal_Measurement.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Chordal Measurement Teeth to Gage Over", "", SplineInternal_Gear.Chordal_Measurement_Teeth_to_Gage_Over.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Fillet Radius Minimum", "", SplineInternal_Gear.Fillet_Radius.ToString, 0, Action)

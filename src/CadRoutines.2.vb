@@ -452,6 +452,7 @@ Partial Module CadRoutines
                         Try
                             objJoinedCutModel = PatternCircularCI(objCAD, Part, tempT(1).Name, tempT, objTopPlane.Name, objTopPlane, winTemp.Pattern.TeethToPattern, winTemp.Pattern.RepeatIncrement, winTemp.Pattern.Name, True, winTemp.Pattern.dblPatternRadius * dblScale)
                         Catch ex As Exception
+                            MessageBox.Show("The circular pattern could not be created.", "GearTeqSE", MessageBoxButtons.OK)
                         End Try
                     ElseIf winTemp.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
                         objJoinedCutModel = PatternLinearCI(objCAD, Part, tempT(1).Name, tempT, objTopPlane.Name, objTopPlane, winTemp.Pattern.TeethToPattern, winTemp.Pattern.RepeatIncrement * dblScale, winTemp.Pattern.Name)
@@ -497,7 +498,7 @@ Partial Module CadRoutines
                         objBoreCutModel = PatternCircularCI(objCAD, Part, tempT(1).Name, tempT, "", objSketchAxis, objInnerSpline.Pattern.TeethToPattern, objInnerSpline.Pattern.RepeatIncrement, objInnerSpline.Pattern.Name, True, objInnerSpline.Pattern.dblPatternRadius * dblScale)
                     End If
                 End If
-                If winParts.AuxiliarySketch.SketchCI.Entities IsNot Nothing Then
+                If objInnerSpline.AuxiliarySketch.SketchCI.Entities IsNot Nothing Then
                     mySketches = DrawSketch(Part, objInnerSpline.AuxiliarySketch.SketchCI.Entities, objInnerSpline.AuxiliarySketch.SketchCI.Plane, Nothing, Nothing, objInnerSpline.AuxiliarySketch.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     DeactivateSketch(Part)
                 End If

@@ -151,6 +151,7 @@ Partial Module CadRoutines
                                 SolidEdgePart.FeaturePropertyConstants.igLeft,
                                 SEconst.igLineEnd,
                                 2 * Math.PI)
+                oRevolve = oNewCut
                 ' A rejected name is ignored so the feature is still kept.
                 Try
                     oNewCut.Name = strName
@@ -167,6 +168,7 @@ Partial Module CadRoutines
                     2 * Math.PI)
                 ' The newest protrusion is the last item, so that is the one that gets named.
                 Dim oNewProtrusion As RevolvedProtrusion = objBaseModel.RevolvedProtrusions.Item(objBaseModel.RevolvedProtrusions.Count)
+                oRevolve = oNewProtrusion
                 Try
                     oNewProtrusion.Name = strName
                     oNewProtrusion = Nothing
@@ -189,8 +191,8 @@ Partial Module CadRoutines
     End Function
     ''' <summary>
     ''' Ends the sketch, then cuts from objBaseModel or adds a symmetric protrusion to it (the first
-    ''' protrusion makes objBaseModel and returns it). API errors in the cut are swallowed, leaving
-    ''' Nothing.
+    ''' protrusion makes objBaseModel and returns it). When the cut fails the user is told and
+    ''' Nothing is returned.
     ''' </summary>
     Private Function ExtrudeSketchCI(
                                         ByVal objPart As Object,
@@ -205,7 +207,7 @@ Partial Module CadRoutines
                                     ) As Object
         Dim oExtrude As Object = Nothing
         If Not objSketch Is Nothing Then
-            Dim lngError As Long = objSketch.End(ValidationCriteria:=SEconst.igLineEnd)
+            Dim lngError As Long = objSketch.End(ValidationCriteria:=SEconst.igClosed)
             If Not lngError = 0 Then
                 MessageBox.Show("Profile for the extruded protrusion feature is not closed.", "GearTeqSE", MessageBoxButtons.OK)
                 Return Nothing
@@ -225,7 +227,7 @@ Partial Module CadRoutines
                             FeaturePropertyConstants.igSymmetric,
                             dblDept)
                     Catch ex As Exception
-
+                        MessageBox.Show("The extruded cut could not be created.", "GearTeqSE", MessageBoxButtons.OK)
                     End Try
                 Else
                     Try
@@ -234,7 +236,7 @@ Partial Module CadRoutines
                             intSESide,
                             FeaturePropertyConstants.igBoth)
                     Catch ex As Exception
-
+                        MessageBox.Show("The extruded cut could not be created.", "GearTeqSE", MessageBoxButtons.OK)
                     End Try
                 End If
             Else

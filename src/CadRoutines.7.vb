@@ -271,6 +271,7 @@ Partial Module CadRoutines
         Else
             CreateArcCI = objSketch.Arcs2d.AddByCenterStartEnd(Xc * mUnits, Yc * mUnits, Xe * mUnits, Ye * mUnits, Xs * mUnits, Ys * mUnits)
         End If
+        If CreateArcCI IsNot Nothing Then ConstructionCI(CreateArcCI, Construction)
 
     End Function
 
@@ -294,7 +295,7 @@ Partial Module CadRoutines
         If IsConstruction = True Then
             Dim sDefault As SolidEdgeFrameworkSupport.GeometryStyle2d
             sDefault = Line.Style
-            sDefault.LinearColor = Color.BlanchedAlmond.ToArgb
+            sDefault.LinearColor = ColorTranslator.ToWin32(Color.BlanchedAlmond)
             sDefault.DashStrokePercent = 10
             sDefault.DashName = "Dash Dot Dot"
             sDefault.Width = 0.00013

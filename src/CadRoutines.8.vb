@@ -400,8 +400,8 @@ Partial Module CadRoutines
 		Next
 
 
-		' A missing occurrence, or a body with no cylindrical face, raises an exception that is
-		' swallowed. No relation is added and the caller is not told.
+		' A missing occurrence, or a body with no cylindrical face, raises an exception; no
+		' relation is added and the user is told.
 		Try
 			' The first cylindrical face of the first model's body stands in for the gear axis.
 			' The reference is created in assembly context so the relation can use it.
@@ -411,6 +411,7 @@ Partial Module CadRoutines
 			PinionAxis = objAssyDoc.CreateReference(Gear2Occ, PinionCylinderFace)
 			objGearGear = objAssyDoc.Relations3d.AddGear(GearAxis, PinionAxis, SolidEdgeAssembly.Relation3dGearTypeConstants.igRelation3dGearTypeRotaryRotary, SolidEdgeAssembly.Relation3dGearRatioTypeConstants.igRelation3dGearRatioTypeNumberOfTurns, dblTeeth2, dblTeeth1, blnFlipGearDir)
 		Catch ex As Exception
+			MessageBox.Show("The gear relation could not be added.", "GearTeqSE", MessageBoxButtons.OK)
 		End Try
 	End Sub
 	Public Sub AddCadSimpleGearZMate(ByVal objAssy As Object, ByVal dblTeeth1 As Double, ByVal dblTeeth2 As Double, ByVal PlaneDistanceMeters As Double, ByVal strPart1 As String, _

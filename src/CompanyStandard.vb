@@ -270,9 +270,9 @@ Public ReadOnly Property strFileNameLocation() As String
         If Not Me Is Nothing Then
             Try
                 ' FileMode.Create replaces any existing file rather than adding to it.
-                Dim Stream As New FileStream(strFileName, FileMode.Create)
-                Formatter.Serialize(Stream, Me)
-                Stream.Close()
+                Using Stream As New FileStream(strFileName, FileMode.Create)
+                    Formatter.Serialize(Stream, Me)
+                End Using
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "GearTeqSE")
             End Try
