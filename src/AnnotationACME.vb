@@ -67,10 +67,7 @@ Public Class AnnotationACME
     ''' it, e.g. "Number of Teeth""Pitch Diameter".
     ''' </summary>
     Public Function CreateAnnotationString(ByRef strInput As String) As String
-        For Each strName As String In strNames
-            If CBool(CallByName(Me, strName.Replace(" ", "_"), CallType.Get)) Then strInput &= Chr(34) & strName & Chr(34)
-        Next
-        Return strInput
+        Return AnnotationNames.AppendChecked(Me, strNames, strInput)
     End Function
 
 End Class

@@ -39,11 +39,7 @@ Public Class AnnotationBeltPulley
     ''' e.g. "Number of Teeth""Pitch Diameter", as InsertAnnotations reads them.
     ''' </summary>
     Public Function CreateAnnotationString(ByRef strInput As String) As String
-        Dim strResult As String = strInput
-        For Each strName As String In strNames
-            If CallByName(Me, strName.Replace(" ", "_"), CallType.Get) Then strResult &= Chr(34) & strName & Chr(34)
-        Next
-        Return strResult
+        Return AnnotationNames.AppendChecked(Me, strNames, strInput)
     End Function
 
 End Class

@@ -108,10 +108,7 @@ Public Class AnnotationBevel
     ''' "Number of Teeth""Pitch Diameter", and returns the result.
     ''' </summary>
     Public Function CreateAnnotationString(ByRef strInput As String) As String
-        For Each strName As String In strNames
-            If CallByName(Me, strName.Replace(" ", "_"), CallType.Get) Then strInput &= Chr(34) & strName & Chr(34)
-        Next
-        Return strInput
+        Return AnnotationNames.AppendChecked(Me, strNames, strInput)
     End Function
 
 End Class

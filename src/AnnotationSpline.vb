@@ -3,7 +3,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' What the annotation selectors of the external and the internal spline share: one check box
 ''' per custom property that ProcessCustomProperty writes for both (the property name is the
-''' custom name with underscores for spaces), and the listing of the checked names.
+''' custom name with underscores for spaces).
 ''' </summary>
 Public MustInherit Class AnnotationSpline
 
@@ -45,16 +45,5 @@ Public MustInherit Class AnnotationSpline
     <Category("a General"), Description("Show InternalID in the annotation.")> Public Property InternalID() As Boolean
 
 #End Region
-
-    ''' <summary>
-    ''' Appends the name of every checked property among strNames, in double quotes and in their
-    ''' order, to strInput and returns it, e.g. "Number of Teeth""Pitch Diameter".
-    ''' </summary>
-    Protected Function AppendChecked(ByVal strNames() As String, ByRef strInput As String) As String
-        For Each strName As String In strNames
-            If CBool(CallByName(Me, strName.Replace(" ", "_"), CallType.Get)) Then strInput &= Chr(34) & strName & Chr(34)
-        Next
-        Return strInput
-    End Function
 
 End Class

@@ -46,7 +46,7 @@ Public Class AnnotationSplineExternal
     ''' it, e.g. "Number of Teeth""Pitch Diameter".
     ''' </summary>
     Public Function CreateAnnotationStringEXT(ByRef strInput As String) As String
-        Return AppendChecked(strNames, strInput)
+        Return AnnotationNames.AppendChecked(Me, strNames, strInput)
     End Function
 
 End Class

@@ -43,7 +43,7 @@ Public Class AnnotationSplineInternal
     ''' it, e.g. "Number of Teeth""Pitch Diameter".
     ''' </summary>
     Public Function CreateAnnotationStringINT(ByRef strInput As String) As String
-        Return AppendChecked(strNames, strInput)
+        Return AnnotationNames.AppendChecked(Me, strNames, strInput)
     End Function
 
 End Class

@@ -82,12 +82,7 @@ Public Class AnnotationWorm
     ''' "Number of Teeth""Center Distance".
     ''' </summary>
     Public Function CreateAnnotationString(ByRef strInput As String) As String
-        For Each strName As String In m_strNames
-            If CBool(Me.GetType.GetProperty(strName.Replace(" ", "_")).GetValue(Me, Nothing)) Then
-                strInput &= Chr(34) & strName & Chr(34)
-            End If
-        Next
-        Return strInput
+        Return AnnotationNames.AppendChecked(Me, m_strNames, strInput)
     End Function
 
 End Class
