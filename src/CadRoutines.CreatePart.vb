@@ -1,7 +1,6 @@
 Imports SolidEdgeFramework
 Imports SolidEdgePart
 Imports GearTeqSE.EntitiesCI
-Imports GearTeqSE.GearData
 
 Partial Module CadRoutines
 

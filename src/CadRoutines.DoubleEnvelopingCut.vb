@@ -2,12 +2,6 @@ Imports System.Runtime.InteropServices
 Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.Math
 
-Imports GearTeqSE.modPresentation
-Imports GearTeqSE.CNCTeqObjects
-Imports GearTeqSE.modUserRoutines
-Imports GearTeqSE.modMath
-Imports GearTeqSE.modCncTeq
-
 Partial Module CadRoutines
     Public Function CreateDoubleEnvelopingToothCut( _
                     ByVal myCAD As Object, _

@@ -5,7 +5,6 @@ Imports SolidEdgeFramework
 Imports SolidEdgeFrameworkSupport
 Imports SolidEdgePart
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports Tools
 
 Partial Module CadRoutines
 

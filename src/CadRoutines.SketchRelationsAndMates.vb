@@ -5,7 +5,6 @@ Imports SolidEdgeFrameworkSupport
 Imports SolidEdgeGeometry
 Imports SolidEdgePart
 Imports SolidEdgeAssembly
-Imports PartFeaturesALL.Solids
 Imports System.Runtime.InteropServices
 
 Imports System.Management
