@@ -26,7 +26,7 @@ Namespace SolidEdgeConstants
         igCone = 3
     End Enum
 
-    ''' <summary>What Profile.End checks (the program imports it as SEconst). Both ask for a closed profile.</summary>
+    ''' <summary>What Profile.End is given (the program imports it as SEconst); Profile.End checks for a closed profile whatever it is given.</summary>
     Public Enum ProfileValidationConstants
         igClosed = 1
         igLineEnd = 2

@@ -730,7 +730,7 @@ Namespace SolidEdgePart
             MyBase.New(objModel)
         End Sub
 
-        ''' <summary>Revolves the profile about the axis by Angle (radians). The fourth argument is recorded only.</summary>
+        ''' <summary>Revolves the profile about the axis by Angle (radians). The fourth argument (KeyPointFlags) is not used.</summary>
         Public Function AddFinite(ByVal Profile As Object, ByVal RefAxis As Object, ByVal ProfileSide As FeaturePropertyConstants, ByVal KeyPointFlags As Object, ByVal Angle As Double) As Object
             Return Model.Keep(New RevolvedCutout(Profile, RefAxis, Angle))
         End Function
