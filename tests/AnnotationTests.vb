@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 8 and 9: annotation data picked in a selector and inserted into a drawing that links the
+''' Annotation data picked in a selector and inserted into a drawing that links the
 ''' saved part, as a text box or a table; and the gear, planet and spline assembly notes.
 ''' </summary>
 Public Class AnnotationTests

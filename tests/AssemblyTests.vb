@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 7: the assembly of all positions, each part placed at its position and related to its
+''' The assembly of all positions, each part placed at its position and related to its
 ''' parent.
 ''' </summary>
 Public Class AssemblyTests

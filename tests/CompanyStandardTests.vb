@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 3: company gear standards edited in the grid, kept in CompanyStandardN.xml, with their
+''' Company gear standards edited in the grid, kept in CompanyStandardN.xml, with their
 ''' range rules.
 ''' </summary>
 Public Class CompanyStandardTests

@@ -31,10 +31,10 @@ Public Class DialogAnswer
         Next
     End Sub
 
-    Private Function Find(ByVal objParent As Control, ByVal blnMatch As Func(Of Control, Boolean)) As Control
-        If blnMatch(objParent) Then Return objParent
+    Private Function Find(ByVal objParent As Control, ByVal match As Func(Of Control, Boolean)) As Control
+        If match(objParent) Then Return objParent
         For Each objChild As Control In objParent.Controls
-            Dim objFound As Control = Find(objChild, blnMatch)
+            Dim objFound As Control = Find(objChild, match)
             If objFound IsNot Nothing Then Return objFound
         Next
         Return Nothing

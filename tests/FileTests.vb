@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 10 and 11: the tooth sketch and the ring of teeth exported to DXF, and a file written by
+''' The tooth sketch and the ring of teeth exported to DXF, and a file written by
 ''' an older product converted.
 ''' </summary>
 Public Class FileTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 2: components added and edited in the grid — lengths with units and arithmetic, angles,
+''' Components added and edited in the grid — lengths with units and arithmetic, angles,
 ''' numbers, company-standard coefficients, switching units — and what the grid shows.
 ''' </summary>
 Public Class GridInputTests

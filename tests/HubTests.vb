@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 12: a component's hub copied and pasted onto another from the Edit menu.
+''' A component's hub copied and pasted onto another from the Edit menu.
 ''' </summary>
 Public Class HubTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 4: the options — templates, involute precision, decimals, upper-case annotations.
+''' The options — templates, involute precision, decimals, upper-case annotations.
 ''' </summary>
 Public Class OptionsTests
 
@@ -19,15 +19,15 @@ Public Class OptionsTests
 
     <Fact> Public Sub InvolutePrecisionSetsTheFlankPoints()
         CadSession.Begin()
-        Dim intPoints As New List(Of Integer)
+        Dim colPoints As New List(Of Integer)
         For Each ePrecision As Options.InvolutePrecision In {Options.InvolutePrecision.Low, Options.InvolutePrecision.Very_High}
             Default1.objOptions.Involute_Precision = ePrecision
             Dim objSpline As SplineCI = New Spur().PartCAD(Nothing, False).SketchExtrudeTooth.SketchCI.Entities(1)
-            intPoints.Add(objSpline.Db.Length)
+            colPoints.Add(objSpline.Db.Length)
         Next
         ' Each flank has the precision's points, and three more cross the space: 2 x 10 + 3 and
         ' 2 x 25 + 3 points of x and y.
-        Assert.Equal({46, 106}, intPoints)
+        Assert.Equal({46, 106}, colPoints)
     End Sub
 
 End Class

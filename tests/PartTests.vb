@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 5: a component's part built in the CAD by CreatePartInCad, read back from the saved
+''' A component's part built in the CAD by CreatePartInCad, read back from the saved
 ''' listing: its features in order, the tooth pattern's count and the custom properties.
 ''' </summary>
 Public Class PartTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 1: the main window starts with its property grid, and its title names the Solid Edge
+''' The main window starts with its property grid, and its title names the Solid Edge
 ''' release found among the installed ones.
 ''' </summary>
 Public Class StartTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 6 and the worm gear set's parts: the wheel cut by loft, helix or as a cavity, the
+''' The worm gear set's parts: the wheel cut by loft, helix or as a cavity, the
 ''' cylindrical or double-enveloping worm, and the advanced cavity method's wheel, hob cutter and
 ''' interim assembly.
 ''' </summary>
