@@ -211,13 +211,12 @@ Module Default1
                     pass2 = False
                     On Error GoTo nextx
                     FirstDigitValue = ciVal("1000,00")
-x:                  On Error GoTo 0
+                    On Error GoTo 0
 
                     If pass2 = True Then
                         For i = 1 To Len(StringInOut)
                             If Mid(StringInOut, i, 1) = "," Then Mid(StringInOut, i, 1) = "."
                         Next
-                        i = i
                     Else
                         If FirstDigitValue = ciVal("1000,00") Then
                             If DecimalSeparator() = "." Then
@@ -225,13 +224,11 @@ x:                  On Error GoTo 0
                                 For i = 1 To Len(StringInOut)
                                     If Mid(StringInOut, i, 1) = "." Then Mid(StringInOut, i, 1) = ","
                                 Next
-                                i = i
                             End If
                         Else
                             For i = 1 To Len(StringInOut)
                                 If Mid(StringInOut, i, 1) = "," Then Mid(StringInOut, i, 1) = "."
                             Next
-                            i = i
                         End If
                     End If
 
@@ -373,16 +370,14 @@ nextx:
         If Left(StringInOut, 2) = "-," Then StringInOut = "-0," & Right(StringInOut, Len(StringInOut) - 2) ' E.g. -,20 inch -> -0,20 inch
 
 
-nextx0:
         On Error GoTo nextx
         FirstDigitValue = Val("1000,00")
-x:      On Error GoTo 0
+        On Error GoTo 0
 
         If pass2 = True Then
             For i = 1 To Len(StringInOut)
                 If Mid(StringInOut, i, 1) = "," Then Mid(StringInOut, i, 1) = "."
             Next
-            i = i
         Else
             ' In a culture whose decimal separator is not ".", points are turned into commas so
             ' that the culture-sensitive IsNumeric checks below accept "12.5mm" as typed.
@@ -392,13 +387,11 @@ x:      On Error GoTo 0
                     For i = 1 To Len(StringInOut)
                         If Mid(StringInOut, i, 1) = "." Then Mid(StringInOut, i, 1) = ","
                     Next
-                    i = i
                 End If
             Else
                 For i = 1 To Len(StringInOut)
                     If Mid(StringInOut, i, 1) = "," Then Mid(StringInOut, i, 1) = "."
                 Next
-                i = i
             End If
         End If
 
@@ -564,15 +557,15 @@ nextx:
         ' inches has its lengths divided by 25.4, otherwise they are multiplied: a 25.4 mm bore
         ' becomes 1 in.
         If myObj.inch = 1 Then
-            sngPart = (1 / 25.4)
+            sngPart = (1 / m254)
         Else
-            sngPart = 25.4
+            sngPart = m254
         End If
 
-        Dim Worm As Spur = TryCast(myObj, Spur)
-        Dim Wheel As BeltPulley = TryCast(myObj, BeltPulley)
+        Dim Spur As Spur = TryCast(myObj, Spur)
+        Dim Pulley As BeltPulley = TryCast(myObj, BeltPulley)
         Dim Bevel As Bevel = TryCast(myObj, Bevel)
-        Dim WormWheel As WormGearSet = TryCast(myObj, WormGearSet)
+        Dim WormGearSet As WormGearSet = TryCast(myObj, WormGearSet)
         Dim SprocketWheel As Sprocket = TryCast(myObj, Sprocket)
         Dim GearBelt As GearBelt = TryCast(myObj, GearBelt)
         Dim SplineInternal As SplineInternal = TryCast(myObj, SplineInternal)
@@ -582,11 +575,11 @@ nextx:
 
         ' The gear, belt, spline and bevel types are matched only so they pass through unchanged.
         ' Only Options and PlanetCarrier lengths are rescaled here.
-        If Worm IsNot Nothing Then
-        ElseIf Wheel IsNot Nothing Then
+        If Spur IsNot Nothing Then
+        ElseIf Pulley IsNot Nothing Then
         ElseIf SprocketWheel IsNot Nothing Then
         ElseIf GearBelt IsNot Nothing Then
-        ElseIf WormWheel IsNot Nothing Then
+        ElseIf WormGearSet IsNot Nothing Then
         ElseIf Bevel IsNot Nothing Then
         ElseIf SplineInternal IsNot Nothing Then
         ElseIf SplineExternal IsNot Nothing Then
@@ -607,50 +600,50 @@ nextx:
     ''' </summary>
     Public Function ComponentActive() As ComponentActiveType
 
-        Dim Scrutinee As Object = Startup.objGearTeq.grdData.SelectedObject
+        Dim objSelected As Object = Startup.objGearTeq.grdData.SelectedObject
 
-        Dim Worm As Spur = TryCast(Scrutinee, Spur)
-        Dim Wheel As BeltPulley = TryCast(Scrutinee, BeltPulley)
-        Dim Bevel As Bevel = TryCast(Scrutinee, Bevel)
-        Dim WormWheel As WormGearSet = TryCast(Scrutinee, WormGearSet)
-        Dim SprocketWheel As Sprocket = TryCast(Scrutinee, Sprocket)
-        Dim GearBelt As GearBelt = TryCast(Scrutinee, GearBelt)
-        Dim SplineInternal As SplineInternal = TryCast(Scrutinee, SplineInternal)
-        Dim SplineExternal As SplineExternal = TryCast(Scrutinee, SplineExternal)
-        Dim Carrier As PlanetCarrier = TryCast(Scrutinee, PlanetCarrier)
-        Dim ACME As ACMEScrewThreadSet = TryCast(Scrutinee, ACMEScrewThreadSet)
+        Dim Spur As Spur = TryCast(objSelected, Spur)
+        Dim Pulley As BeltPulley = TryCast(objSelected, BeltPulley)
+        Dim Bevel As Bevel = TryCast(objSelected, Bevel)
+        Dim WormGearSet As WormGearSet = TryCast(objSelected, WormGearSet)
+        Dim SprocketWheel As Sprocket = TryCast(objSelected, Sprocket)
+        Dim GearBelt As GearBelt = TryCast(objSelected, GearBelt)
+        Dim SplineInternal As SplineInternal = TryCast(objSelected, SplineInternal)
+        Dim SplineExternal As SplineExternal = TryCast(objSelected, SplineExternal)
+        Dim Carrier As PlanetCarrier = TryCast(objSelected, PlanetCarrier)
+        Dim ACME As ACMEScrewThreadSet = TryCast(objSelected, ACMEScrewThreadSet)
 
-        If Worm IsNot Nothing Or Wheel IsNot Nothing Or SprocketWheel IsNot Nothing Or GearBelt IsNot Nothing Or WormWheel IsNot Nothing Or Bevel IsNot Nothing _
+        If Spur IsNot Nothing Or Pulley IsNot Nothing Or SprocketWheel IsNot Nothing Or GearBelt IsNot Nothing Or WormGearSet IsNot Nothing Or Bevel IsNot Nothing _
         Or SplineInternal IsNot Nothing Or SplineExternal IsNot Nothing _
          Or Carrier IsNot Nothing Or ACME IsNot Nothing Then
             Return ComponentActiveType.ComponentActive
         End If
 
-        Dim Options As Options = TryCast(Scrutinee, Options)
+        Dim Options As Options = TryCast(objSelected, Options)
         If Options IsNot Nothing Then Return ComponentActiveType.Options
 
-        Dim Registration As Registration = TryCast(Scrutinee, Registration)
+        Dim Registration As Registration = TryCast(objSelected, Registration)
         If Registration IsNot Nothing Then Return ComponentActiveType.Registration
 
-        Dim AWheel As AnnotationBeltPulley = TryCast(Scrutinee, AnnotationBeltPulley)
-        Dim ABevel As AnnotationBevel = TryCast(Scrutinee, AnnotationBevel)
-        Dim AGearBelt As AnnotationGearBelt = TryCast(Scrutinee, AnnotationGearBelt)
-        Dim ASplineInternal As AnnotationSplineInternal = TryCast(Scrutinee, AnnotationSplineInternal)
-        Dim ASplineExternal As AnnotationSplineExternal = TryCast(Scrutinee, AnnotationSplineExternal)
-        Dim ASprocketWheel As AnnotationSprocket = TryCast(Scrutinee, AnnotationSprocket)
-        Dim AWorm As AnnotationSpur = TryCast(Scrutinee, AnnotationSpur)
-        Dim AWormWheel As AnnotationWorm = TryCast(Scrutinee, AnnotationWorm)
+        Dim APulley As AnnotationBeltPulley = TryCast(objSelected, AnnotationBeltPulley)
+        Dim ABevel As AnnotationBevel = TryCast(objSelected, AnnotationBevel)
+        Dim AGearBelt As AnnotationGearBelt = TryCast(objSelected, AnnotationGearBelt)
+        Dim ASplineInternal As AnnotationSplineInternal = TryCast(objSelected, AnnotationSplineInternal)
+        Dim ASplineExternal As AnnotationSplineExternal = TryCast(objSelected, AnnotationSplineExternal)
+        Dim ASprocketWheel As AnnotationSprocket = TryCast(objSelected, AnnotationSprocket)
+        Dim ASpur As AnnotationSpur = TryCast(objSelected, AnnotationSpur)
+        Dim AWorm As AnnotationWorm = TryCast(objSelected, AnnotationWorm)
 
-        If AWheel IsNot Nothing Or ABevel IsNot Nothing Or AGearBelt IsNot Nothing Or ASplineInternal IsNot Nothing Or ASplineExternal IsNot Nothing _
-        Or ASprocketWheel IsNot Nothing Or AWorm IsNot Nothing Or AWormWheel IsNot Nothing Then
+        If APulley IsNot Nothing Or ABevel IsNot Nothing Or AGearBelt IsNot Nothing Or ASplineInternal IsNot Nothing Or ASplineExternal IsNot Nothing _
+        Or ASprocketWheel IsNot Nothing Or ASpur IsNot Nothing Or AWorm IsNot Nothing Then
             Return ComponentActiveType.AnnotationSelectorActive
         End If
 
 
-        Dim AssyPosition As AssyPosition = TryCast(Scrutinee, AssyPosition)
+        Dim AssyPosition As AssyPosition = TryCast(objSelected, AssyPosition)
         If AssyPosition IsNot Nothing Then Return ComponentActiveType.AssyPosition
 
-        Dim Assy As AssemblyGTQ = TryCast(Scrutinee, AssemblyGTQ)
+        Dim Assy As AssemblyGTQ = TryCast(objSelected, AssemblyGTQ)
         If Assy IsNot Nothing Then Return ComponentActiveType.Assembly
 
         Return ComponentActiveType.Other
