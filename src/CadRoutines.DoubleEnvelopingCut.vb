@@ -10,21 +10,21 @@ Partial Module CadRoutines
                     ByVal mUnits As Double, _
                     ByVal RotateRad As Single) As Collection
 
-        Dim objResultCuts As New Collection, objToothCuts(4) As SolidEdgePart.KeyPointCurve
+        Dim objResultCuts As New Collection, objGuideCurves(4) As SolidEdgePart.KeyPointCurve
         Dim oTmpPlane As SolidEdgePart.RefPlane
-        Dim oTmp As SolidEdgeFrameworkSupport.Relation2d, objProfile As SolidEdgePart.Profile
-        Dim x1 As Double, z1 As Double, x2 As Double, y2 As Double, z2 As Double
-        Dim prevX2 As Double, prevY2 As Double, prevZ2 As Double, vDirect(,) As Double
+        Dim objProfile As SolidEdgePart.Profile
+        Dim x1 As Double, y1 As Double, x2 As Double, y2 As Double
+        Dim x3 As Double, y3 As Double, x4 As Double, y4 As Double, vDirect(,) As Double
         Dim aCrossSections() As Object
 
         '----------------------------- GUIDE CURVE 1 ------------------------------
-        objToothCuts(1) = CreateGuideCurveCI(myCAD, objCadPart, colGuideCurves.GuideCurve1, "Curve01", mUnits)
+        objGuideCurves(1) = CreateGuideCurveCI(myCAD, objCadPart, colGuideCurves.GuideCurve1, "Curve01", mUnits)
 
         '----------------------------- GUIDE CURVE 2 ------------------------------
-        objToothCuts(2) = CreateGuideCurveCI(myCAD, objCadPart, colGuideCurves.GuideCurve2, "Curve02", mUnits)
+        objGuideCurves(2) = CreateGuideCurveCI(myCAD, objCadPart, colGuideCurves.GuideCurve2, "Curve02", mUnits)
 
         '----------------------------- GUIDE CURVE 3 ------------------------------
-        objToothCuts(3) = CreateGuideCurveCI(myCAD, objCadPart, colGuideCurves.GuideCurve3, "Curve03", mUnits)
+        objGuideCurves(3) = CreateGuideCurveCI(myCAD, objCadPart, colGuideCurves.GuideCurve3, "Curve03", mUnits)
 
         '------------------------------ SWEEP PROFILE 1 -----------------------------
         ReDim vDirect(2, 2)
@@ -52,7 +52,7 @@ Partial Module CadRoutines
         With colGuideCurves.GuideCurve1(1)
             ' Arguments go in X, Z, Y order with mUnits, matching the point layout in
             ' CreateGuideCurveCI. Each corner then sits on the start of its guide curve.
-            objProfile.Convert3DCoordinate(.Item(0) * mUnits, .Item(2) * mUnits, .Item(1) * mUnits, x1, z1)
+            objProfile.Convert3DCoordinate(.Item(0) * mUnits, .Item(2) * mUnits, .Item(1) * mUnits, x1, y1)
         End With
 
         With colGuideCurves.GuideCurve2(1)
@@ -62,28 +62,28 @@ Partial Module CadRoutines
         ' GuideCurve4 only supplies the fourth corner of the profile. No guide curve is built from
         ' it.
         With colGuideCurves.GuideCurve4(1)
-            objProfile.Convert3DCoordinate(.Item(0) * mUnits, .Item(2) * mUnits, .Item(1) * mUnits, prevX2, prevY2)
+            objProfile.Convert3DCoordinate(.Item(0) * mUnits, .Item(2) * mUnits, .Item(1) * mUnits, x3, y3)
         End With
 
         With colGuideCurves.GuideCurve3(1)
-            objProfile.Convert3DCoordinate(.Item(0) * mUnits, .Item(2) * mUnits, .Item(1) * mUnits, z2, prevZ2)
+            objProfile.Convert3DCoordinate(.Item(0) * mUnits, .Item(2) * mUnits, .Item(1) * mUnits, x4, y4)
         End With
 
         ReDim aCrossSections(3)
         ' The four lines form a closed loop: curve 1 start, curve 2 start, the GuideCurve4 point,
         ' curve 3 start, then back to curve 1.
-        aCrossSections(0) = CreateLineCI(objCadPart, objProfile, x1, z1, 0, Nothing, x2, y2, 0, Nothing, 1, False)
-        aCrossSections(1) = CreateLineCI(objCadPart, objProfile, x2, y2, 0, Nothing, prevX2, prevY2, 0, Nothing, 1, False)
-        aCrossSections(2) = CreateLineCI(objCadPart, objProfile, prevX2, prevY2, 0, Nothing, z2, prevZ2, 0, Nothing, 1, False)
-        aCrossSections(3) = CreateLineCI(objCadPart, objProfile, z2, prevZ2, 0, Nothing, x1, z1, 0, Nothing, 1, False)
+        aCrossSections(0) = CreateLineCI(objCadPart, objProfile, x1, y1, 0, Nothing, x2, y2, 0, Nothing, 1, False)
+        aCrossSections(1) = CreateLineCI(objCadPart, objProfile, x2, y2, 0, Nothing, x3, y3, 0, Nothing, 1, False)
+        aCrossSections(2) = CreateLineCI(objCadPart, objProfile, x3, y3, 0, Nothing, x4, y4, 0, Nothing, 1, False)
+        aCrossSections(3) = CreateLineCI(objCadPart, objProfile, x4, y4, 0, Nothing, x1, y1, 0, Nothing, 1, False)
 
         Dim oRelations2d As SolidEdgeFrameworkSupport.Relations2d = objProfile.Relations2d
         ' Each line's end (keypoint 1) is joined to the next line's start (keypoint 0), so the
         ' profile stays a closed loop and keeps its corners together.
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(0), 1, aCrossSections(1), 0)
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(1), 1, aCrossSections(2), 0)
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(2), 1, aCrossSections(3), 0)
-        oTmp = oRelations2d.AddKeypoint(aCrossSections(3), 1, aCrossSections(0), 0)
+        oRelations2d.AddKeypoint(aCrossSections(0), 1, aCrossSections(1), 0)
+        oRelations2d.AddKeypoint(aCrossSections(1), 1, aCrossSections(2), 0)
+        oRelations2d.AddKeypoint(aCrossSections(2), 1, aCrossSections(3), 0)
+        oRelations2d.AddKeypoint(aCrossSections(3), 1, aCrossSections(0), 0)
 
         Dim oModel As SolidEdgePart.Model = objCadPart.Models.Item(1)
 
@@ -96,9 +96,9 @@ Partial Module CadRoutines
 
         oProfile1(0) = objProfile
         oProfilePlaneLocation1(0) = SolidEdgePart.FeaturePropertyConstants.igProfileBasedCrossSection
-        oCrossSections(0) = objToothCuts(1)
-        oCrossSections(1) = objToothCuts(2)
-        oCrossSections(2) = objToothCuts(3)
+        oCrossSections(0) = objGuideCurves(1)
+        oCrossSections(1) = objGuideCurves(2)
+        oCrossSections(2) = objGuideCurves(3)
 
         oCrossSectionTypes(0) = SolidEdgePart.FeaturePropertyConstants.igEdgeBasedCrossSection
         oCrossSectionTypes(1) = SolidEdgePart.FeaturePropertyConstants.igEdgeBasedCrossSection
@@ -132,9 +132,9 @@ Partial Module CadRoutines
 
                 ' The construction curves and profile are hidden only when a cutout was found.
                 If oSweptcutout IsNot Nothing Then
-                    objToothCuts(1).Visible = False
-                    objToothCuts(2).Visible = False
-                    objToothCuts(3).Visible = False
+                    objGuideCurves(1).Visible = False
+                    objGuideCurves(2).Visible = False
+                    objGuideCurves(3).Visible = False
                     objProfile.Visible = False
                 End If
             End With
@@ -165,15 +165,14 @@ Partial Module CadRoutines
         Dim item As Object, Y As Short
         ' CShort throws on more than 32767 points.
         Dim lNumPoints As Short = CShort(colPoints.Count)
-        Dim xyzDoc As SolidEdgePart.PartDocument = CType(objCadPart, SolidEdgePart.PartDocument)
+        Dim objPartDoc As SolidEdgePart.PartDocument = CType(objCadPart, SolidEdgePart.PartDocument)
         Dim vKPCurve As SolidEdgePart.KeyPointCurve
-        Dim vKPCurves As SolidEdgePart.KeyPointCurves = xyzDoc.Constructions.KeyPointCurves
+        Dim vKPCurves As SolidEdgePart.KeyPointCurves = objPartDoc.Constructions.KeyPointCurves
         ' The array holds three coordinates per point.
         Dim pointArray(0 To lNumPoints * 3 - 1) As Double, n As Short
         Dim keyPointArray() As SolidEdgeConstants.KeyPointType
         Dim pointTypeArray() As SolidEdgeConstants.PointTypeConstants
         Dim contextArray()
-        Dim wormCurvature()
         Dim vEdges As SolidEdgeGeometry.Edges = Nothing
         Dim oEdge As SolidEdgeGeometry.Edge
 
@@ -195,16 +194,13 @@ Partial Module CadRoutines
 
         'Get the edges of the Cylinder:
         'Use the Cylinder edges for the 'begin' and 'end context'
-        ReDim wormCurvature(2)
 
         ' This reads the topology of the first revolved protrusion of the first model. Edges 1 and
         ' 3 give the start and end context of the curve.
-        vEdges = CType(xyzDoc.Models.Item(1). _
+        vEdges = CType(objPartDoc.Models.Item(1). _
             RevolvedProtrusions.Item(1)(SolidEdgeGeometry.FeatureTopologyQueryTypeConstants.igQueryAll), SolidEdgeGeometry.Edges)
 
         oEdge = vEdges.Item(3)
-
-        vKPCurves = xyzDoc.Constructions.KeyPointCurves
 
         ' Only the first point takes edge 1 and only the last takes edge 3. Inner points have no
         ' context. With a single point, only the start context is set.
@@ -223,8 +219,6 @@ Partial Module CadRoutines
                 contextArray(Y) = Nothing
             End If
         Next
-
-        vKPCurve = Nothing
 
         vKPCurve = vKPCurves.AddEx( _
                 lNumPoints, _
