@@ -285,15 +285,13 @@ Partial Module CadRoutines
             ElseIf TypeOf objEntity Is SplineCI Then
 
                 Dim objSpline As SplineCI = objEntity
-                Dim objS As New Object
                 ' A spline always goes into slot 1, whatever b was, so the closing join can reach
                 ' it as the first element. Elements after it continue from slot 2.
                 b = 1
                 ' The spline is built from its own data set and takes RotateRad itself. Whether it
                 ' is constrained as an involute comes from the global option.
-                objS = CreateSplineCI(objPart, oProfile, objSpline.Db, mUnits, objSpline.Is2d, objSpline.Construction, Default1.objOptions.Constrain_Involute_Sketch, RotateRad)
+                arrObj(b) = CreateSplineCI(objPart, oProfile, objSpline.Db, mUnits, objSpline.Is2d, objSpline.Construction, Default1.objOptions.Constrain_Involute_Sketch, RotateRad)
                 arrET(b) = SElineType.Spline
-                arrObj(b) = objS
             End If
         Next
         ' Without a profile there is nothing to join or name.

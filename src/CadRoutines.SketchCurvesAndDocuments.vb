@@ -28,14 +28,14 @@ Partial Module CadRoutines
         Dim z1 As Double
         Dim X2 As Double
         Dim Y2 As Double
-        Dim Y3 As Double
+        Dim prevY As Double
         Dim Z2 As Double
-        Dim Z3 As Double
+        Dim lastY As Double
         Dim dontwrite As Boolean
         Dim prevX As Double
-        Dim Y4 As Double
-        Dim info3 As Double
-        Dim Z4 As Double
+        Dim prevZ As Double
+        Dim lastX As Double
+        Dim lastZ As Double
         Dim objSplineCurve As Object
         Dim objCadDocument As SolidEdgePart.PartDocument
         Dim mySplineCurve As Object
@@ -70,7 +70,6 @@ Partial Module CadRoutines
                 ' Drops a point closer than 0.001 input units to the last kept point. X2 and Y2
                 ' start at 0, so a first point that close to the origin is dropped too.
                 If Formulas.Length(X2, Y2, mySplineArray0, mySplineArray1) < 0.001 Then
-                    numpts = numpts + 1 - 1
                     Continue For
                 End If
                 numpts = numpts + 1
@@ -131,10 +130,10 @@ Partial Module CadRoutines
 
             If i > 0 Then
                 ' Compares raw input rounded to 4 decimals against the last kept point only.
-                ' prevX, Y3 and Y4 change only when a point is kept.
+                ' prevX, prevY and prevZ change only when a point is kept.
                 If Math.Round(prevX, 4) = Math.Round(myArray(i * 3 + 0), 4) Then
-                    If Math.Round(Y3, 4) = Math.Round(myArray(i * 3 + 1), 4) Then
-                        If Math.Round(Y4, 4) = Math.Round(myArray(i * 3 + 2), 4) Then
+                    If Math.Round(prevY, 4) = Math.Round(myArray(i * 3 + 1), 4) Then
+                        If Math.Round(prevZ, 4) = Math.Round(myArray(i * 3 + 2), 4) Then
                             dontwrite = True
                             ReDim Preserve myFilteredArray(0 To myFilteredArray.Length - 3)
                         End If
@@ -144,8 +143,8 @@ Partial Module CadRoutines
             If dontwrite = False Then
 
                 prevX = myArray(i * 3 + 0)
-                Y3 = myArray(i * 3 + 1)
-                Y4 = myArray(i * 3 + 2)
+                prevY = myArray(i * 3 + 1)
+                prevZ = myArray(i * 3 + 2)
 
                 myFilteredArray(link) = x1
                 myFilteredArray(link + 1) = y1
@@ -158,15 +157,15 @@ Partial Module CadRoutines
             If i = Int(Num_Pts / 2) Then firstY = y1
 
 
-            ' X2 and Y2 become the first point. info3 and Z3 end up as the last projected point,
+            ' X2 and Y2 become the first point. lastX and lastY end up as the last projected point,
             ' even if that point was dropped as a duplicate.
             If i = 0 Then
                 X2 = x1
                 Y2 = y1
             End If
 
-            info3 = x1
-            Z3 = y1
+            lastX = x1
+            lastY = y1
 
         Next
         mySplineCurve = Nothing
@@ -181,15 +180,15 @@ Partial Module CadRoutines
 
 
         Dim allrels As SolidEdgeFrameworkSupport.Relations2d = objSketch.Relations2d
-        ' Z4 keeps its default of 0, so the closing lines are skipped only when the last point
+        ' lastZ keeps its default of 0, so the closing lines are skipped only when the last point
         ' projects to exactly (0, 0).
-        If info3 = 0 And Z3 = 0 And Z4 = 0 Then
+        If lastX = 0 And lastY = 0 And lastZ = 0 Then
         Else
 
             ' The angle is treated as degrees and converted to radians. The apex offset is a tenth
             ' of the chord length.
-            Dim myAngle As Double = GearTeqSE.Formulas.GetLineAngle(X2, Y2, info3, Z3) * (Math.PI / 180)
-            Dim LineLength As Double = GearTeqSE.Formulas.CalculateLineLength(X2, Y2, info3, Z3) / 10
+            Dim myAngle As Double = GearTeqSE.Formulas.GetLineAngle(X2, Y2, lastX, lastY) * (Math.PI / 180)
+            Dim LineLength As Double = GearTeqSE.Formulas.CalculateLineLength(X2, Y2, lastX, lastY) / 10
 
 
             ' Picks which side of the chord the apex lies on. Angles above 1.58 rad are forced to
@@ -206,8 +205,8 @@ Partial Module CadRoutines
             End If
 
 
-            Dim centerX As Double = (info3 + X2) / 2
-            Dim centerY As Double = (Z3 + Y2) / 2
+            Dim centerX As Double = (lastX + X2) / 2
+            Dim centerY As Double = (lastY + Y2) / 2
 
 
             ' For example, a chord from (0,0) to (10,0) at angle 0 turns to π/2, putting the apex
@@ -217,7 +216,7 @@ Partial Module CadRoutines
 
             ' The two lines run from the last point to the apex, then from the apex to the first
             ' point.
-            Dim myLine As SolidEdgeFrameworkSupport.Line2d = objSketch.Lines2d.AddBy2Points(info3, Z3, midX, midY)
+            Dim myLine As SolidEdgeFrameworkSupport.Line2d = objSketch.Lines2d.AddBy2Points(lastX, lastY, midX, midY)
             Dim myOtherLine As SolidEdgeFrameworkSupport.Line2d = objSketch.Lines2d.AddBy2Points(midX, midY, X2, Y2)
 
 

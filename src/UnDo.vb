@@ -28,8 +28,7 @@ Public Class UnDo
 
         ' Reference types are stored as the same object, so later changes to it also change this
         ' entry.
-        Dim gvOld As Object = propVal
-        undoStack.Add(gvOld)
+        undoStack.Add(propVal)
 
     End Sub
     Public Sub Undo()
