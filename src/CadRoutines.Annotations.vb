@@ -19,15 +19,15 @@ Partial Module CadRoutines
 
     End Sub
     Public Sub InsertAnnotationsPlanetAssemblyNote(ByVal AsText As Boolean)
-        Dim sglNDec As Options.enmDecimalPlaces
+        Dim eDecimals As Options.enmDecimalPlaces
 
-        sglNDec = objOptions.Decimal_Places
+        eDecimals = objOptions.Decimal_Places
         ' The caller's Decimal_Places setting is written back straight away. It is therefore
         ' already restored on the early exits that skip the restore at the end.
         objOptions.Decimal_Places = Options.enmDecimalPlaces.Normal
         'addition to prevent crash caused by percision number
 
-        objOptions.Decimal_Places = sglNDec
+        objOptions.Decimal_Places = eDecimals
         Dim objPosition As AssyPosition = objActivePosition
         Dim strInputData As String = ""
 
@@ -64,7 +64,7 @@ Partial Module CadRoutines
 
             Case Options.PlanetMode.None
                 MessageBox.Show("The active GearTeq assembly is not a planet system.", "GearTeqSE", MessageBoxButtons.OK)
-                objOptions.Decimal_Places = sglNDec
+                objOptions.Decimal_Places = eDecimals
                 Exit Sub
 
                 'Case Planet Assembly Note for Figures 1 and 2
@@ -129,17 +129,17 @@ Partial Module CadRoutines
             Case Else
         End Select
 
-        objOptions.Decimal_Places = sglNDec
+        objOptions.Decimal_Places = eDecimals
     End Sub
 
     Public Sub InsertAnnotationsGearAssemblyNote(ByVal AsText As Boolean)
-        Dim sglNDec As Options.enmDecimalPlaces
+        Dim eDecimals As Options.enmDecimalPlaces
 
-        sglNDec = objOptions.Decimal_Places
+        eDecimals = objOptions.Decimal_Places
         objOptions.Decimal_Places = Options.enmDecimalPlaces.Normal
         'addition to prevent crash caused by percision number
 
-        objOptions.Decimal_Places = sglNDec
+        objOptions.Decimal_Places = eDecimals
         Dim objPosition As AssyPosition = objActivePosition
         Dim strInputData As String = ""
 
@@ -150,7 +150,7 @@ Partial Module CadRoutines
         ' A result of one line or none is treated as no gear-mate note for this position.
         If sNoteText.Length <= 1 Then
             MessageBox.Show("The active assembly position does not contain a spur component with a gear mate.", "GearTeqSE", MessageBoxButtons.OK)
-            objOptions.Decimal_Places = sglNDec
+            objOptions.Decimal_Places = eDecimals
             Exit Sub
         End If
 
@@ -194,7 +194,7 @@ Partial Module CadRoutines
             MessageBox.Show("Sorry, this function is not available for the Solid Edge version at this time.", "GearTeqSE", MessageBoxButtons.OK)
         End If
 
-        objOptions.Decimal_Places = sglNDec
+        objOptions.Decimal_Places = eDecimals
     End Sub
     Public Sub InsertAnnotationsSplineAssembly(ByVal AsText As Boolean)
 
@@ -255,8 +255,6 @@ Partial Module CadRoutines
 
     Public Sub InsertAnnotations(ByVal AsText As Boolean)
 
-        'This Sub supports the functional request FR PD14-0444 described in full in the GearTeqSE Planning Report
-
         Dim strInputData As String = ""
 
         objCAD = GetCAD()
@@ -299,7 +297,7 @@ Partial Module CadRoutines
             Dim objSpur As Spur = CType(objActiveComponent, Spur)
             ' Only a helix angle above 0.0002 is passed as helical, so near-zero angles count as
             ' straight spur teeth.
-            strAnnoText = vAct.CreateAnnotationString(strInputData, objSpur.dblHelicalAngle > 0.0002, CType(objSpur, Spur).External_Internal_Rack)
+            strAnnoText = vAct.CreateAnnotationString(strInputData, objSpur.dblHelicalAngle > 0.0002, objSpur.External_Internal_Rack)
         ElseIf TypeOf objActiveComponent Is Bevel Then
             strAnnoText = vAct.CreateAnnotationString(strInputData)
         ElseIf TypeOf objActiveComponent Is Sprocket Then
@@ -339,26 +337,26 @@ Partial Module CadRoutines
 
         Dim strOutput As String = ""
         Dim sAnnoArray() As String = {""}
-        Dim Itemp As Int16 = 0
-        Dim Index2 As Int16
-        Dim Index0 As Int16
+        Dim intCloseQuote As Int16 = 0
+        Dim intOpenQuote As Int16
+        Dim intNameLength As Int16
         Dim strNote As String
 
         ' Pulls each quoted name out of strAnnoText. Text between a closing quote and the next
         ' opening quote is skipped. For "A","B" the pairs sit at 1-3 and 5-7, giving {"", "A",
         ' "B"}. Element 0 always stays "".
-        Do Until (Itemp + 1) >= InStrRev(strAnnoText, Chr(34)) ' "
+        Do Until (intCloseQuote + 1) >= InStrRev(strAnnoText, Chr(34)) ' "
             ' InStr positions are stored in Int16, so an annotation string longer than 32767
             ' characters overflows here.
-            Index2 = InStr(Itemp + 1, strAnnoText, Chr(34)) ' "
-            Itemp = InStr(Index2 + 1, strAnnoText, Chr(34)) ' "
+            intOpenQuote = InStr(intCloseQuote + 1, strAnnoText, Chr(34)) ' "
+            intCloseQuote = InStr(intOpenQuote + 1, strAnnoText, Chr(34)) ' "
             ' The array grows before the checks. An empty pair ("") leaves its slot Nothing, and
             ' an unmatched last quote leaves a trailing Nothing slot.
             ReDim Preserve sAnnoArray(sAnnoArray.Length)
-            If Itemp = 0 Then Exit Do
-            Index0 = Itemp - Index2 - 1
-            If Index0 < 0 Then Exit Do
-            strNote = Mid(strAnnoText, Index2 + 1, Index0).ToString
+            If intCloseQuote = 0 Then Exit Do
+            intNameLength = intCloseQuote - intOpenQuote - 1
+            If intNameLength < 0 Then Exit Do
+            strNote = Mid(strAnnoText, intOpenQuote + 1, intNameLength)
             If strNote <> "" Then
                 sAnnoArray(sAnnoArray.Length - 1) = strNote
             End If

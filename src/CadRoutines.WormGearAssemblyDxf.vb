@@ -60,10 +60,8 @@ Partial Module CadRoutines
 
         Dim lngCRet As Long
         objCAD.ActivateDoc2("InterimAssy.SLDASM", False, lngCRet)
-        Dim objWG As WormGearSet
-        objWG = objC
         Dim dblJogAmount As Double
-        With objWG
+        With objC
             ' Cases are tested top down and the first match wins, so each bound is an upper limit
             ' only. The factor is 1.25 below 15 teeth, 1.35 from 15 to 36, 1.5 from 37 to 119 and
             ' 2 from 120 up. Lead 10, scale 1 and 40 teeth give a jog of 15.
