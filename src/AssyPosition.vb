@@ -118,7 +118,7 @@ Public Class AssyPosition
             Default1.CadCase("GEAR MESH DATA"),
             Default1.CadCase("Gear: " & objGear.strName & ", " & objGear.intNumberOfTeeth & " teeth, pitch diameter " & Format(objGear.dblPitchDiameter, strFormat & objGear.LengthUnits)),
             Default1.CadCase("Mating Gear: " & objOther.strName & ", " & objOther.intNumberOfTeeth & " teeth, pitch diameter " & Format(objOther.dblPitchDiameter, strFormat & objGear.LengthUnits)),
-            Default1.CadCase("Module: " & Format(objGear.dblModule, strFormat) & "   Diametral Pitch: " & Format(25.4 / objGear.dblModule, strFormat)),
+            Default1.CadCase("Module: " & Format(objGear.dblModule, strFormat) & "   Diametral Pitch: " & Format(Default1.m254 / objGear.dblModule, strFormat)),
             Default1.CadCase("Ratio: " & Format(objOther.intNumberOfTeeth / objGear.intNumberOfTeeth, strFormat) & ":1"),
             Default1.CadCase("Center Distance: " & Format(dblCenter, strFormat & objGear.LengthUnits))}
     End Function

@@ -180,7 +180,7 @@ Public Class BeltPulley
         Dim objPart As New PartFeaturesALL
         Dim F As Double = dblFaceWidth, Ro As Double = dblOutsideDiameter / 2
         Dim bg As Double = GrooveValue(0), hg As Double = GrooveValue(1)
-        Dim bb As Double = bg - 2 * hg * Math.Tan(Groove_Angle / 2 * Math.PI / 180)
+        Dim bb As Double = bg - 2 * hg * Math.Tan(Groove_Angle / 2 * Default1.Degree)
         Dim dblPoints As New List(Of Double) From {0, -F / 2, Ro, -F / 2}
         For i As Integer = 0 To intNumberOfGrooves - 1
             Dim yc As Double = -F / 2 + GrooveValue(4) + i * GrooveValue(3)

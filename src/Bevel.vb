@@ -73,11 +73,11 @@ Public Class Bevel
     <Category("b Inputs"), Description("Diametral Pitch is the number of teeth per inch of pitch diameter at the outer end (25.4 / module).")> _
     Public Property Diametral_Pitch() As String
         Get
-            Return Format(25.4 / dblModule, strDecimals)
+            Return Format(Default1.m254 / dblModule, strDecimals)
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = 25.4 / dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = Default1.m254 / dbl
         End Set
     End Property
 
@@ -201,7 +201,7 @@ Public Class Bevel
     Public ReadOnly Property Whole_Depth() As Double
         Get
             If Bevel_Type = BevelType.Spiral Then Return 1.888 * dblModuleLength
-            Return 2.188 * dblModuleLength + If(inch = 1, 0.002, 0.0508)
+            Return 2.188 * dblModuleLength + 0.002 * dblInch
         End Get
     End Property
 
@@ -391,7 +391,7 @@ Public Class Bevel
     ''' <summary>The module in the component's length units.</summary>
     Private ReadOnly Property dblModuleLength() As Double
         Get
-            Return dblModule / If(inch = 1, 25.4, 1)
+            Return dblModule / If(inch = 1, Default1.m254, 1)
         End Get
     End Property
 

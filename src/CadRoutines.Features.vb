@@ -149,7 +149,7 @@ Partial Module CadRoutines
                                 myAxis,
                                 SolidEdgePart.FeaturePropertyConstants.igLeft,
                                 SEconst.igLineEnd,
-                                2 * Math.PI)
+                                PI2)
                 oRevolve = oNewCut
                 ' A rejected name is ignored so the feature is still kept.
                 Try
@@ -164,7 +164,7 @@ Partial Module CadRoutines
                     oProfiles,
                     myAxis,
                     FeaturePropertyConstants.igLeft,
-                    2 * Math.PI)
+                    PI2)
                 ' The newest protrusion is the last item, so that is the one that gets named.
                 Dim oNewProtrusion As RevolvedProtrusion = objBaseModel.RevolvedProtrusions.Item(objBaseModel.RevolvedProtrusions.Count)
                 oRevolve = oNewProtrusion

@@ -85,18 +85,18 @@ Partial Module CadRoutines
 				' A negative angle is applied as its magnitude on the normal side and a positive
 				' one on the reverse side, so the sign only picks the side. Degrees become
 				' radians, e.g. -30 gives 0.5236 on the normal side.
-				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(3), Abs(dblAngle * Math.PI / 180), SolidEdgePart.ReferenceElementConstants.igNormalSide, objAxis, SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
+				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(3), Abs(dblAngle * Degree), SolidEdgePart.ReferenceElementConstants.igNormalSide, objAxis, SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
 			Else
-				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(3), Abs(dblAngle * Math.PI / 180), SolidEdgePart.ReferenceElementConstants.igReverseNormalSide, objAxis, SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
+				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(3), Abs(dblAngle * Degree), SolidEdgePart.ReferenceElementConstants.igReverseNormalSide, objAxis, SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
 			End If
 		Else
 			If DirSE = HelixDirection.Right_Hand Then
 				' The angle is measured from plane 1 as its complement, pivoting on plane 3, so 20
 				' degrees becomes 70, or 1.2217 radians. Right hand takes the reverse normal side
 				' and any other direction takes the normal side.
-				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(1), (90 - dblAngle) * Math.PI / 180, SolidEdgePart.ReferenceElementConstants.igReverseNormalSide, objPart.RefPlanes.Item(3), SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
+				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(1), (90 - dblAngle) * Degree, SolidEdgePart.ReferenceElementConstants.igReverseNormalSide, objPart.RefPlanes.Item(3), SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
 			Else
-				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(1), (90 - dblAngle) * Math.PI / 180, SolidEdgePart.ReferenceElementConstants.igNormalSide, objPart.RefPlanes.Item(3), SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
+				objRP = objPart.RefPlanes.AddAngularByAngle(objCadPart.RefPlanes(1), (90 - dblAngle) * Degree, SolidEdgePart.ReferenceElementConstants.igNormalSide, objPart.RefPlanes.Item(3), SolidEdgePart.ReferenceElementConstants.igPivotEnd, Reflection.Missing.Value)
 			End If
 		End If
 		Return objRP
@@ -266,7 +266,7 @@ Partial Module CadRoutines
 		' metres: 2 in gives 0.0508.
 		If objComponent.Units = ciUnits.Inches Then
 
-			Return 0.0254
+			Return m0254
 
 		Else
 

@@ -187,7 +187,7 @@ Partial Module CadRoutines
 
             ' The angle is treated as degrees and converted to radians. The apex offset is a tenth
             ' of the chord length.
-            Dim myAngle As Double = GearTeqSE.Formulas.GetLineAngle(X2, Y2, lastX, lastY) * (Math.PI / 180)
+            Dim myAngle As Double = GearTeqSE.Formulas.GetLineAngle(X2, Y2, lastX, lastY) * Degree
             Dim LineLength As Double = GearTeqSE.Formulas.CalculateLineLength(X2, Y2, lastX, lastY) / 10
 
 
@@ -347,7 +347,7 @@ Partial Module CadRoutines
 
 
         ' The same factor is returned whatever objC is. For example, 2 in × 0.0254 = 0.0508 m.
-        dblModelLinearScaling = 0.0254       'conversion factor from inches
+        dblModelLinearScaling = m0254       'conversion factor from inches
         GetCadScaling = dblModelLinearScaling
 
 

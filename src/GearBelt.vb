@@ -142,7 +142,7 @@ Public Class GearBelt
     ''' </summary>
     Private Function BeltValue(ByVal intColumn As Integer) As Double
         If intColumn = 4 Then Return dblBelt(Belt_Profile, 4)
-        Return dblBelt(Belt_Profile, intColumn) * If(inch = 1, 1 / 25.4, 1)
+        Return dblBelt(Belt_Profile, intColumn) * If(inch = 1, 1 / Default1.m254, 1)
     End Function
 
     ''' <summary>
@@ -155,7 +155,7 @@ Public Class GearBelt
         Dim objPart As New PartFeaturesALL
         Dim F As Double = dblFaceWidth, Ro As Double = Diameter_Outside / 2
         Dim Rr As Double = Ro - BeltValue(2), bw As Double = BeltValue(3)
-        Dim beta As Double = BeltValue(4) / 2 * Math.PI / 180, rb As Double = BeltValue(5), rt As Double = BeltValue(6)
+        Dim beta As Double = BeltValue(4) / 2 * Default1.Degree, rb As Double = BeltValue(5), rt As Double = BeltValue(6)
         objPart.PartName = strName
         RevolveBlank(objPart, GearGeometry.RevolveSketch("Blank", -F / 2, F / 2, 0, Ro), F, F)
 

@@ -42,7 +42,7 @@ Public MustInherit Class GearComponent
         End Get
         Set(ByVal Value As ciUnits)
             If Value <> m_Units Then
-                Dim f As Double = If(Value = ciUnits.Inches, 1 / 25.4, 25.4)
+                Dim f As Double = If(Value = ciUnits.Inches, 1 / Default1.m254, Default1.m254)
                 ScaleLengths(f)
                 If objHub IsNot Nothing Then objHub.Scale(f)
                 m_Units = Value
@@ -82,7 +82,7 @@ Public MustInherit Class GearComponent
     ''' </summary>
     Protected ReadOnly Property dblInch() As Double
         Get
-            Return If(m_Units = ciUnits.Inches, 1, 25.4)
+            Return If(m_Units = ciUnits.Inches, 1, Default1.m254)
         End Get
     End Property
 
@@ -111,7 +111,7 @@ Public MustInherit Class GearComponent
     ''' </summary>
     Protected Function DefaultBore() As Double
         Dim dblBore As Double = Default1.objOptions.dblDefaultBoreSize
-        If Default1.objOptions.inch <> inch Then dblBore *= If(inch = 1, 1 / 25.4, 25.4)
+        If Default1.objOptions.inch <> inch Then dblBore *= If(inch = 1, 1 / Default1.m254, Default1.m254)
         Return dblBore
     End Function
 
@@ -215,7 +215,7 @@ Public MustInherit Class GearComponent
             .Plane = PartFeaturesALL.PlanesCI.Top
             .PatternType = EntitiesCI.PatternType.Circular
             .TeethToPattern = CShort(intCount)
-            .RepeatIncrement = 2 * Math.PI / intCount
+            .RepeatIncrement = Default1.PI2 / intCount
             .dblPatternRadius = dblRadius
         End With
     End Sub

@@ -101,7 +101,7 @@ Public MustInherit Class Spline
     <Category("b Teeth"), Description("Module is the metric view of the pitch, 25.4/P in millimetres.")> _
     Public ReadOnly Property Modular() As Double
         Get
-            Return 25.4 / dblDiametralPitch
+            Return Default1.m254 / dblDiametralPitch
         End Get
     End Property
 

@@ -196,12 +196,12 @@ Public Class Sprocket
         Dim dblHalf As Double = Math.PI / N
         Dim ay As Double = P / 2 / Math.Sin(dblHalf)
         Dim R As Double = 0.5025 * Dr + 0.0015 * dblInch
-        Dim A As Double = (35 + 60 / N) * Math.PI / 180, B As Double = (18 - 56 / N) * Math.PI / 180
+        Dim A As Double = (35 + 60 / N) * Default1.Degree, B As Double = (18 - 56 / N) * Default1.Degree
         Dim cx As Double = -0.8 * Dr * Math.Cos(A), cy As Double = ay + 0.8 * Dr * Math.Sin(A)
         Dim E As Double = R + 0.8 * Dr
         Dim xx As Double = R * Math.Cos(A), xy As Double = ay - R * Math.Sin(A)
         Dim yx As Double = cx + E * Math.Cos(B - A), yy As Double = cy + E * Math.Sin(B - A)
-        Dim L As Double = Dr * (1.4 * Math.Sin((17 - 64 / N) * Math.PI / 180) - 0.8 * Math.Sin(B))
+        Dim L As Double = Dr * (1.4 * Math.Sin((17 - 64 / N) * Default1.Degree) - 0.8 * Math.Sin(B))
         Dim zx As Double = yx - L * Math.Sin(B - A), zy As Double = yy + L * Math.Cos(B - A)
         Dim bx As Double = 1.4 * Dr * Math.Cos(dblHalf), by As Double = ay - 1.4 * Dr * Math.Sin(dblHalf)
         Dim F As Double = Math.Sqrt((zx - bx) ^ 2 + (zy - by) ^ 2)

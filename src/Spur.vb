@@ -98,11 +98,11 @@ Public Class Spur
     <Category("b Teeth"), Description("Pitch Diametral is the number of teeth per inch of pitch diameter (transverse). It is the same pitch as Modular: 25.4 / module.")> _
     Public Property Pitch_Diametral() As String
         Get
-            Return Format(25.4 / dblModule, "0.0000")
+            Return Format(Default1.m254 / dblModule, "0.0000")
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = 25.4 / dbl
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblModule = Default1.m254 / dbl
         End Set
     End Property
 
@@ -263,7 +263,7 @@ Public Class Spur
     <Category("d Geometry"), Description("Pitch Diametral Normal is the diametral pitch normal to the teeth: Pitch Diametral / cos(helix angle).")> _
     Public ReadOnly Property Pitch_Diametral_Normal() As Double
         Get
-            Return 25.4 / Normal_Module
+            Return Default1.m254 / Normal_Module
         End Get
     End Property
 
@@ -347,7 +347,7 @@ Public Class Spur
     <Category("d Geometry"), Description("Dedendum is the depth below the pitch circle: (addendum + clearance coefficient - x) x normal module, plus the additional clearance.")> _
     Public ReadOnly Property Dedendum() As Double
         Get
-            Return (dblAddendumCoef + dblClearanceCoef - dblAddendumModification) * dblNormalModuleLength + dblClearanceAdditional * If(inch = 1, 1, 25.4)
+            Return (dblAddendumCoef + dblClearanceCoef - dblAddendumModification) * dblNormalModuleLength + dblClearanceAdditional * dblInch
         End Get
     End Property
 
@@ -514,7 +514,7 @@ Public Class Spur
     ''' <summary>
     ''' The transverse module in mm, always: 25.4 / diametral pitch.
     ''' </summary>
-    <Browsable(False)> Public Property dblModule() As Double = 25.4 / 12
+    <Browsable(False)> Public Property dblModule() As Double = Default1.m254 / 12
     ''' <summary>
     ''' The normal pressure angle in degrees.
     ''' </summary>
@@ -557,7 +557,7 @@ Public Class Spur
     ''' </summary>
     Private ReadOnly Property dblModuleLength() As Double
         Get
-            Return dblModule / If(inch = 1, 25.4, 1)
+            Return dblModule / If(inch = 1, Default1.m254, 1)
         End Get
     End Property
 
@@ -728,7 +728,7 @@ Public Class Spur
         Else
             objPart.SketchExtrudeTooth = ToothCut(objSpaceSketch, F, myAP)
         End If
-        objPart.Pattern.RepeatIncrement = 2 * Math.PI / intNumberOfTeeth
+        objPart.Pattern.RepeatIncrement = Default1.PI2 / intNumberOfTeeth
         objPart.Pattern.dblPatternRadius = R
         ' The hub and bore belong to external gears: a ring gear's bore is its teeth.
         If Not blnInternal Then

@@ -90,11 +90,11 @@ Public Class WormGearSet
     <Category("b Pitch"), Description("Module is the axial module in millimetres (wheel pitch diameter per tooth). It and Diametral Pitch are one value.")> _
     Public Property Modular() As String
         Get
-            Return Format(dblAxialModule * If(inch = 1, 25.4, 1), "0.0000")
+            Return Format(dblAxialModule * If(inch = 1, Default1.m254, 1), "0.0000")
         End Get
         Set(ByVal Value As String)
             Dim dbl As Double
-            If ParseNumber(Value, dbl) And dbl > 0 Then dblAxialModule = dbl / If(inch = 1, 25.4, 1)
+            If ParseNumber(Value, dbl) And dbl > 0 Then dblAxialModule = dbl / If(inch = 1, Default1.m254, 1)
         End Set
     End Property
 
@@ -223,21 +223,21 @@ Public Class WormGearSet
     <Category("f Calculated"), Description("Diametral Pitch Normal is the axial diametral pitch divided by the cosine of the lead angle.")> _
     Public ReadOnly Property Diametral_Pitch_Normal() As Double
         Get
-            Return dblInch / dblAxialModule / Cos(dblLeadAngle * PI / 180)
+            Return dblInch / dblAxialModule / Cos(dblLeadAngle * Default1.Degree)
         End Get
     End Property
 
     <Category("f Calculated"), Description("Module Normal is the axial module (mm) times the cosine of the lead angle.")> _
     Public ReadOnly Property Module_Normal() As Double
         Get
-            Return dblAxialModule * If(inch = 1, 25.4, 1) * Cos(dblLeadAngle * PI / 180)
+            Return dblAxialModule * If(inch = 1, Default1.m254, 1) * Cos(dblLeadAngle * Default1.Degree)
         End Get
     End Property
 
     <Category("f Calculated"), Description("Pressure Angle Normal: tan(normal) = tan(axial) x cos(lead angle), in degrees.")> _
     Public ReadOnly Property Pressure_Angle_Normal() As Double
         Get
-            Return Atan(Tan(dblPressureAngle * PI / 180) * Cos(dblLeadAngle * PI / 180)) * 180 / PI
+            Return Atan(Tan(dblPressureAngle * Default1.Degree) * Cos(dblLeadAngle * Default1.Degree)) / Default1.Degree
         End Get
     End Property
 
@@ -314,7 +314,7 @@ Public Class WormGearSet
     <Category("f Calculated"), Description("Fillet Radius is the largest root fillet the 0.25 module clearance takes: clearance / (1 - sin(pressure angle)).")> _
     Public ReadOnly Property Fillet_Radius() As Double
         Get
-            Return dblClearance / (1 - Sin(dblPressureAngle * PI / 180))
+            Return dblClearance / (1 - Sin(dblPressureAngle * Default1.Degree))
         End Get
     End Property
 
@@ -335,7 +335,7 @@ Public Class WormGearSet
     <Category("f Calculated"), Description("Contact Ratio is the mid-plane contact ratio of the wheel with the worm's rack section (textbook rack and gear formula).")> _
     Public ReadOnly Property Contact_Ratio() As Double
         Get
-            Dim a As Double = dblPressureAngle * PI / 180
+            Dim a As Double = dblPressureAngle * Default1.Degree
             Dim R As Double = dblPitchDiameter / 2
             Dim Ra As Double = R + Addendum_Gear
             Dim Rb As Double = dblBaseDiameter / 2
@@ -348,14 +348,14 @@ Public Class WormGearSet
     <Category("f Calculated"), Description("Tooth Thickness Gear is the wheel's tooth thickness at the pitch circle in the mid plane.")> _
     Public ReadOnly Property Tooth_Thickness_Gear() As Double
         Get
-            Return PI * dblAxialModule / 2 + 2 * dblAddendumModWheel * dblAxialModule * Tan(dblPressureAngle * PI / 180) - dblBacklashGear
+            Return PI * dblAxialModule / 2 + 2 * dblAddendumModWheel * dblAxialModule * Tan(dblPressureAngle * Default1.Degree) - dblBacklashGear
         End Get
     End Property
 
     <Category("f Calculated"), Description("Tooth Thickness Worm is the worm's axial thread thickness at the pitch line.")> _
     Public ReadOnly Property Tooth_Thickness_Worm() As Double
         Get
-            Return PI * dblAxialModule / 2 + 2 * dblAddendumModWorm * dblAxialModule * Tan(dblPressureAngle * PI / 180) - dblBacklashWorm
+            Return PI * dblAxialModule / 2 + 2 * dblAddendumModWorm * dblAxialModule * Tan(dblPressureAngle * Default1.Degree) - dblBacklashWorm
         End Get
     End Property
 
@@ -416,7 +416,7 @@ Public Class WormGearSet
     ''' </summary>
     <Browsable(False)> Public ReadOnly Property dblBaseDiameter() As Double
         Get
-            Return dblPitchDiameter * Cos(dblPressureAngle * PI / 180)
+            Return dblPitchDiameter * Cos(dblPressureAngle * Default1.Degree)
         End Get
     End Property
 
@@ -434,7 +434,7 @@ Public Class WormGearSet
     ''' </summary>
     <Browsable(False)> Public ReadOnly Property dblLeadAngle() As Double
         Get
-            Return Atan(dblWormLead / (PI * dblWormPitchDiameter)) * 180 / PI
+            Return Atan(dblWormLead / (PI * dblWormPitchDiameter)) / Default1.Degree
         End Get
     End Property
 
@@ -443,7 +443,7 @@ Public Class WormGearSet
     ''' </summary>
     <Browsable(False)> Public ReadOnly Property dblGearLead() As Double
         Get
-            Return PI * dblPitchDiameter / Tan(dblLeadAngle * PI / 180)
+            Return PI * dblPitchDiameter / Tan(dblLeadAngle * Default1.Degree)
         End Get
     End Property
 
@@ -522,7 +522,7 @@ Public Class WormGearSet
                 ' distance, so the section is the worm thread's axial section (root to beyond
                 ' the throat), moved along the worm axis by the lead for the plane's turn.
                 Dim dblInner As Double = dblWormPitchDiameter / 2 - Dedendum_Worm
-                Dim dblMax As Double = Min(75 * PI / 180, Asin(Min(1, F / (2 * dblInner))))
+                Dim dblMax As Double = Min(75 * Default1.Degree, Asin(Min(1, F / (2 * dblInner))))
                 Dim intSections As Integer = (GearGeometry.InvolutePoints() \ 5) * 2 + 1
                 Dim dblHand As Double = If(Direction_Gear = Direction.Right_Hand, 1, -1)
                 With objPart.SketchLoftTooth
@@ -534,8 +534,8 @@ Public Class WormGearSet
                         Dim objSketch As New SketchCI
                         objSketch.SketchName = "ToothSection" & i.ToString
                         objSketch.Plane = PartFeaturesALL.PlanesCI.WormGearToothByWormAxis
-                        objSketch.dblPlaneAngle = dblTurn * 180 / PI
-                        objSketch.Entities = SpaceOutline(dblRoot, dblTip + dblClearance, R, dblSpace, dblHand * dblWormLead * dblTurn / (2 * PI), False)
+                        objSketch.dblPlaneAngle = dblTurn / Default1.Degree
+                        objSketch.Entities = SpaceOutline(dblRoot, dblTip + dblClearance, R, dblSpace, dblHand * dblWormLead * dblTurn / Default1.PI2, False)
                         .AddSection(objSketch, 0, True)
                     Next
                 End With
@@ -610,7 +610,7 @@ Public Class WormGearSet
     ''' other direction. blnRadialX puts the radius on sketch X, otherwise on sketch Y.
     ''' </summary>
     Private Function SpaceOutline(ByVal r1 As Double, ByVal r2 As Double, ByVal dblPitch As Double, ByVal dblSpace As Double, ByVal dblCentre As Double, ByVal blnRadialX As Boolean) As Collection
-        Dim t As Double = Tan(dblPressureAngle * PI / 180)
+        Dim t As Double = Tan(dblPressureAngle * Default1.Degree)
         Dim h1 As Double = dblSpace / 2 + (r1 - dblPitch) * t
         Dim h2 As Double = dblSpace / 2 + (r2 - dblPitch) * t
         If blnRadialX Then
@@ -675,7 +675,7 @@ Public Class WormGearSet
         Dim r As Double = dblWormPitchDiameter / 2
         Dim r1 As Double = r - Dedendum_Worm
         Dim r2 As Double = dblWormOD / 2 + dblClearance
-        Dim t As Double = Tan(dblPressureAngle * PI / 180)
+        Dim t As Double = Tan(dblPressureAngle * Default1.Degree)
         Dim dblSpace As Double = PI * dblAxialModule - Tooth_Thickness_Worm
         Dim h1 As Double = dblSpace / 2 + (r1 - r) * t
         Dim h2 As Double = dblSpace / 2 + (r2 - r) * t
@@ -683,7 +683,7 @@ Public Class WormGearSet
         Dim dblSpan As Double = Asin(Min(1, h / dblRhoOut)) + (h2 / dblRhoOut)
         Dim dblRatio As Double = intNumberOfTeeth / intThreads * If(Direction_Gear = Direction.Right_Hand, -1, 1)
         Dim intPoints As Integer = GearGeometry.InvolutePoints()
-        intPoints = Max(intPoints, CInt(Ceiling(2 * dblSpan * Abs(dblRatio) / (2 * PI) * intPoints))) + 1
+        intPoints = Max(intPoints, CInt(Ceiling(2 * dblSpan * Abs(dblRatio) / Default1.PI2 * intPoints))) + 1
         With objPart.GuideCurveSet
             .Name = "DoubleEnvelope"
             .GuideCurve1 = GuideCurve(r1, -h1, dblSpan, dblRatio, intPoints)
