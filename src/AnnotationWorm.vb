@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 
 ''' <summary>
-''' The annotation selector of a worm gear set: one Boolean a custom property that
+''' The annotation selector of a worm gear set: one Boolean per custom property that
 ''' ProcessCustomProperty writes for the set (spaces in the name become underscores). The ticked
 ''' names are inserted into a drawing as text or a table.
 ''' </summary>
@@ -10,7 +10,7 @@ Public Class AnnotationWorm
     ''' <summary>
     ''' The custom property names in the order ProcessCustomProperty writes them.
     ''' </summary>
-    Private Shared ReadOnly m_strNames() As String = {
+    Private Shared ReadOnly strNames() As String = {
         "ProductType", "Units", "Number of Teeth", "Number of Threads", "Diametral Pitch", "Diametral Pitch Normal",
         "Module", "Module Normal", "Pressure Angle", "Pressure Angle Normal", "Pitch Diameter Gear", "Pitch Diameter Worm",
         "Lead Gear", "Lead Worm", "Lead Worm Angle", "Addendum Gear", "Dedendum Gear", "Addendum Worm", "Dedendum Worm",
@@ -82,7 +82,7 @@ Public Class AnnotationWorm
     ''' "Number of Teeth""Center Distance".
     ''' </summary>
     Public Function CreateAnnotationString(ByRef strInput As String) As String
-        Return AnnotationNames.AppendChecked(Me, m_strNames, strInput)
+        Return AnnotationNames.AppendChecked(Me, strNames, strInput)
     End Function
 
 End Class

@@ -65,9 +65,9 @@ Partial Module CadRoutines
 
         Select Case intWorm
             Case 0
-                Part = StartNewPart(objCAD, S.LengthUnits.ToString)
+                Part = StartNewPart(objCAD, S.LengthUnits)
             Case Else
-                Part = StartNewPart(objCAD, S.LengthUnits.ToString)
+                Part = StartNewPart(objCAD, S.LengthUnits)
         End Select
         ' When no document opens, the user is told and the function returns False before any
         ' feature is made.

@@ -38,7 +38,7 @@ Partial Module CadRoutines
         '-----------------
         'Actually Create the position assembly in open documents and save it
 
-        objCadAssy = StartNewAssembly(objCAD, objC.LengthUnits.ToString)
+        objCadAssy = StartNewAssembly(objCAD, objC.LengthUnits)
         If objCadAssy Is Nothing Then
             MsgBox("GearTeq was not able to start the assembly.", MsgBoxStyle.Information)
             Exit Function
@@ -155,7 +155,7 @@ Partial Module CadRoutines
         '-----------------
         'Actually Create the position assembly in open documents and save it
 
-        objCadAssy = StartNewAssembly(objCAD, objC.LengthUnits.ToString)
+        objCadAssy = StartNewAssembly(objCAD, objC.LengthUnits)
         If objCadAssy Is Nothing Then
             MsgBox("GearTeq was not able to start the assembly.", MsgBoxStyle.Information)
             Exit Function

@@ -25,8 +25,8 @@ Public Class GearBelt
         GT2_5mm
     End Enum
 
-    ' One row a belt profile, in millimetres: pitch, pitch line differential (half of outside
-    ' less pitch diameter), groove depth, groove bottom width (0: a round bottom), included
+    ' One row per belt profile, in millimetres: pitch, pitch line differential (half of pitch
+    ' less outside diameter), groove depth, groove bottom width (0: a round bottom), included
     ' groove angle (degrees), bottom radius and tip radius. The trapezoidal rows are ISO 5294's
     ' straight-sided grooves.
     Private Shared ReadOnly dblBelt(,) As Double = {

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The tooth pattern: TeethToPattern copies RepeatIncrement apart (radians about the axis for a
-''' circular pattern, inches along the part for a linear one).
+''' circular pattern, the part's length units along it for a linear one).
 ''' </summary>
 Public Class PatternCI
 

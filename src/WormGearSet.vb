@@ -466,7 +466,7 @@ Public Class WormGearSet
     End Property
 
     ''' <summary>
-    ''' The tip clearance: dedendum minus addendum, 0.25 axial modules.
+    ''' The tip clearance, 0.25 axial modules.
     ''' </summary>
     <Browsable(False)> Public ReadOnly Property dblClearance() As Double
         Get

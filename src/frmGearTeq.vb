@@ -137,8 +137,7 @@ Public Class frmGearTeq
 
     Private Sub mnuPositions_DropDownOpening(ByVal sender As Object, ByVal e As EventArgs)
         mnuPositions.DropDownItems.Clear()
-        For Each Pos As AssyPosition In objAssemblyGearTeq.colAssyPositions
-            Dim myAP As AssyPosition = Pos
+        For Each myAP As AssyPosition In objAssemblyGearTeq.colAssyPositions
             Dim mnuItem As ToolStripMenuItem = AddMenu(mnuPositions.DropDownItems, myAP.Component, Sub() SelectPosition(myAP))
             mnuItem.Checked = myAP Is objActivePosition
         Next
@@ -238,7 +237,7 @@ Public Class frmGearTeq
         Dim objCadApp As Object = GetCAD()
         Dim objFirst As Object = CType(objAssemblyGearTeq.colAssyPositions(1), AssyPosition).objComponent
         ' The mate routines find the assembly in objCadAssy.
-        objCadAssy = StartNewAssembly(objCadApp, objFirst.LengthUnits.ToString)
+        objCadAssy = StartNewAssembly(objCadApp, objFirst.LengthUnits)
         If objCadAssy Is Nothing Then Return False
         Dim objBevel1 As Bevel = Nothing, objBevel2 As Bevel = Nothing
         GetBevelGearSet(objBevel1, objBevel2)
