@@ -19,13 +19,13 @@ Partial Module CadRoutines
 
 
         ' Six-element arrays left at zero, passed to AddPlanar with the two plane references.
-        Dim arr7(0 To 5) As Double
-        Dim arr8(0 To 5) As Double
+        Dim dblPoint1(0 To 5) As Double
+        Dim dblPoint2(0 To 5) As Double
         Dim objPart11 As SolidEdgePart.PartDocument
-        Dim objRef60 As Object
+        Dim objPlaneRef1 As Object
         Dim objPart12 As SolidEdgePart.PartDocument
-        Dim objRef61 As Object
-        Dim RelLine3 As SolidEdgeAssembly.PlanarRelation3d
+        Dim objPlaneRef2 As Object
+        Dim objPlanar As SolidEdgeAssembly.PlanarRelation3d
         Dim objModels11 As SolidEdgePart.Models
         Dim objModel11 As SolidEdgePart.Model
         Dim objRevolvedProtrusions11 As SolidEdgePart.RevolvedProtrusions
@@ -33,7 +33,7 @@ Partial Module CadRoutines
         Dim objFaces11 As SolidEdgeGeometry.Faces
         Dim face As SolidEdgeGeometry.Face
         Dim faceCyl As SolidEdgeGeometry.Face
-        Dim strFaceType As Object
+        Dim objGeometry As Object
         Dim refAxes1 As SolidEdgePart.RefAxes
         Dim refAxis1 As SolidEdgePart.RefAxis
         Dim refAxisRef1 As Object
@@ -102,11 +102,11 @@ Partial Module CadRoutines
 
             ' The third reference plane of each part document, brought into assembly context
             ' through its occurrence so one relation can join the two parts.
-            objRef60 = objCadAssembly.CreateReference(objPartOcc11, objPart11.RefPlanes.Item(3))
-            objRef61 = objCadAssembly.CreateReference(objPartOcc12, objPart12.RefPlanes.Item(3))
+            objPlaneRef1 = objCadAssembly.CreateReference(objPartOcc11, objPart11.RefPlanes.Item(3))
+            objPlaneRef2 = objCadAssembly.CreateReference(objPartOcc12, objPart12.RefPlanes.Item(3))
 
             'Add a Planar Relation
-            RelLine3 = objCadAssembly.Relations3d.AddPlanar(objRef60, objRef61, False, arr7, arr8)
+            objPlanar = objCadAssembly.Relations3d.AddPlanar(objPlaneRef1, objPlaneRef2, False, dblPoint1, dblPoint2)
 
             'Get reference to existing part (Mounted Part)
             objModels11 = objPart11.Models
@@ -131,8 +131,8 @@ Partial Module CadRoutines
             ' Keeps the first cylindrical side face of the first revolved protrusion. faceCyl
             ' stays Nothing if that feature has no cylindrical side.
             For Each face In objFaces11
-                strFaceType = face.Geometry
-                If strFaceType.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
+                objGeometry = face.Geometry
+                If objGeometry.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
                     faceCyl = (face)
                     Exit For
                 End If
@@ -150,8 +150,8 @@ Partial Module CadRoutines
             objFaces11 = objRevolvedProtrusion12.SideFaces
             For Each face In objFaces11
 
-                strFaceType = face.Geometry
-                If strFaceType.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
+                objGeometry = face.Geometry
+                If objGeometry.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
                     faceCyl2 = (face)
                     Exit For
                 End If
@@ -180,13 +180,13 @@ Partial Module CadRoutines
         Dim intInstance As Short = 1
 
 
-        Dim arr7(0 To 5) As Double
-        Dim arr8(0 To 5) As Double
+        Dim dblPoint1(0 To 5) As Double
+        Dim dblPoint2(0 To 5) As Double
         Dim objPart11 As SolidEdgePart.PartDocument
-        Dim objRef60 As Object
+        Dim objPlaneRef1 As Object
         Dim objPart12 As SolidEdgePart.PartDocument
-        Dim objRef61 As Object
-        Dim RelLine3 As SolidEdgeAssembly.PlanarRelation3d
+        Dim objPlaneRef2 As Object
+        Dim objPlanar As SolidEdgeAssembly.PlanarRelation3d
         Dim objModels11 As SolidEdgePart.Models
         Dim objModel11 As SolidEdgePart.Model
         Dim objRevolvedProtrusions11 As SolidEdgePart.RevolvedProtrusions
@@ -194,7 +194,7 @@ Partial Module CadRoutines
         Dim objFaces11 As SolidEdgeGeometry.Faces
         Dim face As SolidEdgeGeometry.Face
         Dim faceCyl As SolidEdgeGeometry.Face
-        Dim strFaceType As Object
+        Dim objGeometry As Object
         Dim refAxes1 As SolidEdgePart.RefAxes
         Dim refAxis1 As SolidEdgePart.RefAxis
         Dim refAxisRef1 As Object
@@ -258,11 +258,11 @@ Partial Module CadRoutines
             objPart12 = objPartOcc12.OccurrenceDocument
 
             ' Third reference plane of each part, referenced through its occurrence.
-            objRef60 = objCadAssembly.CreateReference(objPartOcc11, objPart11.RefPlanes.Item(3))
-            objRef61 = objCadAssembly.CreateReference(objPartOcc12, objPart12.RefPlanes.Item(3))
+            objPlaneRef1 = objCadAssembly.CreateReference(objPartOcc11, objPart11.RefPlanes.Item(3))
+            objPlaneRef2 = objCadAssembly.CreateReference(objPartOcc12, objPart12.RefPlanes.Item(3))
 
             'Add a Planar Relation
-            RelLine3 = objCadAssembly.Relations3d.AddPlanar(objRef60, objRef61, False, arr7, arr8)
+            objPlanar = objCadAssembly.Relations3d.AddPlanar(objPlaneRef1, objPlaneRef2, False, dblPoint1, dblPoint2)
 
             'Get reference to existing part (Mounted Part)
             objModels11 = objPart11.Models
@@ -285,8 +285,8 @@ Partial Module CadRoutines
             ' First cylindrical side face of the first revolved protrusion, or Nothing if there is
             ' none.
             For Each face In objFaces11
-                strFaceType = face.Geometry
-                If strFaceType.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
+                objGeometry = face.Geometry
+                If objGeometry.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
                     faceCyl = (face)
                     Exit For
                 End If
@@ -303,8 +303,8 @@ Partial Module CadRoutines
             objFaces11 = objRevolvedProtrusion12.SideFaces
             For Each face In objFaces11
 
-                strFaceType = face.Geometry
-                If strFaceType.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
+                objGeometry = face.Geometry
+                If objGeometry.Type = SolidEdgeConstants.GNTTypePropertyConstants.igCylinder Then
                     faceCyl2 = (face)
                     Exit For
                 End If

@@ -237,8 +237,8 @@ Partial Module CadRoutines
                             ' Other sections go on planes offset from the Offsetplane reference by
                             ' the scaled section offset. blnPlaneDirection(i) sets the side, and
                             ' the planes are named ToothPlane0, ToothPlane1 and so on.
-                            Dim objToothPlane As String = strPlane(Part, winParts.SketchLoftTooth.Offsetplane.GetHashCode)
-                            Dim objToothCutPlane As Object = GetPlaneObjectByName(Part, objToothPlane)
+                            Dim strToothPlane As String = strPlane(Part, winParts.SketchLoftTooth.Offsetplane.GetHashCode)
+                            Dim objToothCutPlane As Object = GetPlaneObjectByName(Part, strToothPlane)
                             Dim objTopCutPlane As Object = CreatePlaneAtOffset(Part, objToothCutPlane, PartFeaturesALL.PlanesCI.Origin, winParts.SketchLoftTooth(i) * dblScale, winParts.SketchLoftTooth.blnPlaneDirection(i), "ToothPlane" & i.ToString)
                             Dim objTopCutSketch As Profile = DrawSketch(Part, winParts.SketchLoftTooth.Sketch(i).Entities, PartFeaturesALL.PlanesCI.Origin, objTopCutPlane, objSketchAxis, winParts.SketchLoftTooth.Sketch(i).SketchName, Nothing, dblScale, 0, False)
 
@@ -433,10 +433,10 @@ Partial Module CadRoutines
                         mySketches = DrawSketch(Part, winTemp.SketchExtrudeTooth.SketchCI.Entities, winTemp.SketchExtrudeTooth.SketchCI.Plane, Nothing, objSketchAxis, winTemp.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     Else
 
-                        Dim objToothPlane1 As String = strPlane(Part, winTemp.SketchExtrudeTooth.SketchCI.Plane.GetHashCode)
+                        Dim strToothPlane As String = strPlane(Part, winTemp.SketchExtrudeTooth.SketchCI.Plane.GetHashCode)
 
-                        Dim objToothPlane2 As Object = GetPlaneObjectByName(Part, objToothPlane1)
-                        objToothPlane = CreatePlaneAtOffset(Part, objToothPlane2, PartFeaturesALL.PlanesCI.Origin, winTemp.SketchExtrudeTooth.Offset * dblScale, winTemp.SketchExtrudeTooth.Offset > 0, "OffsetPlane" & winTemp.PartName)
+                        Dim objToothCutPlane As Object = GetPlaneObjectByName(Part, strToothPlane)
+                        objToothPlane = CreatePlaneAtOffset(Part, objToothCutPlane, PartFeaturesALL.PlanesCI.Origin, winTemp.SketchExtrudeTooth.Offset * dblScale, winTemp.SketchExtrudeTooth.Offset > 0, "OffsetPlane" & winTemp.PartName)
                         mySketches = DrawSketch(Part, winTemp.SketchExtrudeTooth.SketchCI.Entities, PartFeaturesALL.PlanesCI.Origin, objToothPlane, objSketchAxis, winTemp.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     End If
 

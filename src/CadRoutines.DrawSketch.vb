@@ -24,10 +24,10 @@ Partial Module CadRoutines
         Dim mRestraint As EntitiesCI.Restraints
         Dim mDimOrient As EntitiesCI.DimensionOrient
         Dim mOrigin As Object
-        Dim sngXs As Double
-        Dim sngXe As Double
-        Dim sngYs As Double
-        Dim sngYe As Double
+        Dim dblXs As Double
+        Dim dblXe As Double
+        Dim dblYs As Double
+        Dim dblYe As Double
         Dim dblPrevXe As Double
         Dim dblPrevYe As Double
         ' With ActiveSketch, objPlane is already the profile to draw into. Any other plane gets a
@@ -69,17 +69,17 @@ Partial Module CadRoutines
             If TypeOf objEntity Is LineCI Then
                 ' This rotates the start and end points clockwise by RotateRad: x' = x cos + y
                 ' sin, y' = -x sin + y cos. For example, RotateRad = pi/2 takes (1, 0) to (0, -1).
-                sngXs = (objEntity.xs * Math.Cos(RotateRad)) + (objEntity.ys * Math.Sin(RotateRad))
-                sngYs = (-objEntity.xs * Math.Sin(RotateRad)) + (objEntity.ys * Math.Cos(RotateRad))
-                sngXe = (objEntity.xe * Math.Cos(RotateRad)) + (objEntity.ye * Math.Sin(RotateRad))
-                sngYe = (-objEntity.xe * Math.Sin(RotateRad)) + (objEntity.ye * Math.Cos(RotateRad))
+                dblXs = (objEntity.xs * Math.Cos(RotateRad)) + (objEntity.ys * Math.Sin(RotateRad))
+                dblYs = (-objEntity.xs * Math.Sin(RotateRad)) + (objEntity.ys * Math.Cos(RotateRad))
+                dblXe = (objEntity.xe * Math.Cos(RotateRad)) + (objEntity.ye * Math.Sin(RotateRad))
+                dblYe = (-objEntity.xe * Math.Sin(RotateRad)) + (objEntity.ye * Math.Cos(RotateRad))
                 ' b counts placed elements from 1. It is a Short, so it also sets the partner
                 ' arithmetic below.
                 b = b + 1
                 arrET(b) = SElineType.Line
-                arrObj(b) = CreateLineCI(objPart, oProfile, sngXs, sngYs, objEntity.Zs, objLineE, sngXe, sngYe, objEntity.Ze, objLineS, mUnits, objEntity.Construction)
-                dblPrevXe = sngXe
-                dblPrevYe = sngYe
+                arrObj(b) = CreateLineCI(objPart, oProfile, dblXs, dblYs, objEntity.Zs, objLineE, dblXe, dblYe, objEntity.Ze, objLineS, mUnits, objEntity.Construction)
+                dblPrevXe = dblXe
+                dblPrevYe = dblYe
                 For c = 0 To 2
                     mRestraint = objEntity.Restraint(c)
                     Select Case mRestraint

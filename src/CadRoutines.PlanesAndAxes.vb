@@ -142,17 +142,17 @@ Partial Module CadRoutines
 		Dim curveout(7) As Array
 		Dim pointsData(7) As Object
 		Dim curves(7) As SolidEdgePart.KeyPointCurve
-		Dim knotpointcurve As SolidEdgePart.KeyPointCurve
-		Dim knotpointcurves As SolidEdgePart.KeyPointCurves
-		Dim solidEdgeGeom As SolidEdgePart.Constructions
+		Dim objKeyPointCurve As SolidEdgePart.KeyPointCurve
+		Dim objKeyPointCurves As SolidEdgePart.KeyPointCurves
+		Dim objConstructions As SolidEdgePart.Constructions
 
-		Dim ystring, xstring, zstring As Double
+		Dim dblY, dblX, dblZ As Double
 		Dim rp As Integer
 		Dim testPoints(3, 2) As Double
 		Dim coordinates(23) As Double
 
-		solidEdgeGeom = ptSE.Constructions
-		knotpointcurves = solidEdgeGeom.KeyPointCurves
+		objConstructions = ptSE.Constructions
+		objKeyPointCurves = objConstructions.KeyPointCurves
 
 		' Builds three curves of eight keypoints each, 24 coordinates per curve. Point j of curve
 		' i sits at (i, 0, j) times Scale, e.g. curve 2, point 5 at 0.001 gives (0.002, 0, 0.005).
@@ -172,31 +172,31 @@ Partial Module CadRoutines
 					splinetype(lngJ) = SolidEdgeConstants.KeyPointType.igKeyPointMiddle
 				End If
 
-				ystring = 0.0#
-				xstring = lngI
-				zstring = lngJ
+				dblY = 0.0#
+				dblX = lngI
+				dblZ = lngJ
 
-				coordinates((lngJ * 3) + 0) = xstring * Scale
-				coordinates((lngJ * 3) + 1) = ystring * Scale
-				coordinates((lngJ * 3) + 2) = zstring * Scale
+				coordinates((lngJ * 3) + 0) = dblX * Scale
+				coordinates((lngJ * 3) + 1) = dblY * Scale
+				coordinates((lngJ * 3) + 2) = dblZ * Scale
 
 			Next
 
 			Try
 				' Both ends use natural end conditions. On failure the user sees a message and
 				' Nothing is returned, but curves added earlier stay in the part.
-				knotpointcurve = knotpointcurves.AddEx(8, curveout, pointsData, splinetype, coordinates, SolidEdgePart.KeypointEndConditionConstants.seKeypointEndConditionNatural, SolidEdgePart.KeypointEndConditionConstants.seKeypointEndConditionNatural)
+				objKeyPointCurve = objKeyPointCurves.AddEx(8, curveout, pointsData, splinetype, coordinates, SolidEdgePart.KeypointEndConditionConstants.seKeypointEndConditionNatural, SolidEdgePart.KeypointEndConditionConstants.seKeypointEndConditionNatural)
 			Catch ex As Exception
 				MessageBox.Show("Solid Edge is not able to create the curve required for completing the bevel gear tooth.", "GearTeqSE", MessageBoxButtons.OK)
 				Return Nothing
 			End Try
 
-			curves(rp) = knotpointcurve
+			curves(rp) = objKeyPointCurve
 			rp += 1
 
 		Next
 
-		Return knotpointcurves
+		Return objKeyPointCurves
 
 	End Function
 	Public Function CreatePlaneBy3Points(ByVal objCadPart As Object, ByVal dblPlanePoints As Array, ByVal strName As String, ByVal Scale As Double) As Object
@@ -294,9 +294,9 @@ Partial Module CadRoutines
 
 #Region " Private Routines "
 	Private Function InsertHelixCut(ByVal objCadPart As Object, ByVal Sketch As Object, ByVal Helix As Object, ByVal strName As String, ByVal isCut As Boolean) As Collection
-		Dim ReturnMulit As New Collection
+		Dim colFeatures As New Collection
 		Dim RetFeature As Object = Nothing
-		Return ReturnMulit
+		Return colFeatures
 
 	End Function
 	Private Function CreateCycloidalHelix(ByVal objCadPart As Object, ByVal DiaWorm As Double, ByVal CenterDistance As Double, ByVal ZDistance As Double,

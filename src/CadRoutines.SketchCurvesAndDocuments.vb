@@ -302,35 +302,35 @@ Partial Module CadRoutines
     End Sub
 
     ''' <summary>
-    ''' Caches the application in ba. It attaches to a running instance first and starts one only if
-    ''' that fails. Returns Nothing if both fail.
+    ''' Caches the application in objApplication. It attaches to a running instance first and starts
+    ''' one only if that fails. Returns Nothing if both fail.
     ''' </summary>
     Public Function GetCAD() As Object
-        If ba Is Nothing Then
+        If objApplication Is Nothing Then
             Try
-                ba = Marshal.GetActiveObject("SolidEdge.Application")
+                objApplication = Marshal.GetActiveObject("SolidEdge.Application")
             Catch ex As Exception
                 Try
-                    ba = CreateObject("SolidEdge.Application", "")
+                    objApplication = CreateObject("SolidEdge.Application", "")
 
                 Catch ex2 As Exception
 
                 End Try
             End Try
         End If
-        If ba IsNot Nothing Then
+        If objApplication IsNot Nothing Then
             Try
                 ' Val reads the leading number in the first three characters of Version and
                 ' compares it with this assembly's minor version. Any error here clears the cache.
-                If Val(Left$(ba.Version, 3)) > My.Application.Info.Version.Minor Then
+                If Val(Left$(objApplication.Version, 3)) > My.Application.Info.Version.Minor Then
                     MessageBox.Show("This version of GearTeq is not compatible with this version of Solid Edge." & vbCr & _
                         "Please check our web site (www.Oblavio.com) for newer version of GearTeq.", "GearTeqSE", MessageBoxButtons.OK)
-                    ba = Nothing
+                    objApplication = Nothing
                     Return Nothing
                 End If
-                Return ba
+                Return objApplication
             Catch
-                ba = Nothing
+                objApplication = Nothing
                 Return Nothing
             End Try
         Else

@@ -101,21 +101,21 @@ Partial Module CadRoutines
             End If
 
             ' 15 is kept when the precision setting matches none of the four cases.
-            Dim rngCutterCircumferencePoints As Short = 15
+            Dim intCutterCircumferencePoints As Short = 15
 
             Select Case Default1.objOptions.Involute_Precision
                 Case Options.InvolutePrecision.Very_High
-                    rngCutterCircumferencePoints = 25
+                    intCutterCircumferencePoints = 25
                 Case Options.InvolutePrecision.High
-                    rngCutterCircumferencePoints = 20
+                    intCutterCircumferencePoints = 20
                 Case Options.InvolutePrecision.Medium
-                    rngCutterCircumferencePoints = 15
+                    intCutterCircumferencePoints = 15
                 Case Options.InvolutePrecision.Low
-                    rngCutterCircumferencePoints = 10
+                    intCutterCircumferencePoints = 10
             End Select
             ' This cut uses the pitch diameter, the precision-driven point count and the jog
             ' computed above.
-            CavityCutTheWheelRev1(objCadAssy, .dblCenterDistance * dblWormScale, .dblPitchDiameter * dblWormScale, rngCutterCircumferencePoints, dblJogAmount, strName, "Cutter", .intNumberOfTeeth, .intThreads, .dblAdvancedTweek, .Direction_Gear)
+            CavityCutTheWheelRev1(objCadAssy, .dblCenterDistance * dblWormScale, .dblPitchDiameter * dblWormScale, intCutterCircumferencePoints, dblJogAmount, strName, "Cutter", .intNumberOfTeeth, .intThreads, .dblAdvancedTweek, .Direction_Gear)
         End With
         ' The interim assembly and cutter are closed by these fixed document names. Renaming
         ' either file means changing both places.
@@ -219,7 +219,7 @@ Partial Module CadRoutines
             Dim intSketchCounter, I As Short
             Dim colSketches As New Microsoft.VisualBasic.Collection
             Dim arySplinePoints(objPartCI.Sweep.intSketches - 1) As Object
-            Dim objP1, objP2 As Double
+            Dim dblStartX, dblStartY As Double
             Dim objPlane As SolidEdgePart.RefPlane
 
             Dim objProfile As SolidEdgePart.Profile
@@ -237,10 +237,10 @@ Partial Module CadRoutines
                 ' in the profile's own 2D coordinates, is the point handed to the loft for this
                 ' section.
                 objLine = objProfile.Lines2d.Item(1)
-                objLine.GetStartPoint(objP1, objP2)
+                objLine.GetStartPoint(dblStartX, dblStartY)
                 Dim arrOnePoint(1) As Double
-                arrOnePoint(0) = objP1
-                arrOnePoint(1) = objP2
+                arrOnePoint(0) = dblStartX
+                arrOnePoint(1) = dblStartY
                 ' The array is indexed by sketch number, so point N lines up with profile N in
                 ' colSketches.
                 arySplinePoints(intSketchCounter) = arrOnePoint

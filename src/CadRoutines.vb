@@ -11,7 +11,7 @@ Imports SolidEdgeFramework
     Private m_blnFullyConstrainedSketchMode As Boolean
     Private objCAD As SolidEdgeFramework.Application
     Private OriginArray() As Object
-    Private WithEvents ba As SolidEdgeFramework.Application
+    Private WithEvents objApplication As SolidEdgeFramework.Application
 
 
     ''' <summary>

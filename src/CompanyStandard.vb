@@ -220,7 +220,7 @@ Public ReadOnly Property strFileNameLocation() As String
     Public Sub ReadCoefficients()
 
         Dim Formatter As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
-        Dim ObjectToSerialize As New CompanyStandard
+        Dim SavedStandard As New CompanyStandard
         Dim Stream As FileStream = Nothing
 
         ' On a first run there is no file yet, so the current values are written out first. These
@@ -244,7 +244,7 @@ Public ReadOnly Property strFileNameLocation() As String
         Try
             ' If the file cannot be read as a CompanyStandard, this object keeps its current
             ' values and no message is shown.
-            ObjectToSerialize = DirectCast(Formatter.Deserialize(Stream), CompanyStandard)
+            SavedStandard = DirectCast(Formatter.Deserialize(Stream), CompanyStandard)
         Catch ex As Exception
             If Stream IsNot Nothing Then Stream.Close()
             Exit Sub
@@ -253,11 +253,11 @@ Public ReadOnly Property strFileNameLocation() As String
         Stream.Close()
 
         ' Only the coefficients are copied, so this instance keeps its own intIndex.
-        dblAddendumCoefficient = ObjectToSerialize.dblAddendumCoefficient
-        dblClearanceCoefficient = ObjectToSerialize.dblClearanceCoefficient
-        dblClearanceAdditional = ObjectToSerialize.dblClearanceAdditional
-        dblFilletCoefficient = ObjectToSerialize.dblFilletCoefficient
-        dblPressureAngle = ObjectToSerialize.dblPressureAngle
+        dblAddendumCoefficient = SavedStandard.dblAddendumCoefficient
+        dblClearanceCoefficient = SavedStandard.dblClearanceCoefficient
+        dblClearanceAdditional = SavedStandard.dblClearanceAdditional
+        dblFilletCoefficient = SavedStandard.dblFilletCoefficient
+        dblPressureAngle = SavedStandard.dblPressureAngle
 
     End Sub
 
