@@ -276,7 +276,7 @@ Partial Module CadRoutines
     Private Function PatternCircularCI(ByVal objCAD As Object, ByVal objPart As Object, ByVal strFeature As String, ByVal colFeatures As Collection, ByVal strAxis As String, ByVal objAxis As Object, ByVal intTeeth As Short, ByVal dblSpacing As Double, ByVal strName As String, ByVal blnGeoPattern As Boolean, ByVal PDforSEinUnits As Double) As Object
         'Need to add a feature by New profile or default planes of the part
         Dim oProfile As Profile = objPart.ProfileSets.Add.Profiles.Add(objPart.RefPlanes(3))
-        Dim tester = oProfile.CircularPatterns2d.AddByArc(
+        oProfile.CircularPatterns2d.AddByArc(
             0, 0,
             0,
             PDforSEinUnits, 'Radius
